@@ -1,0 +1,53 @@
+Partial Class frmReports
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents listColSet As System.Windows.Forms.ListBox
+    Friend WithEvents listReports As System.Windows.Forms.ListBox
+    Friend WithEvents gridReportPackage As System.Windows.Forms.DataGridView
+    Friend WithEvents txtColSetFile As System.Windows.Forms.TextBox
+    Friend WithEvents txtRepBodyFile As System.Windows.Forms.TextBox
+    Friend WithEvents lblColSetFile As System.Windows.Forms.Label
+    Friend WithEvents lblRepBodyFile As System.Windows.Forms.Label
+    Friend WithEvents lblColSets As System.Windows.Forms.Label
+    Friend WithEvents lblReports As System.Windows.Forms.Label
+    Friend WithEvents cmdDeleteRPK As System.Windows.Forms.Button
+    Friend WithEvents cmdInsertDividerRPK As System.Windows.Forms.Button
+    Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
+    Friend WithEvents PrintPreviewDialog1 As System.Windows.Forms.PrintPreviewDialog
+    Friend WithEvents gBoxByCol As System.Windows.Forms.GroupBox
+    Friend WithEvents lblLevelsToByCol As System.Windows.Forms.Label
+    Friend WithEvents lblLevelsByCol As System.Windows.Forms.Label
+    Friend WithEvents spinFirstLevelByCol As System.Windows.Forms.NumericUpDown
+    Friend WithEvents spinLastLevelByCol As System.Windows.Forms.NumericUpDown
+    Friend WithEvents optNodesLastByCol As System.Windows.Forms.RadioButton
+    Friend WithEvents optNodesFirstByCol As System.Windows.Forms.RadioButton
+    Friend WithEvents cmdBrowseSCLFileNameByCol As System.Windows.Forms.Button
+    Friend WithEvents txtSCLFileNameByCol As System.Windows.Forms.TextBox
+    Friend WithEvents pictHome As System.Windows.Forms.PictureBox
+    Friend WithEvents lblSCLFileByCol As System.Windows.Forms.Label
+    Friend WithEvents PrintPreviewControl1 As System.Windows.Forms.PrintPreviewControl
+    Friend WithEvents pictMinus As PictureBox
+    Friend WithEvents pictPlus As PictureBox
+    Friend WithEvents cmdRunRPK As Button
+    Friend WithEvents pictDownArrow As PictureBox
+    Friend WithEvents pictUpArrow As PictureBox
+    Friend WithEvents lblDivider As Label
+    Friend WithEvents pictPrint As PictureBox
+    Friend WithEvents pictPrintToExcel As PictureBox
+    Friend WithEvents WebBrowser1 As WebBrowser
+    Friend WithEvents rtxtRepFile As RichTextBox
+    Friend WithEvents cmdCancelRepFile As Button
+    Friend WithEvents cmdSaveRepFile As Button
+    Friend WithEvents cmdSaveAndEdit As Button
+    Friend WithEvents ToolTip1 As ToolTip
+    Friend WithEvents cmdByCol As Button
+    Friend WithEvents cmdByRow As Button
+    Friend WithEvents cmdNormal As Button
+    Friend WithEvents gboxByRow As GroupBox
+    Friend WithEvents spinFirstLevelByRow As NumericUpDown
+    Friend WithEvents lblSCLFileByRow As Label
+    Friend WithEvents lblLevelToByRow As Label
+    Friend WithEvents lblLevelsByRow As Label
+    Friend WithEvents spinLastLevelByRow As NumericUpDown
+End Class

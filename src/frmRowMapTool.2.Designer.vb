@@ -1,0 +1,54 @@
+Partial Class frmRowMapTool
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabControl1 As TabControl
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents MenuStrip1 As MenuStrip
+    Friend WithEvents FileToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents OpenToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SaveToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SaveAsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ExitToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolsToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents MergeRowmapToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents PrintRowmapToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents TabPage3 As TabPage
+    Friend WithEvents cmdUnMap As Button
+    Friend WithEvents cmdMap As Button
+    Friend WithEvents TreeView1 As TreeView
+    Friend WithEvents cmdFindRow As Button
+    Friend WithEvents gboxExpandCollapseBS As GroupBox
+    Friend WithEvents optCollapse As RadioButton
+    Friend WithEvents optExpand As RadioButton
+    Friend WithEvents lblStatus As Label
+    Friend WithEvents gboxLineItemsBS As GroupBox
+    Friend WithEvents optOmitted As RadioButton
+    Friend WithEvents optUnmapped As RadioButton
+    Friend WithEvents optAll As RadioButton
+    Friend WithEvents listQBRowNames As ListBox
+    Friend WithEvents cmdOmit As Button
+    Friend WithEvents txtFindRow As TextBox
+    Friend WithEvents TabPage2 As TabPage
+    Friend WithEvents txtLoadStatus As TextBox
+    Friend WithEvents pictModelLogo As PictureBox
+    Friend WithEvents pictLoadData As PictureBox
+    Friend WithEvents pictHome As PictureBox
+    Friend WithEvents gboxFileSelection As GroupBox
+    Friend WithEvents cmdBrowseRowMap As Button
+    Friend WithEvents txtRowMapFileName As TextBox
+    Friend WithEvents lblRowMapFile As Label
+    Friend WithEvents cmdBrowseBS As Button
+    Friend WithEvents txtBSFileName As TextBox
+    Friend WithEvents lblBalanceSheet As Label
+    Friend WithEvents cmdBrowsePL As Button
+    Friend WithEvents txtPLFileName As TextBox
+    Friend WithEvents lblProfitAndLoss As Label
+    Friend WithEvents gboxFileFormat As GroupBox
+    Friend WithEvents optOther As RadioButton
+    Friend WithEvents comboMonthYear As ComboBox
+    Friend WithEvents lblImportMonth As Label
+    Friend WithEvents optMas90 As RadioButton
+    Friend WithEvents optQuickBooks As RadioButton
+    Friend WithEvents comboBSWorksheet As ComboBox
+End Class
