@@ -8,7 +8,6 @@ Imports System.Drawing.Printing
 Imports System.IO
 Imports System.Data.SqlClient.SqlDependency
 Imports System.Data.SqlClient.SqlConnection
-Imports System.Data.SqlClient.SqlNotification
 Imports System.Math
 Imports System.Data.OleDb
 Imports Microsoft.TeamFoundation
