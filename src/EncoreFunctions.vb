@@ -127,6 +127,7 @@ Public Module EncoreFunctions
         Dim ErrorLine As Short
     End Structure
 
+#If ENGINE_DLL Then
     Public Declare Function RunLogic Lib "E32CALC.DLL" (ByRef CalcDef As CalcStruct) As Short
     ''' <summary>
     ''' Takes the same CalcStruct as RunLogic plus the table path as a String. DDTable is ByRef, so
@@ -156,6 +157,7 @@ Public Module EncoreFunctions
     Public Declare Function GetFlexName Lib "e32KRNL.DLL" (ByVal hMatrix As Integer, ByVal RowNum As Short) As Integer
     Public Declare Sub SetFlexName Lib "e32KRNL.DLL" (ByVal hMatrix As Integer, ByVal RowNum As Short, ByVal FlexName As String)
     Public Declare Sub SetColName Lib "e32KRNL.DLL" (ByVal hMatrix As Integer, ByVal ColNum As Short, ByVal ColName As String)
+#End If
 
 
     ''' <summary>
@@ -169,7 +171,9 @@ Public Module EncoreFunctions
         Dim Bottom As Short
     End Structure
 
+#If ENGINE_DLL Then
     Public Declare Function CopyMtxToClipBoard Lib "E32SVC.DLL" (ByVal hWnd As Integer, ByVal hMatrix As Integer, ByRef rcSel As MtxRect, ByVal flags As Short) As Short
+#End If
     Public Const WM_RBUTTONDOWN As Short = 516
     Public Const WM_RBUTTONUP As Short = 517
 
@@ -372,6 +376,7 @@ Public Module EncoreFunctions
         Dim cdBuffer As Integer
         Dim flags As Short
     End Structure
+#If ENGINE_DLL Then
     Public Declare Function ExportWK1 Lib "E32SVC.DLL" (ByRef woi As WKSOUTinfo) As Short
 
     ''' <summary>
@@ -383,6 +388,7 @@ Public Module EncoreFunctions
     Public Declare Sub ReleaseMatrix Lib "e32KRNL.DLL" (ByVal hMatrix As Integer, ByVal hWndNotify As Integer)
     Public Declare Function LockMatrix Lib "e32KRNL.DLL" (ByVal hMatrix As Integer) As Short
     Public Declare Function UnlockMatrix Lib "e32KRNL.DLL" (ByVal hMatrix As Integer) As Short
+#End If
     ''' <summary>
     ''' The sequential layout totals 12 bytes: cbStruct 0, alignup1 2, hMatrix 4, FocusRow 8 and
     ''' FocusCol 10.
@@ -394,6 +400,7 @@ Public Module EncoreFunctions
         Dim FocusRow As Short
         Dim FocusCol As Short
     End Structure
+#If ENGINE_DLL Then
     Public Declare Function GetShareInfo Lib "e32KRNL.DLL" (ByRef ShareInfo As ShareInfo) As Short
     ''' <summary>
     ''' GetCell and PutCell take row and column as Integer, while the vector, insert and delete
@@ -415,6 +422,7 @@ Public Module EncoreFunctions
     Public Declare Sub SetMatrixMetrics Lib "e32KRNL.DLL" (ByVal hMatrix As Integer, ByVal WhichMM As Short, ByVal MMVal As Integer)
     Public Declare Function GetMatrixMetrics Lib "e32KRNL.DLL" (ByVal hMatrix As Integer, ByVal WhichMM As Short) As Integer
     Public Declare Function ResizeMatrix Lib "e32KRNL.DLL" (ByVal hMatrix As Integer, ByVal TempULong As Integer) As Short
+#End If
 
 
     ''' <summary>
@@ -439,6 +447,7 @@ Public Module EncoreFunctions
         Dim FloatConst As Double
     End Structure
 
+#If ENGINE_DLL Then
     ''' <summary>
     ''' ExtractMatrixFile reads from a named file and ExtractActiveMatrix from a second open handle.
     ''' Both take an OpCode, the window and constant in lpExtract by address, and a flags Short.
@@ -464,6 +473,7 @@ Public Module EncoreFunctions
     Public Declare Function VBGetSourceInfoFromLC Lib "e32KRNL.DLL" (ByVal hMatrix As Integer, ByVal LC As Integer, ByVal lpszSourceFile As String, ByRef LineNum As Short) As Short
     Public Declare Function GetMatrixTitle Lib "e32KRNL.DLL" (ByVal hMatrix As Integer, ByVal TitleIndex As Short, ByVal lpszTitle As String) As Short
     Public Declare Function SetMatrixTitle Lib "e32KRNL.DLL" (ByVal hMatrix As Integer, ByVal TitleIndex As Short, ByVal lpszTitle As String) As Short
+#End If
 
     ''' <summary>
     ''' Offsets are LineNum 0, alignup1 2, FilePos 4 and SourceFile from 8.
@@ -483,6 +493,7 @@ Public Module EncoreFunctions
         Dim SourceIndex As Short
     End Structure
 
+#If ENGINE_DLL Then
     Public Declare Function GetSourceInfoFromRow Lib "e32KRNL.DLL" (ByVal hMatrix As Integer, ByVal RowNum As Short, ByRef SourceStruct As SourceInfo) As Short
     Public Declare Function ZeroMatrix Lib "e32KRNL.DLL" (ByVal hMatrix As Integer) As Short
     Public Declare Sub DestroyMatrix Lib "e32KRNL.DLL" (ByVal hMatrix As Integer)
@@ -504,6 +515,7 @@ Public Module EncoreFunctions
     ''' </summary>
     Public Declare Function VBStrAddr Lib "E32WIN.DLL" (ByVal S As String) As Integer
     Public Declare Sub VBStrFree Lib "E32WIN.DLL" (ByVal Addr As Integer)
+#End If
 
     ''' <summary>
     ''' Five Integers fill offsets 0 to 19, ptOrigin occupies 20 to 23 and flags sits at 24. The
@@ -525,6 +537,7 @@ Public Module EncoreFunctions
     ''' </summary>
     Public MatrixFileName As String
 
+#If ENGINE_DLL Then
     Public Declare Function CompileLogic Lib "E32LC.DLL" (ByVal lpszSourceFile As String, ByVal lpszDefExt As String, ByVal lpszMsgFile As String, ByVal hWnd As Integer, ByVal LCFlags As Short) As Short
 
     ''' <summary>
@@ -534,6 +547,7 @@ Public Module EncoreFunctions
     Public Declare Sub ForecastRegression Lib "E32SVC.DLL" (ByVal hMatrix As Integer, ByRef lpFR As lpFR)
     Public Declare Sub ForecastDoubleMovAvg Lib "E32SVC.DLL" (ByVal hMatrix As Integer, ByRef lpFDMA As lpFDMA)
     Public Declare Sub ForecastWinters Lib "E32SVC.DLL" (ByVal hMatrix As Integer, ByRef lpFW As lpFW)
+#End If
     ''' <summary>
     ''' Nine Shorts, 18 bytes, with no padding needed because every field is the same width.
     ''' </summary>
@@ -570,8 +584,10 @@ Public Module EncoreFunctions
         Dim PointsPerCycle As Short
     End Structure
 
+#If ENGINE_DLL Then
     Public Declare Function SaveMatrixDevFormat Lib "e32KRNL.DLL" (ByVal hMatrix As Integer, ByVal lpszMatrixFile As String, ByVal DevFlag As Short) As Short
     Public Declare Function GetMatrixDevFormat Lib "e32KRNL.DLL" (ByVal hMatrix As Integer, ByVal lpszMatrixFile As String, ByVal DevFlag As Short) As Short
+#End If
 
     ''' <summary>
     ''' Offsets are flags 0, alignup1 2, FileName 4, hMatrix 8, the three window handles 12 to 23,
@@ -596,6 +612,7 @@ Public Module EncoreFunctions
         Dim nErrLine As Short
     End Structure
 
+#If ENGINE_DLL Then
     ''' <summary>
     ''' Takes the whole InputFormStruct by address, so the engine can write back into it. The other
     ''' form calls identify the form by a Short, while matrices use Integer handles.
@@ -663,6 +680,7 @@ Public Module EncoreFunctions
 
     Public Declare Function NAConst Lib "E32SVC.DLL" () As Double
     Public Declare Function ErrConst Lib "E32SVC.DLL" () As Double
+#End If
 
     ''' <summary>
     ''' Coordinates and sizes are declared as Short, so values above 32767 overflow on conversion

@@ -47,7 +47,7 @@ Partial Module GlobalFunctionsAndSubs
                 ' A ":" (drive letter) or "\\" (UNC share) marks the subfolder as absolute. For
                 ' example, SubDir "D:\Plans\Acme" with the key "ytd.txt" gives
                 ' "D:\Plans\Acme\ytd.txt", while SubDir "Acme" gives AppPath & "\Acme\ytd.txt".
-                If InStr(ModelSubDir, ":", CompareMethod.Text) > 0 Or InStr(ModelSubDir, "\\", CompareMethod.Text) > 0 Then 'Has drive or is network path already so don't make it relative
+                If InStr(ModelSubDir, ":", Microsoft.VisualBasic.CompareMethod.Text) > 0 Or InStr(ModelSubDir, "\\", Microsoft.VisualBasic.CompareMethod.Text) > 0 Then 'Has drive or is network path already so don't make it relative
                     FileRet = ModelSubDir & "\" & SpecConv
                 Else 'It's local to some path so make it relative
                     FileRet = AppPath & "\" & ModelSubDir & "\" & SpecConv
@@ -336,7 +336,7 @@ EndImport:
         End If
         ' The command is the text before the first space. Since the line was trimmed, a space
         ' can't be at position 1, so a result of 0 means the whole line is the command.
-        CommaPos = CInt(InStr(Linestr, " ", CompareMethod.Text))
+        CommaPos = CInt(InStr(Linestr, " ", Microsoft.VisualBasic.CompareMethod.Text))
         If CommaPos <= 1 Then
             CommandStr = Linestr
         Else

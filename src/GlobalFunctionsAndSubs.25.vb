@@ -267,9 +267,9 @@ Partial Module GlobalFunctionsAndSubs
                 AddReportToQueue(RepFileName, GlobComparisonGroup, FocusCol, GlobConsolListFileName, GlobByRowDecimals, GraphVariety, GlobColumnsPerPage, GlobByColWidth, ScaleType, RefRPKFile, ColSetFileName, ColSetName, LastActMonth, ColSetTitle,
                                     ColLevel, PeriodType, GraphMovingAvgPctType, ConsolFirstString, FirstConsolLevel, LastConsolLevel, SubjectValue, RPKType, SpreadColumnSetName)
 
-            ElseIf RPKType = "Matrix" Then
+            ElseIf RPKType = "Matrix" Or RPKType = "Automator" Then
                 'Name of File
-                RepFileName = ReadINIString(RefRPKFile2, "MatrixFile" & Format(RowNum), RepPackFile, xRtn)
+                RepFileName = ReadINIString(RefRPKFile2, RPKType & "File" & Format(RowNum), RepPackFile, xRtn)
 
                 AddReportToQueue(RepFileName, GlobComparisonGroup, FocusCol, GlobConsolListFileName, GlobByRowDecimals, GraphVariety, GlobColumnsPerPage, GlobByColWidth, ScaleType, RefRPKFile, ColSetFileName, ColSetName, LastActMonth, ColSetTitle,
                                     ColLevel, PeriodType, GraphMovingAvgPctType, ConsolFirstString, FirstConsolLevel, LastConsolLevel, SubjectValue, RPKType, SpreadColumnSetName)

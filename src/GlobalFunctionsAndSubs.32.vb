@@ -51,7 +51,7 @@ Partial Module GlobalFunctionsAndSubs
 
             ' All rows are taken unless a "~WorkRow" row exists. In that case only the rows above
             ' it are listed; with "~WorkRow" at row 8, rows 1 to 7 are copied.
-            LastHashCtr = GetMatrixMetrics(RowCount, M_ROWS)
+            LastHashCtr = GetMatrixMetrics(RowCount, MM_LastRow)
             Dim hr As Short = GetRowNum(RowCount, "~WorkRow")
             If hr > 0 Then LastHashCtr = hr - 1
             For HashCtr = 1 To LastHashCtr Step 1
@@ -180,7 +180,7 @@ Partial Module GlobalFunctionsAndSubs
             GlobLastMatrixCol = NumMonths - NumProjMonths + NumYearsAsMonths * 12
         End If
 
-        For CurrentRow = 1 To GetMatrixMetrics(hMatrixsales, M_ROWS)
+        For CurrentRow = 1 To GetMatrixMetrics(hMatrixsales, MM_LastRow)
             If DoingBudget Then
                 If DoingNYBudget = False Then
                     ' This always clears twelve columns from FirstBudCol, whatever the value of
@@ -217,7 +217,7 @@ Partial Module GlobalFunctionsAndSubs
     ''' left equal to NumCols.
     ''' </summary>
     Public Sub DoColumns(NumCols As Short, hMatrix As Long)
-        VlastCol = Int(GetMatrixMetrics(hMatrix, M_COLS))
+        VlastCol = Int(GetMatrixMetrics(hMatrix, MM_LastCol))
         If NumCols > VlastCol Then
             If InsertCols(hMatrix, VlastCol + 1, NumCols - VlastCol) Then
             End If

@@ -32,7 +32,6 @@ Partial Module GlobalFunctionsAndSubs
         Dim ChosenQtr As Short
         Dim ChosenYear As Short
         Dim TempVName As String
-        Dim CurrFieldDefn As FieldDefinition
         Dim IgnoreMultiSelectVar As Boolean
         Dim aNode As TreeNode
         Dim TestCode As Short

@@ -252,7 +252,7 @@ Partial Module GlobalFunctionsAndSubs
         ' Matrix variables, including the ModelName set just above, are set before SaveMatrix so
         ' the save includes them.
         SetMatrixVarsInFile(hMatrixSales, GlobLastActMonth, "")
-        EncoreFunctions.SaveMatrix(hMatrixSales, FMFileName, FC.Value)
+        EncoreFunctions.SaveMatrix(hMatrixSales, FMFileName, 1)
         ' The DMF and zip copies each depend on their own global flag, and neither runs when its
         ' flag is False.
         If GlobSaveDMF Then
@@ -411,10 +411,10 @@ Partial Module GlobalFunctionsAndSubs
         Dim ClassName As String = Space(20)
         Dim RCLClassNum As Int16
         GetOutClassStr = ""
-        RCLClassNum = EncoreFunctions.RCGetRowClass(hMatrixSales, RowNum, CLS.clsROW)
+        RCLClassNum = EncoreFunctions.RCGetRowClass(hMatrixSales, RowNum, 1)
         ' A class number of 0 or less gives an empty prefix.
         If RCLClassNum > 0 Then 'balance or average
-            EncoreFunctions.RCGetClassName(hMatrixSales, CLS.clsROW, RCLClassNum, ClassName, 20)
+            EncoreFunctions.RCGetClassName(hMatrixSales, 1, RCLClassNum, ClassName, 20)
             Select Case Mid(ClassName, 1, 3)
                 Case "Bal", "Avg"
                     GetOutClassStr = "[,," & Mid(ClassName, 1, 3) & "]"

@@ -454,28 +454,28 @@ ErrTrap:
             ' leaves the base at 0.
             Select Case TempCodeStr
                 Case "CYActMon"
-                    hVal = GetMatrixVar(hMatrixSales, "CYActMon")
+                    hVal = GetMatrixVar(hMatrixSales, "CYActMon", "")
                     ActiveMonth = CInt(GetAPIString(hVal))
                 Case "CYActYTD"
-                    hVal = GetMatrixVar(hMatrixSales, "CYActYTD")
+                    hVal = GetMatrixVar(hMatrixSales, "CYActYTD", "")
                     ActiveMonth = CInt(GetAPIString(hVal))
                 Case "CYBudMon"
-                    hVal = GetMatrixVar(hMatrixSales, "CYBudMon")
+                    hVal = GetMatrixVar(hMatrixSales, "CYBudMon", "")
                     ActiveMonth = CInt(GetAPIString(hVal))
                 Case "CYBudYTD"
-                    hVal = GetMatrixVar(hMatrixSales, "CYBudYTD")
+                    hVal = GetMatrixVar(hMatrixSales, "CYBudYTD", "")
                     ActiveMonth = CInt(GetAPIString(hVal))
                 Case "CYBudYear"
-                    hVal = GetMatrixVar(hMatrixSales, "CYBudYear")
+                    hVal = GetMatrixVar(hMatrixSales, "CYBudYear", "")
                     ActiveMonth = CInt(GetAPIString(hVal))
                 Case "CYBudYearInp"
-                    hVal = GetMatrixVar(hMatrixSales, "CYBudYearInp")
+                    hVal = GetMatrixVar(hMatrixSales, "CYBudYearInp", "")
                     ActiveMonth = CInt(GetAPIString(hVal))
                 Case "CYActYear"
-                    hVal = GetMatrixVar(hMatrixSales, "CYActYear")
+                    hVal = GetMatrixVar(hMatrixSales, "CYActYear", "")
                     ActiveMonth = CInt(GetAPIString(hVal))
                 Case "CYActYearInp"
-                    hVal = GetMatrixVar(hMatrixSales, "CYActYearInp")
+                    hVal = GetMatrixVar(hMatrixSales, "CYActYearInp", "")
                     ActiveMonth = CInt(GetAPIString(hVal))
             End Select
         End If

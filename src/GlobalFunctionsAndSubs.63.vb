@@ -169,7 +169,7 @@ Partial Module GlobalFunctionsAndSubs
     ''' return of 0 covers both a missing key and an empty value, and both give "", so callers test
     ''' for "" rather than telling the two apart. Values longer than the buffer come back shortened.
     ''' </summary>
-    Function ReadINIString(ApplicationName As String, KeyStr As String, FileName As String, IniError As Short) As String
+    Function ReadINIString(ApplicationName As String, KeyStr As String, FileName As String, Optional IniError As Short = 0) As String
 
         '** This function looks into the passed .INI file for the application and key string passed in to it
         '   If the string has no length then it returns an empty string

@@ -248,7 +248,7 @@ Partial Module GlobalFunctionsAndSubs
             ' The logo goes in first, under its bare file name, when GetLogoToSaveInZipFile
             ' returns one.
             If LogoFileName <> "" Then
-                archive.CreateEntryFromFile(LogoFileName, GetFileAndExtension(LogoFileName), System.IO.Compression.CompressionLevel.Fastest)
+                IO.Compression.ZipFileExtensions.CreateEntryFromFile(archive, LogoFileName, GetFileAndExtension(LogoFileName), System.IO.Compression.CompressionLevel.Fastest)
             End If
 
             ' The pattern matches every file in the folder whose name starts with the model's base
@@ -274,7 +274,7 @@ Partial Module GlobalFunctionsAndSubs
 
                         'Changes made to Zip files for Secondary Path problem 9-14-2022 v2022.3
 
-                        archive.CreateEntryFromFile(DirectoryToReadFrom, GetFileAndExtension(DirectoryToReadFrom), System.IO.Compression.CompressionLevel.Fastest)
+                        IO.Compression.ZipFileExtensions.CreateEntryFromFile(archive, DirectoryToReadFrom, GetFileAndExtension(DirectoryToReadFrom), System.IO.Compression.CompressionLevel.Fastest)
                     End If
                 End If
 

@@ -4,11 +4,13 @@ Imports System.IO
 
 Partial Module GlobalFunctionsAndSubs
 
+#If ENGINE_DLL Then
     ''' <summary>
     ''' Binds to the ANSI entry point of the Win32 profile API, so strings are passed as ANSI. Only
     ''' WriteINIString calls it, and its integer result is never read.
     ''' </summary>
     Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lplFilename As String) As Integer
+#End If
 
     ''' <summary>
     ''' Stamps date markers into the sales matrix from the name of column 1. If that name is empty,
@@ -635,7 +637,7 @@ Partial Module GlobalFunctionsAndSubs
         WriteINIString(ModelFile, SectionName, "UserReportsList", GlobUserReportsList)
 
         WriteINIString(ModelFile, SectionName, "CustDefFile", GlobCustDefFileName)
-        WriteINIString(ModelFile, SectionName, "SolrozoLogoFile", GlobSolrozoLogoFileName)
+        WriteINIString(ModelFile, SectionName, "AlmaLogoFile", GlobAlmaLogoFileName)
         WriteINIString(ModelFile, SectionName, "UserActInpFile", GlobUserActInpFile)
         WriteINIString(ModelFile, SectionName, "UserBudInpFile", GlobUserBudInpFile)
         WriteINIString(ModelFile, SectionName, "UserProjInpFile", GlobUserProjInpFile)

@@ -132,10 +132,12 @@ Partial Module GlobalFunctionsAndSubs
 
 #Region "Important Definitions"
 
+#If ENGINE_DLL Then
     Private Declare Function GetPrivateProfileString Lib "kernel32.dll" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
 
 
     Public Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (ByVal hpvDest As String, ByVal hpvSource As Integer, ByVal cbCopy As Integer)
+#End If
 #End Region
 
 

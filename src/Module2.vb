@@ -293,6 +293,7 @@ Module Module2
     Public GlobTermLoanNum As Short, GlobLastDrawDown As Short, GlobNumDeferralMonths As Short
     Public Const GlobLogFile As String = ""
     Public Const Nullstr As String = ""
+    Public Const DQUOTE As String = """"
     Public GlobCustIconPath As String ' used for xtra mod button icons - set in Sub ModuleInit
     Public GlobChangeColorNum As Integer ' 1 - 3 to allow changing color in Sub SetColsWidth
     Public Const SWappname As String = "BrisaTra2023"

@@ -28,7 +28,7 @@ Partial Module ReportingFunctions
 
         ' A single quote is looked for first, and a double quote only if there is none.
         FoundQuotes = InStr(RepSpecArg, "'")
-        If FoundQuotes = 0 Then FoundQuotes = InStr(RepSpecArg, Chr$(34))
+        If FoundQuotes = 0 Then FoundQuotes = InStr(RepSpecArg, Chr(34))
         ' Val reads the digits before the quote, e.g. "12'Sales'" gives RowNum 12.
         RowNum = CShort(Val(Mid(RepSpecArg, 1, FoundQuotes - 1)))
         ' Takes the text between the first quote and the last character, so "12'Sales'" (length 9,
@@ -208,7 +208,7 @@ doingfields2:
             Exit Sub
         End If
         FoundQuotes = InStr(1, RepSpecArg, "'")
-        If FoundQuotes = 0 Then FoundQuotes = InStr(1, RepSpecArg, Chr$(34))
+        If FoundQuotes = 0 Then FoundQuotes = InStr(1, RepSpecArg, Chr(34))
         ' Takes the text between the first quote and the last character, e.g. "'Ltd'" gives "Ltd".
         StripTrailStr = Mid(RepSpecArg, FoundQuotes + 1, Len(RepSpecArg) - FoundQuotes - 1)
         DoingStripTrail = -1

@@ -152,7 +152,7 @@ ErrHlr1:
 
         DoRepSpecsFile = RepSpecData
 
-        TheTime = Now - TheTime
+        TheTime = Now - CDate(TheTime)
 
         '< DocEnd DoRepSpecsFile >
 

@@ -332,7 +332,7 @@ done:
 
     Public Sub PrintDisplayPicture(ev As Printing.PrintPageEventArgs, RepSpecArg As String, DisplayMethod As String)
         Dim vertwidth As Single, horizscale As Double, vertscale As Double
-        Dim path As String = GetQuotedString(RepSpecArg)
+        Dim path As String = GetQuotedString(RepSpecArg, -1)
         Dim ThisPicture As Image
         Dim retval As Short
 
@@ -361,11 +361,11 @@ done:
                 ev.Graphics.DrawImage(ThisPicture, globprinterpos)
 
 
-                horizscale = Val(GetNextToken(RepSpecArg)) / 100 ' is horiz width as % of total page width
+                horizscale = Val(GetNextToken(RepSpecArg, -1)) / 100 ' is horiz width as % of total page width
                 ' The second token is the vertical share of the page in percent. Missing or zero
                 ' counts as 100, so "50" reserves half of PageBounds.Height and 0 reserves a full
                 ' page.
-                vertscale = Val(GetNextToken(RepSpecArg)) / 100 ' is vert height as % of total page height
+                vertscale = Val(GetNextToken(RepSpecArg, -1)) / 100 ' is vert height as % of total page height
                 If horizscale = 0 Then horizscale = 1
                 If vertscale = 0 Then vertscale = 1
                 vertwidth = vertscale * ev.PageBounds.Height

@@ -1015,9 +1015,9 @@ Partial Public Class frmConsolCreateList
 
     End Sub
     ''' <summary>
-    ''' Writes the pak as an INI file. An "Overall" section lists EntryType1 to EntryTypeN, then one
-    ''' "EntryN" section per row holds the full spec. With two rows, it writes keys EntryType1 and
-    ''' EntryType2 and sections Entry1 and Entry2.
+    ''' Writes the pak as an INI file. An "Overall" section holds NumEntries, then one "EntryN"
+    ''' section per row holds its Operation and the full spec. With two rows, it writes NumEntries 2
+    ''' and sections Entry1 and Entry2, the layout GetConsolPak reads.
     ''' </summary>
     Public Sub SaveConsolPak(ByVal ConsolPakFileName As String)
         Dim EntryType As String
@@ -1027,8 +1027,9 @@ Partial Public Class frmConsolCreateList
         Sec = "Overall"
         For K = 0 To LastConsolPakIndex
             EntryType = gridConsolPak.Rows(K).Cells(0).Value
-            GlobalFunctionsandSubs.WriteINIString(ConsolPakFileName, Sec, "EntryType" & Format(K + 1, ""), EntryType)
+            GlobalFunctionsandSubs.WriteINIString(ConsolPakFileName, "Entry" & Format(K + 1, ""), "Operation", EntryType)
         Next
+        GlobalFunctionsandSubs.WriteINIString(ConsolPakFileName, Sec, "NumEntries", Format(LastConsolPakIndex + 1, ""))
 
         For EntryNum = 0 To LastConsolPakIndex
             ' Loading each row overwrites the shared spec fields, which is why the UI is captured
@@ -1099,16 +1100,17 @@ Partial Public Class frmConsolCreateList
             NumEntriesStr = GlobalFunctionsandSubs.ReadINIString(Sec, "NumEntries", ConsolPakFilename, ErrorFlag)
             If NumEntriesStr <> "" Then
                 NumEntriesNum = NumEntriesStr
-                LastConsolPakIndex = NumEntriesNum - 1
+                LastConsolPakIndex = -1
                 gridConsolPak.Rows.Clear
                 ' Sections are numbered from 1 (Entry1, Entry2, and so on) while grid rows start
                 ' at 0, hence EntryNum - 1.
                 For EntryNum = 1 To NumEntriesNum
                     Sec = "Entry" & Format(EntryNum, "")
-                    gridConsolPak.Rows.Add()
                     EntryOperation = GlobalFunctionsandSubs.ReadINIString(Sec, "Operation", ConsolPakFilename, ErrorFlag)
-                    gridConsolPak.Rows(EntryNum - 1).Cells(0).Value = EntryOperation
                     If EntryOperation = "Calculate" Or EntryOperation = "Mediate" Then
+                        gridConsolPak.Rows.Add()
+                        LastConsolPakIndex += 1
+                        gridConsolPak.Rows(EntryNum - 1).Cells(0).Value = EntryOperation
                         ConsolListFileName = GlobalFunctionsandSubs.ReadINIString(Sec, "GlobConsolListFileName", ConsolPakFilename, ErrorFlag)
                         gridConsolPak.Rows(EntryNum - 1).Cells(1).Value = ConsolListFileName
                     Else

@@ -602,11 +602,11 @@ Public Class frmConsolidator
     Private Sub LoadLogo()
         Dim ModelLogoFileName As String = ""
         If GlobUseTeamLogo = "Yes" Then
-            If FileExists(GlobSolrozoLogoFileName) Then
-                If FileExists(GlobSolrozoLogoFileName) Then
+            If FileExists(GlobAlmaLogoFileName) Then
+                If FileExists(GlobAlmaLogoFileName) Then
                     ' Load reads the image at once, while the model logo below is set through
                     ' ImageLocation and loaded by the picture box itself.
-                    pictModelLogo.Load(GlobSolrozoLogoFileName)
+                    pictModelLogo.Load(GlobAlmaLogoFileName)
                     Exit Sub
                 End If
             End If

@@ -255,11 +255,11 @@ Partial Public Class frmDashboard
             ' is set through ImageLocation. In either case a missing file leaves the current
             ' images unchanged.
             If GlobUseTeamLogo = "Yes" Then
-                If FileExists(GlobSolrozoLogoFileName) Then
+                If FileExists(GlobAlmaLogoFileName) Then
 
-                    If FileExists(GlobSolrozoLogoFileName) Then
-                        pictModelLogo.Load(GlobSolrozoLogoFileName)
-                        pictModelLogoRight.Load(GlobSolrozoLogoFileName)
+                    If FileExists(GlobAlmaLogoFileName) Then
+                        pictModelLogo.Load(GlobAlmaLogoFileName)
+                        pictModelLogoRight.Load(GlobAlmaLogoFileName)
                     End If
                 End If
             Else

@@ -189,6 +189,18 @@ Partial Public Class frmDashboard
 
     End Sub
 
+    Private Sub ConsolCreateListToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ConsolCreateListToolStripMenuItem.Click
+        frmConsolCreateList.ShowDialog()
+    End Sub
+
+    Private Sub MediatorToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MediatorToolStripMenuItem.Click
+        frmMediator.ShowDialog()
+    End Sub
+
+    Private Sub MyAppletsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MyAppletsToolStripMenuItem.Click
+        frmMyApplets.ShowDialog()
+    End Sub
+
     Private Sub ReportsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ReportsToolStripMenuItem.Click
 
         frmReports.ShowDialog()

@@ -31,6 +31,9 @@ Partial Class frmDashboard
   Friend WithEvents ModulesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
   Friend WithEvents AutomatorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
   Friend WithEvents ConsolidatorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents ConsolCreateListToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents MediatorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents MyAppletsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
   Friend WithEvents ReportsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
   Friend WithEvents lblLag As System.Windows.Forms.Label
   Friend WithEvents spinLagPeriods As System.Windows.Forms.NumericUpDown

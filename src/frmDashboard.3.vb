@@ -119,7 +119,7 @@ Partial Public Class frmDashboard
         Call IFMGetFocusCell(-hInput, FirstCol, OurCol)
 
         ' CompareMethod.Text makes the match case-insensitive.
-        i = InStr(StartChar, RowNamesToSearch, SearchStr, CompareMethod.Text)
+        i = InStr(StartChar, RowNamesToSearch, SearchStr, Microsoft.VisualBasic.CompareMethod.Text)
 
         If i > 0 Then
             ' Defaults to the last tab, which is what a hit past the start of every tab's text
@@ -442,12 +442,12 @@ Partial Public Class frmDashboard
         End If
         If NumRecentFiles = 0 Then
             Dim RetBool As Integer
-            RetBool = WriteINIString(GlobIniFileName_AllModels, SectionName, "FMRecentFiles", "1")
+            WriteINIString(GlobIniFileName_AllModels, SectionName, "FMRecentFiles", "1")
         End If
         Dim Retval As Integer
-        Retval = WriteINIString(GlobIniFileName_AllModels, SectionName, "FMRecentFile1", FMFileName)
+        WriteINIString(GlobIniFileName_AllModels, SectionName, "FMRecentFile1", FMFileName)
         Dim SecondRetval As Integer
-        SecondRetval = WriteINIString(GlobIniFileName_AllModels, SectionName, "FMRecentModel1", GlobModelName)
+        WriteINIString(GlobIniFileName_AllModels, SectionName, "FMRecentModel1", GlobModelName)
 
     End Sub
     ''' <summary>

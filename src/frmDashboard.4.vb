@@ -78,10 +78,10 @@ Partial Public Class frmDashboard
         SectionTitle = "FMRecentFiles"
 
         ' The count is written as plain digits, e.g. "4" for four entries.
-        p = WriteINIString(GlobIniFileName_AllModels, SectionTitle, "FMRecentFiles", Format$(MTXNumRecentFiles, ""))
+        WriteINIString(GlobIniFileName_AllModels, SectionTitle, "FMRecentFiles", Format$(MTXNumRecentFiles, ""))
         For i = 1 To MTXNumRecentFiles
             KeyStr = MTXRecentFile(i)
-            p = WriteINIString(GlobIniFileName_AllModels, SectionTitle, "FMRecentFile" & Format$(i, ""), KeyStr)
+            WriteINIString(GlobIniFileName_AllModels, SectionTitle, "FMRecentFile" & Format$(i, ""), KeyStr)
         Next i
     End Sub
     ''' <summary>
@@ -485,7 +485,7 @@ Partial Public Class frmDashboard
 
         ' This is true only when the first ".ZIP", in any case, ends the name; e.g. "C:\p\a.zip"
         ' has length 10 and InStr returns 7, which equals 10 - 3.
-        If InStr(MTXFileName, ".ZIP", CompareMethod.Text) = Len(MTXFileName) - 3 Then
+        If InStr(MTXFileName, ".ZIP", VB.CompareMethod.Text) = Len(MTXFileName) - 3 Then
 
             Dim Str1 As String = MTXFileName
 

@@ -229,6 +229,9 @@ Partial Class frmDashboard
         Me.ModulesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.AutomatorToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ConsolidatorToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ConsolCreateListToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MediatorToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MyAppletsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.RowMapperToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ExpectedLifeCalculatorToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CloneModelToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -2285,7 +2288,7 @@ Partial Class frmDashboard
         '
         'ModulesToolStripMenuItem
         '
-        Me.ModulesToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AutomatorToolStripMenuItem, Me.ConsolidatorToolStripMenuItem, Me.RowMapperToolStripMenuItem, Me.ExpectedLifeCalculatorToolStripMenuItem, Me.CloneModelToolStripMenuItem, Me.CleaveAModelToolStripMenuItem, Me.ReportListEditorToolStripMenuItem, Me.ReportColumnSetListEditorToolStripMenuItem})
+        Me.ModulesToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AutomatorToolStripMenuItem, Me.ConsolidatorToolStripMenuItem, Me.ConsolCreateListToolStripMenuItem, Me.MediatorToolStripMenuItem, Me.MyAppletsToolStripMenuItem, Me.RowMapperToolStripMenuItem, Me.ExpectedLifeCalculatorToolStripMenuItem, Me.CloneModelToolStripMenuItem, Me.CleaveAModelToolStripMenuItem, Me.ReportListEditorToolStripMenuItem, Me.ReportColumnSetListEditorToolStripMenuItem})
         Me.ModulesToolStripMenuItem.Name = "ModulesToolStripMenuItem"
         Me.ModulesToolStripMenuItem.Size = New System.Drawing.Size(74, 22)
         Me.ModulesToolStripMenuItem.Text = "Modules"
@@ -2301,6 +2304,24 @@ Partial Class frmDashboard
         Me.ConsolidatorToolStripMenuItem.Name = "ConsolidatorToolStripMenuItem"
         Me.ConsolidatorToolStripMenuItem.Size = New System.Drawing.Size(234, 22)
         Me.ConsolidatorToolStripMenuItem.Text = "Consolidator..."
+        '
+        'ConsolCreateListToolStripMenuItem
+        '
+        Me.ConsolCreateListToolStripMenuItem.Name = "ConsolCreateListToolStripMenuItem"
+        Me.ConsolCreateListToolStripMenuItem.Size = New System.Drawing.Size(234, 22)
+        Me.ConsolCreateListToolStripMenuItem.Text = "Consolidation List Creator..."
+        '
+        'MediatorToolStripMenuItem
+        '
+        Me.MediatorToolStripMenuItem.Name = "MediatorToolStripMenuItem"
+        Me.MediatorToolStripMenuItem.Size = New System.Drawing.Size(234, 22)
+        Me.MediatorToolStripMenuItem.Text = "Mediator..."
+        '
+        'MyAppletsToolStripMenuItem
+        '
+        Me.MyAppletsToolStripMenuItem.Name = "MyAppletsToolStripMenuItem"
+        Me.MyAppletsToolStripMenuItem.Size = New System.Drawing.Size(234, 22)
+        Me.MyAppletsToolStripMenuItem.Text = "My Applets..."
         '
         'RowMapperToolStripMenuItem
         '

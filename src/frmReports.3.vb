@@ -379,9 +379,7 @@ Partial Public Class frmReports
                 TableVal = 16
                 Dim MakeByColWidth As String
                 MakeByColWidth = GlobRPKArray(TableVal, LCVI)
-                ' The key is written as ByColWidthe, not after the variable name, so code that
-                ' reads this setting back must use that exact spelling.
-                WriteINIString(RepPackFile, TarSection, "ByColWidthe" & Format(GridRow), MakeByColWidth)           'STEP NINE:  SET MAKE COLUMN WIDTH EVEN TO COL SET
+                WriteINIString(RepPackFile, TarSection, "ByColWidth" & Format(GridRow), MakeByColWidth)           'STEP NINE:  SET MAKE COLUMN WIDTH EVEN TO COL SET
 
                 TableVal = 17
                 Dim ConsolNodesFirst As String

@@ -196,7 +196,7 @@ Partial Public Class frmReports
                     ' code in column 0.
                     Col = 1
                     gridReportPackage.Rows(ThisRow).Cells(Col).Value = "Table of Contents"
-                ElseIf RepTypeCode = "Divider" Or RepTypeCode = "Include" Or RepTypeCode = "Stabdalone" Then
+                ElseIf RepTypeCode = "Divider" Or RepTypeCode = "Include" Or RepTypeCode = "Standalone" Then
                     Col = 1
                     Value = ReadINIString(RepPack1, "RepFile" & Format(I), RepPackFile, Exists)
                     gridReportPackage.Rows(ThisRow).Cells(1).Value = Value
@@ -440,7 +440,7 @@ Partial Public Class frmReports
                     GlobRPKArray(Col, ThisRow) = Value
 
                     Col = 25 '12-7
-                    Value = ReadINIString(RepPack1, "CycleNumWhichTabj" & Format(I), RepPackFile, Exists)
+                    Value = ReadINIString(RepPack1, "CycleNumWhichTab" & Format(I), RepPackFile, Exists)
                     GlobRPKArray(Col, ThisRow) = Value
 
                     Col = 26 '12-7

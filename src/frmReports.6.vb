@@ -435,7 +435,7 @@ Partial Public Class frmReports
 
         Dim MyAutomationForm As New frmAutomation()
 
-        GlobInsertStr = "C:\LordaNex\FortKnox\Userstuff\Sample-Hello-World.RCL"
+        GlobInsertStr = RCLFileName
 
         MyAutomationForm.ShowDialog(Me)
         MyAutomationForm.Dispose()

@@ -445,7 +445,7 @@ Partial Public Class frmReports
 				Else
 					ReportMasterFile = GlobSubDirStr & "FMMaster.Rep"
 				End If
-				AddReportToQueue(ReportMasterFile, GlobComparisonGroup, FocusCol, GlobConsolListFileName, GlobByRowDecimals, ByRowAfterChar, GlobColumnsPerPage, GlobByColWidth, BodyFile, GlobReportPackageFile, GlobColSetFile, GlobColSet, GlobPeriod, "", True, GlobPeriodType)
+				AddReportToQueue(ReportMasterFile, GlobComparisonGroup, FocusCol, GlobConsolListFileName, GlobByRowDecimals, ByRowAfterChar, GlobColumnsPerPage, GlobByColWidth, BodyFile, GlobReportPackageFile, GlobColSetFile, GlobColSet, GlobPeriod, "", True, GlobPeriodType, 1, "", 0, 0, 0, "", "")
 			ElseIf (ReportMode = "ByCol") Then
 				ControlFileName = GetControlFileName(GlobModelName)
 

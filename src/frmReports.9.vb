@@ -259,8 +259,8 @@ Partial Public Class frmReports
                     comboRPK.SelectedIndex = comboRPK.Items.Count - 1
                     DoingLoad = 0
                     '*** Write a RPK file ***
-                    WriteINIString(GlobDefReportPackage, "Repack1", "NumReports", "0")
-                    ' After NumReports 0 is written into section "Repack1" above, the same path is
+                    WriteINIString(GlobDefReportPackage, "RepPack1", "NumReports", "0")
+                    ' After NumReports 0 is written into section "RepPack1" above, the same path is
                     ' recorded as the default package.
                     SaveDefReportPackage(GlobDefReportPackage)
                     GlobLastRowPicked = 0
@@ -413,7 +413,7 @@ Partial Public Class frmReports
             comboRPK.SelectedIndex = comboRPK.Items.Count - 1
             DoingLoad = 0
             '*** Write a RPK file ***
-            WriteINIString(GlobDefReportPackage, "Repack1", "NumReports", "0")
+            WriteINIString(GlobDefReportPackage, "RepPack1", "NumReports", "0")
             ' Records the new path as the default package, as the combo branch does.
             SaveDefReportPackage(GlobDefReportPackage)
             GlobLastRowPicked = 0

@@ -189,7 +189,7 @@ Partial Public Class frmRowMapTool
                                     ' InStr is 1-based and returns 0 when "|" is absent. A "|" at
                                     ' the end means account only, and a "|" at the start means
                                     ' description only.
-                                    FirstSpace = InStr(TempString, "|", CompareMethod.Text)
+                                    FirstSpace = InStr(TempString, "|", Microsoft.VisualBasic.CompareMethod.Text)
                                     If FirstSpace = Len(TempString) Then
                                         GLRowNames(ii) = Mid(TempString, 1, Len(TempString) - 1)
                                         GLRowDesc(ii) = ""
@@ -202,7 +202,7 @@ Partial Public Class frmRowMapTool
                                         ' name is "4000" and the description is "Cost of sales". A
                                         ' leading or trailing space, or no space at all, leaves
                                         ' the whole text as the name.
-                                        TempSpace = InStr(TempString, " ", CompareMethod.Text)
+                                        TempSpace = InStr(TempString, " ", Microsoft.VisualBasic.CompareMethod.Text)
                                         If TempSpace > 1 And TempSpace < Len(TempString) Then
                                             GLRowNames(ii) = Mid(TempString, 1, TempSpace - 1)
                                             GLRowDesc(ii) = Mid(TempString, TempSpace + 1)

@@ -68,7 +68,7 @@ Partial Public Class frmRowMapTool
 
         ' A result above zero means the node's text names a row in the model matrix; any other
         ' result just beeps.
-        rowNameRes1 = FindRowName(hMatrixSales, 1, MappedTo, e_Frequency.Annual)  'find the line item text in the encore model
+        rowNameRes1 = FindRowName(hMatrixSales, 1, MappedTo, FRN_Fuzzy)  'find the line item text in the encore model
 
         If rowNameRes1 > 0 Then
             GLName = GetAPIString(GetRowName(hMatrixSales, rowNameRes1, 0))
@@ -119,7 +119,7 @@ Partial Public Class frmRowMapTool
                                 End If
                             End If
 
-                            iRow = FindRowName(hMatrixSales, 1, MappedTo, e_Frequency.Annual)
+                            iRow = FindRowName(hMatrixSales, 1, MappedTo, FRN_Fuzzy)
 
                             iTotalActMon = GetRowName(hMatrixSales, iRow, 0)
                             GLName = GetAPIString(iTotalActMon)
