@@ -2,10 +2,8 @@
 ' Workbook and Sheets, with the members the program calls. There is no Excel here: the workbooks are
 ' held in memory and their files are read and written through ClosedXML (.xlsx), ExcelDataReader
 ' (binary .xls, read only) and plain text (.csv).
-Imports System.Globalization
 Imports System.IO
 Imports System.Runtime.InteropServices
-Imports ClosedXML.Excel
 
 Namespace Microsoft.Office.Interop.Excel
 
@@ -103,7 +101,8 @@ Namespace Microsoft.Office.Interop.Excel
             If Ext = ".xls" Then MaxRow = 65536
             If Ext = ".csv" Then
                 Book = New XLWorkbook()
-                Active = Book.Worksheets.Add(Left(Path.GetFileNameWithoutExtension(FileName), 31))
+                ' The sheet takes the file's name; the program's paths may use "\".
+                Active = Book.Worksheets.Add(Left(Path.GetFileNameWithoutExtension(FileName.Replace("\", "/")), 31))
                 ReadCsv()
             Else
                 Dim Bytes() As Byte = File.ReadAllBytes(FileName)

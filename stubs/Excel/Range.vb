@@ -1,7 +1,5 @@
 ' Stand-in for Microsoft Excel's Range object with its Font and Interior (members the program calls),
 ' over the cells of a ClosedXML worksheet; and the Xl enums the program names.
-Imports System.Globalization
-Imports ClosedXML.Excel
 
 Namespace Microsoft.Office.Interop.Excel
 
@@ -72,7 +70,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         Friend Shared Function ToCell(v As Object) As XLCellValue
-            If v Is Nothing OrElse IsDBNull(v) Then Return Blank.Value
+            If v Is Nothing OrElse IsDBNull(v) OrElse (TypeOf v Is String AndAlso v = "") Then Return Blank.Value
             If TypeOf v Is String Then
                 Dim Num As Double
                 If Double.TryParse(v, NumberStyles.Float Or NumberStyles.AllowThousands, CultureInfo.CurrentCulture, Num) Then Return Num

@@ -1,6 +1,5 @@
 ' Stand-in for Microsoft Excel's Worksheet object and its Sort and Pictures (members the program
 ' calls), over a ClosedXML worksheet.
-Imports ClosedXML.Excel
 
 Namespace Microsoft.Office.Interop.Excel
 
