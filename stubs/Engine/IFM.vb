@@ -389,10 +389,12 @@ Partial Module EncoreFunctions
         IFMShowFocus(f)
     End Sub
 
-    ' Puts the grid's current cell on the form's focus cell (once the grid can be seen).
+    ' Puts the grid's current cell on the form's focus cell (once the grid can be seen; a selection
+    ' around a current cell that is already there stays).
     Private Sub IFMShowFocus(ByVal f As IFMForm)
         If Not f.Grid.Visible Then Exit Sub
         If f.FocusRow < 1 Or f.FocusRow > f.Grid.Rows.Count Or f.FocusCol < 1 Or f.FocusCol > f.Grid.Columns.Count Then Exit Sub
+        If f.Grid.CurrentCellAddress = New Point(f.FocusCol - 1, f.FocusRow - 1) Then Exit Sub
         f.Filling = True
         f.Grid.CurrentCell = f.Grid.Rows(f.FocusRow - 1).Cells(f.FocusCol - 1)
         f.Filling = False

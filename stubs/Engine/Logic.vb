@@ -14,6 +14,11 @@ Partial Module EncoreFunctions
         LogicOverrideDir = If(lpszMatrixFile, "")
     End Sub
 
+    ' Under Mono, File.Exists does not map "\" in a relative path, so the "/" spelling is tried too.
+    Private Function EngFileExists(ByVal FileName As String) As Boolean
+        Return File.Exists(FileName) OrElse File.Exists(FileName.Replace("\"c, "/"c))
+    End Function
+
     ' The file name without its extension (the last dot after the last \ or /).
     Private Function LogicBaseName(ByVal FileName As String) As String
         Dim Dot As Integer = FileName.LastIndexOf("."c)
@@ -31,7 +36,7 @@ Partial Module EncoreFunctions
             t = Line.Trim
             If t.StartsWith("!Names", StringComparison.OrdinalIgnoreCase) Then
                 Dim Inc As String = t.Substring(6).Trim.Trim("'"c, """"c)
-                If File.Exists(Inc) And Not SameText(Inc, FileName) Then
+                If EngFileExists(Inc) And Not SameText(Inc, FileName) Then
                     Errs += ReadLogicRows(Inc, Names, Classes)
                 Else
                     Errs += 1S
@@ -64,8 +69,8 @@ Partial Module EncoreFunctions
     ' Writes the .XL beside the source; returns the number of errors (0 = compiled).
     Public Function CompileLogic(ByVal lpszSourceFile As String, ByVal lpszDefExt As String, ByVal lpszMsgFile As String, ByVal hWnd As Integer, ByVal LCFlags As Short) As Short
         Dim Src As String = If(lpszSourceFile, "")
-        If Not File.Exists(Src) And LogicBaseName(Src) = Src Then Src &= lpszDefExt
-        If Not File.Exists(Src) Then Return 1
+        If Not EngFileExists(Src) And LogicBaseName(Src) = Src Then Src &= lpszDefExt
+        If Not EngFileExists(Src) Then Return 1
         Dim Names As New List(Of String)
         Dim Classes As New List(Of String)
         Dim Errs As Short = ReadLogicRows(Src, Names, Classes)
@@ -87,10 +92,10 @@ Partial Module EncoreFunctions
         If FileName = "" Then Return ""
         If LogicOverrideDir <> "" Then
             Dim p As String = LogicOverrideDir.TrimEnd("\"c, "/"c) & "\" & FileName.Substring(FileName.LastIndexOfAny({"\"c, "/"c}) + 1)
-            If File.Exists(p) Then Return p
+            If EngFileExists(p) Then Return p
         End If
-        If File.Exists(FileName) Then Return FileName
-        If File.Exists(LogicBaseName(FileName) & ".LOG") Then Return LogicBaseName(FileName) & ".LOG"
+        If EngFileExists(FileName) Then Return FileName
+        If EngFileExists(LogicBaseName(FileName) & ".LOG") Then Return LogicBaseName(FileName) & ".LOG"
         Return ""
     End Function
 

@@ -10,7 +10,7 @@ Partial Module EncoreFunctions
 
     ' Reads a matrix file into a new matrix; Nothing when the file is missing or not of this format.
     Private Function ReadMtxFile(ByVal FileName As String) As EngMatrix
-        If FileName = "" OrElse Not File.Exists(FileName) Then Return Nothing
+        If FileName = "" OrElse Not EngFileExists(FileName) Then Return Nothing
         Dim Lines() As String = File.ReadAllLines(FileName, Text.Encoding.UTF8)
         If Lines.Length = 0 OrElse Lines(0).Trim <> "E32MTX 1" Then Return Nothing
         Dim m As EngMatrix = NewEngMatrix()

@@ -7,11 +7,15 @@ Imports System.IO
 
 Partial Module GlobalFunctionsAndSubs
 
+    ' The file's lines; none when the file or its folder is missing, Nothing when it can't be read.
     Private Function ReadProfileLines(ByVal FileName As String) As List(Of String)
         Dim Lines As New List(Of String)
         Try
-            If FileName <> "" AndAlso File.Exists(FileName) Then Lines.AddRange(File.ReadAllLines(FileName, Text.Encoding.Default))
+            If FileName <> "" Then Lines.AddRange(File.ReadAllLines(FileName, Text.Encoding.Default))
+        Catch ex As FileNotFoundException
+        Catch ex As DirectoryNotFoundException
         Catch ex As Exception
+            Return Nothing
         End Try
         Return Lines
     End Function
@@ -54,6 +58,7 @@ Partial Module GlobalFunctionsAndSubs
     Private Function GetPrivateProfileString(ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByRef lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
         Dim Value As String = If(lpDefault, "")
         Dim Lines As List(Of String) = ReadProfileLines(lpFileName)
+        If Lines Is Nothing Then Lines = New List(Of String)
         Dim s As Integer = ProfileSection(Lines, lpApplicationName)
         Dim k As Integer = -1
         If s >= 0 Then k = ProfileKey(Lines, s, lpKeyName)
@@ -73,6 +78,7 @@ Partial Module GlobalFunctionsAndSubs
     Public Function WritePrivateProfileString(ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lplFilename As String) As Integer
         If lpApplicationName Is Nothing Or lplFilename = "" Then Return 0
         Dim Lines As List(Of String) = ReadProfileLines(lplFilename)
+        If Lines Is Nothing Then Return 0
         Dim s As Integer = ProfileSection(Lines, lpApplicationName)
         Dim k, i As Integer
         If s < 0 Then
