@@ -386,6 +386,7 @@ Partial Module EncoreFunctions
             Widest = Math.Max(Widest, TextRenderer.MeasureText(Name, f.Grid.Font).Width)
         Next
         f.Grid.RowHeadersWidth = Math.Min(Widest + 30, 400)
+        f.Grid.Invalidate()
         IFMShowFocus(f)
     End Sub
 
