@@ -486,6 +486,8 @@ Partial Module GlobalFunctionsAndSubs
             Next CntQ
         End If
 
+        ' The gathered companies' percentiles are saved beside the consolidation in the data path.
+        If SRCount > 0 Then CreatePercentileFiles(GlobDataPath & ConsolFileName, hMatrixSales, CompNames)
         ' The result is the top-level child count, not the number of names gathered in SRCount.
         CalcSingleMedian = NumKids
     End Function

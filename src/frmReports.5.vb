@@ -88,6 +88,7 @@ Partial Public Class frmReports
         GlobConsolListFileName = GetGlobConsolListFileName(GlobModelName)
         GlobReportType = "Normal"
         GlobPeriodType = "Months"
+        Call frmReports_Resize(sender, e)
         ResetReportTypeButtons()
         LoadReportBodies(GlobReportType)
         LoadColsets(GlobReportType)

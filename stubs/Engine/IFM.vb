@@ -406,7 +406,7 @@ Partial Module EncoreFunctions
     Private Sub IFMGridCellChanged(ByVal sender As Object, ByVal e As EventArgs)
         Dim g As DataGridView = sender
         Dim f As IFMForm = IFMGet(g.Tag)
-        If f Is Nothing OrElse f.Filling OrElse g.CurrentCell Is Nothing Then Exit Sub
+        If f Is Nothing OrElse g IsNot f.Grid OrElse f.Filling OrElse g.CurrentCell Is Nothing Then Exit Sub
         If g.Focused Or Control.MouseButtons <> MouseButtons.None Then
             f.FocusRow = g.CurrentCell.RowIndex + 1
             f.FocusCol = g.CurrentCell.ColumnIndex + 1
