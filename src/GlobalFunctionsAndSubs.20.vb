@@ -1144,10 +1144,10 @@ Partial Module GlobalFunctionsAndSubs
 
                             Case "ExitMenu"
 
-                                ' The search starts one line past the next line and looks for a
-                                ' line that trims to exactly "EndMenu" (in any case). Execution
-                                ' resumes after it. If none is found, execution simply goes on.
-                                For I = BatchLineNum + 1 To NumBatchLines
+                                ' The search starts at the next line and looks for a line that
+                                ' trims to exactly "EndMenu" (in any case). Execution resumes
+                                ' after it. If none is found, execution simply goes on.
+                                For I = BatchLineNum To NumBatchLines
                                     TempStr = BatchFileBuff(I)
                                     If Trim(TempStr) = "EndMenu" Then
                                         BatchLineNum = I + 1

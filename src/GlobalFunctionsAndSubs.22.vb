@@ -89,6 +89,8 @@ ReadingDone:
                         rCMI = XLApp.Worksheets(XLSWorkSheet).Cells(iCMI, iCol)
                     End If
                     sCMI = rCMI.Value
+                    ' Budget looks up the header's text, or its date as "MMM yyyy", with " Bud" added.
+                    sKey = sCMI
                     If sCMI <> "" Then
                         iCMIFind = LookupColName(hMatrixSales, sCMI)
                         If iCMIFind = 0 Then

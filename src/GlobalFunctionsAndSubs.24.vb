@@ -555,6 +555,9 @@ Partial Module GlobalFunctionsAndSubs
             GlobLastRepInQueue = CShort(strTemp)
             If GlobLastRepInQueue > 0 Then
                 GlobQueueRepNum = 1
+                ' A print preview of the same document leaves its preview controller on it (Mono), so the
+                ' job is sent to the printer through a standard controller.
+                pd.PrintController = New System.Drawing.Printing.StandardPrintController
                 pd.Print()
                 GlobDoingEndDoc = False
                 GlobNeedPrinterEnddoc = False

@@ -456,11 +456,11 @@ Partial Module GlobalFunctionsAndSubs
                     CompNames(SRCount) = STempString
                 Else
                     HoldIni2File = STempString
-                    STempString = ReadINIString(INIConsolFile, "NumChildren", SCLFileName, INIStatus)
+                    STempString = ReadINIString(HoldIni2File, "NumChildren", SCLFileName, INIStatus)
                     If STempString <> "" Then
                         RLim = CShort(STempString)
                         For CntQ2 = 1 To RLim
-                            STempString = ReadINIString(HoldIni2File, "ChildName" & Format(2), SCLFileName, INIStatus)
+                            STempString = ReadINIString(HoldIni2File, "ChildName" & Format(CntQ2), SCLFileName, INIStatus)
                             If IsConsol(STempString) = 0 Then
                                 SRCount = SRCount + 1
                                 ReDim Preserve CompNames(SRCount)
@@ -471,7 +471,7 @@ Partial Module GlobalFunctionsAndSubs
                                 If STempString <> "" Then
                                     RLim = CShort(STempString)
                                     For CntQ3 = 1 To RLim
-                                        STempString = ReadINIString(HoldIni3File, "ChildName" & Format(2), SCLFileName, INIStatus)
+                                        STempString = ReadINIString(HoldIni3File, "ChildName" & Format(CntQ3), SCLFileName, INIStatus)
                                         If IsConsol(STempString) = 0 Then
                                             SRCount = SRCount + 1
                                             ReDim Preserve CompNames(SRCount)
@@ -522,7 +522,7 @@ Partial Module GlobalFunctionsAndSubs
                     NumKids = CalcSingleMedian(SCLFileName, ChildIni)
                     If NumKids > 0 Then
                         For CntQ2 = 1 To NumKids
-                            STempString = ReadINIString(SectionName, "ChildName" & Format(CntQ), SCLFileName, INIStatus)
+                            STempString = ReadINIString(ChildIni, "ChildName" & Format(CntQ2), SCLFileName, INIStatus)
                             If IsConsol(STempString) Then
                                 NumKids = CalcSingleMedian(SCLFileName, STempString)
                             End If

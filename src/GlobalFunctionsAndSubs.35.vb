@@ -459,12 +459,11 @@ Partial Module GlobalFunctionsAndSubs
 
             'Starting in .net 4.5, can zip a .DPF file at a time with ziparchive.createentryfromfile(file, entry)
 
+            ' A zip left by an earlier run is replaced, as ZipFile.Open in Create mode needs a new file.
+            If FileExists(ZipFileName) Then Kill(ZipFileName)
             Using Archive As ZipArchive = ZipFile.Open(ZipFileName, ZipArchiveMode.Create)
-                ' The entry is always the base name plus ".COG", whichever extension was stripped
-                ' above.
-                TmpStr = Mid(CogFileName, 1, iStr - 1) & ".COG"
-                ' ZipFile.Open in Create mode fails if the zip already exists. That exception
-                ' lands in the Catch after the .DPF files are already saved.
+                ' The first entry is the group file itself: the .COG, or the consolidation's .CON.MTX.
+                TmpStr = CogFileName
                 ZipFileExtensions.CreateEntryFromFile(Archive, TmpStr, GetFileAndExtension(TmpStr), CompressionLevel.Fastest)
                 addedPath = GetPathOnly(Mid(CogFileName, 1, iStr - 1))
                 'get all of the files from the path

@@ -309,7 +309,7 @@ Partial Module GlobalFunctionsAndSubs
             '
             '   Format FileRoot
             '
-            CRow = InStrRev(SCLFileName, "\")
+            CRow = InStrRev(Replace(SCLFileName, "/", "\"), "\")
             ' FileRoot is the file name without its folder and without the .SCL suffix. For
             ' "C:\Models\Sales.SCL", CRow lands at the last backslash, giving "Sales.SCL";
             ' InStrRev then finds ".SCL" at 6, and Mid keeps the first 5 characters, "Sales". A
@@ -525,7 +525,7 @@ Partial Module GlobalFunctionsAndSubs
             '
             '   Format FileRoot
             '
-            CRow = InStrRev(SCLFileName, "\")
+            CRow = InStrRev(Replace(SCLFileName, "/", "\"), "\")
             ' FileRoot is derived exactly as in the three-level case.
             If CRow > 0 And CRow < Len(SCLFileName) Then
                 FileRoot = Mid(SCLFileName, CRow + 1)
@@ -626,7 +626,7 @@ Partial Module GlobalFunctionsAndSubs
             '
             '   Format FileRoot
             '
-            CRow = InStrRev(SCLFileName, "\")
+            CRow = InStrRev(Replace(SCLFileName, "/", "\"), "\")
             If CRow > 0 And CRow < Len(SCLFileName) Then
                 FileRoot = Mid(SCLFileName, CRow + 1)
             End If

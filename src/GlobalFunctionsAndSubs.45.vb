@@ -333,7 +333,7 @@ Partial Module GlobalFunctionsAndSubs
         UpdatedPath = AppPath & "\" & OldModelName
         ' ADocName is the old model's settings file and the source of most keys read below;
         ' ANewIniFileName is the new settings file being written.
-        ADocName = UpdatedPath & "\finmod.smd"
+        ADocName = UpdatedPath & "\FinMod.SMD"
         ANewIniFileName = newpath & "\FinMod.SMD"
         Section = "Overall"
 
@@ -379,10 +379,7 @@ Partial Module GlobalFunctionsAndSubs
         TabNameList2 = newpath & "\Cobra.INI"
         ATabNameList = UpdatedPath & "\Cobra.INI"
         ADdvOldFileName = ReadINIString(Section, "DrillDownDataViewer", ADocName, Default4)   'Need to use finmod doc in order to get key model parameters: #hist,#proj,#bud columns...
-        ' AProjOldFileName now holds the DrillDownProjections value from the old settings file,
-        ' not the new -Projections.INP path written to FMProj. This value is the file that later
-        ' receives the projections INP view.
-        AProjOldFileName = ReadINIString(Section, "DrillDownProjections", ADocName, Default4)
+        AbpOldFilename = ReadINIString(Section, "DrillDownProjections", ADocName, Default4)
         ABudOldFileName = ReadINIString(Section, "DrillDownBudget", ADocName, Default4)
         BudINPFileName = UpdatedPath & "\" & OldModelName & "-Budget.INP"
 

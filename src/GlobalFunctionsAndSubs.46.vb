@@ -302,7 +302,7 @@ Partial Module GlobalFunctionsAndSubs
         'have the same names for the different logic files). Then we read logic file names from the new model's
         'INI file so we can find the previous file and the new file for clone n generate.
 
-        OldProjFileName = OldModelPath & "\finmod.smd"
+        OldProjFileName = OldModelPath & "\FinMod.SMD"
         ' These reads rely on Section having been set back to Overall above. The old and new INI
         ' may name the logic file differently, so the old path comes from the old FinMod.SMD and
         ' the new one from the new file. Both paths take the base name with a .LOG extension.
@@ -491,7 +491,7 @@ Partial Module GlobalFunctionsAndSubs
         End If
 
         'now, do the same for the bench mark logic file, and the consol logic file.
-        OldProjFileName = OldModelPath & "\finmod.smd"
+        OldProjFileName = OldModelPath & "\FinMod.SMD"
         ' OldModelLogicFullName is reused here for the old consol logic path.
         ' NewModelLogicFullName holds the raw ModelLogic value from the INI rather than a built
         ' path, and it is what both !Names lines reference.

@@ -139,7 +139,7 @@ Partial Module GlobalFunctionsAndSubs
 
         'This function gets a FilePath - Replaces CleanPathorField
 
-        SlashPos = InStrRev(FileName, "\", , vbTextCompare)
+        SlashPos = InStrRev(Replace(FileName, "/", "\"), "\", , vbTextCompare)
         If SlashPos > 0 Then
 
             'If it has at least one back slash

@@ -460,7 +460,7 @@ Partial Module GlobalFunctionsAndSubs
       If FileExtPos > 1 Then
           stFilePortion = Mid(stFilePortion, 1, FileExtPos - 1)
       End If
-      OffsetField = InStrRev(stFilePortion, "\", -1, CompareMethod.Text)
+      OffsetField = InStrRev(Replace(stFilePortion, "/", "\"), "\", -1, CompareMethod.Text)
       If OffsetField > 0 Then
           stFilePortion = Mid(stFilePortion, OffsetField + 1)
       End If

@@ -487,6 +487,7 @@ Partial Module GlobalFunctionsAndSubs
             GlobDoingBoomerMode = False
             ConfirmStr = ReadINIString(SectionStr, "BoomerStyle", UserProfilePrefFile, IniError)
             If ConfirmStr = "Yes" Then GlobDoingBoomerMode = True
+            GlobAutoGraphRefresh = (ReadINIString(SectionStr, "AutoGraphRefresh", UserProfilePrefFile, IniError) = "Yes")
             GlobUseTeamLogo = ReadINIString(SectionStr, "UseTeamLogo", UserProfilePrefFile, IniError)
 
             ' The default is applied after reading, so a missing or blank separator key gives a

@@ -331,6 +331,7 @@ Partial Module ReportingFunctions
         GlobFontStyle(2) = FontStyle.Bold
         GlobFontStyle(3) = FontStyle.Underline
         GlobFontStyle(4) = FontStyle.Italic
+        GlobExcelFontName = GlobFontName(1)
         GlobExcelFontSize = GlobFontSize(1)
         GlobExcelFontBold = 0
         GlobExcelFontUnderline = 0
@@ -355,6 +356,7 @@ Partial Module ReportingFunctions
         globfontCreated(1, 1, 4) = -1
         GlobNumFonts = 1
         GlobNumSizes = 1
+        FontActiveIndex = 1 : SizeActiveIndex = 1 : StyleActiveIndex = 1
 
         ' Character width is the average width of the ten digits, and every column and margin
         ' calculation in character units uses it. It must come after the base fonts are made.

@@ -256,7 +256,7 @@ Public Class frmAutomation
         Limiter = InStr(TempComboStr, " - ")
         listFiles.Items.Clear()
         If Limiter > 0 Then
-            Extension = Mid(TempComboStr, 1, Limiter - 1)
+            Extension = Trim(Mid(TempComboStr, 1, Limiter - 1))
 
             ' The folder searched is CurrPathName, which comboPath_SelectedIndexChanged sets.
             result = Dir(CurrPathName & Extension, FileAttribute.Normal)
@@ -658,8 +658,8 @@ Public Class frmAutomation
 
             BatchFileName = GlobInsertStr
 
-            ' repnum and dodebug are locals that are never assigned here, so both are passed as 0.
-            Call DoBatchRunFile(Me.PrintDocument1, Me, BatchFileName, repnum, dodebug, txtDisplay, Me.rtxtCodeWindow, Me.txtRCLOutput)
+            ' The last actual month and the fiscal year fill the script's <Mon>, <MM>, <YYYY> ... placeholders.
+            Call DoBatchRunFile(Me.PrintDocument1, Me, BatchFileName, GlobLastActMonth, GlobCurrFiscalYear, txtDisplay, Me.rtxtCodeWindow, Me.txtRCLOutput)
             ' Closing inside Load ends the form once the run returns; Exit Sub keeps the editor
             ' setup below from running on a closing form.
             Me.Close()
@@ -703,6 +703,8 @@ Public Class frmAutomation
         Call LoadCommandHelper(ActiveHelperStr)
         ' Applies the shared button colours.
         Call ResetButtons()
+        ' Lays the panels out for the size the form has once loaded.
+        Call DoTheResize()
     End Sub
 
     Private Sub SaveToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SaveToolStripMenuItem.Click
@@ -799,7 +801,7 @@ Public Class frmAutomation
             ' text makes cmdShowHideProgressWindow_Click set GlobStopAlready to -1.
             cmdShowHideProgressWindow.Text = "Cancel"
             GlobStopAlready = 0
-            Call DoBatchRunFile(Me.PrintDocument1, Me, BatchFileName, RepNum, DoDebug, txtDisplay, Me.rtxtCodeWindow, Me.txtRCLOutput)
+            Call DoBatchRunFile(Me.PrintDocument1, Me, BatchFileName, GlobLastActMonth, GlobCurrFiscalYear, txtDisplay, Me.rtxtCodeWindow, Me.txtRCLOutput)
             ' After the run, the button becomes the view toggle with the output box showing, so
             ' DisplayButtonAsShow is set to False to match.
             DisplayButtonAsShow = False
@@ -1951,7 +1953,7 @@ Public Class frmAutomation
             GlobContinuePrint = 0
             GlobQueueRepNum = 1
 
-            Call DoBatchRunFile(Me.PrintDocument1, Me, BatchFileName, RepNum, DoDebug, txtDisplay, Me.rtxtCodeWindow, Me.txtRCLOutput)
+            Call DoBatchRunFile(Me.PrintDocument1, Me, BatchFileName, GlobLastActMonth, GlobCurrFiscalYear, txtDisplay, Me.rtxtCodeWindow, Me.txtRCLOutput)
             txtRCLOutput.Text = GlobRCLOutputStr
             GlobDoingDebug = False
         End If

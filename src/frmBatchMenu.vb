@@ -66,6 +66,7 @@ Public Class frmBatchMenu
         ' Cancel sets this same value, so closing the form any other way also skips past the menu.
         GlobBatchCtr = GlobEndMenuCtr + 1 'Assume nothing selected
         DoneLoad = True
+        frmBatchMenu_Resize(Me, e) 'Place title, buttons and items for the loaded size
     End Sub
     Private Sub DisposeRadButt()
         Dim I As Integer

@@ -354,6 +354,7 @@ Public Class frmCalcExpectedLife
         ' Taken from the combo's text, so an empty value makes CalcExpectedLife use the active
         ' sheet.
         WorksheetName = comboWorkSheet.Text
+        XLSFileName = txtFileName.Text
         If txtTermDateCol.Text <> "" Then
             TermDateCol = CShort(txtTermDateCol.Text)
         Else

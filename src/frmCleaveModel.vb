@@ -52,7 +52,7 @@ Public Class frmCleaveModel
         'Load up combo of models and then set "From" Model as current model
         Dim ModelNumString As String
         Dim i, NumModels As Short
-        Dim FileName As String = AppPath & "\" & "Models.INI"
+        Dim FileName As String = AppPath & "\" & "models.ini"
 
         comboModelToCopy.Items.Clear()
 

@@ -67,7 +67,7 @@ Public Class frmCloneModel
 
         ' The INI keeps a NumModels count in the Models section, plus one ModelName entry per
         ' model, numbered from 1.
-        iniFileName = AppPath & "\Models.INI"
+        iniFileName = AppPath & "\models.ini"
 
         SectionName = "Models"
         EntryName = "NumModels"

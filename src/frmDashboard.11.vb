@@ -152,6 +152,7 @@ Partial Public Class frmDashboard
                 ElseIf e.X / dvchart.Width < 0.5 Then
                     NextGraph1 = -1
                 End If
+                NextGraph(NextGraph1, False)
             Else
                 ' *************************************************
                 '

@@ -27,7 +27,6 @@ Public Class frmNewCompany
             Exit Sub
         End If
 
-        GlobCompName = txtCompany.Text
         GlobModelName = comboModelName.Text
         GlobSmallLogoFileName = txtLogo.Text
         ' The model's type, looked up from the typed or picked text, chooses the daily or the
@@ -49,6 +48,7 @@ Public Class frmNewCompany
             DoNewMatrix(Format(GlobCurrFiscalYear), "1", Format(GlobFYEnd), GlobModelName, "Normal", "")
         End If
 
+        GlobCompName = txtCompany.Text
         ' The logo path goes into the matrix only when one was given and the file exists.
         If GlobSmallLogoFileName <> "" Then
             If FileExists(GlobSmallLogoFileName) = True Then

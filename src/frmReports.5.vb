@@ -429,9 +429,9 @@ Partial Public Class frmReports
                 ElseIf ReportTypeInQueue = "TITLE PAGE" Then
                     GlobSmallLogoFileName = GetCompanyLogoFileName(GlobModelName, hMatrixSales, "Small")
                     Call PrintTitlePage(e, ReportCommand, RPTitle, GlobSmallLogoFileName, 10)
-                ElseIf ReportTypeInQueue = "DIVIDER" Then
-                    ' Dividers expand exec variables in their command before printing; ordinary
-                    ' reports below pass the command as read.
+                ElseIf ReportTypeInQueue = "DIVIDER" Or ReportTypeInQueue = "Standalone" Then
+                    ' Dividers and standalone reports expand exec variables (their file is stored as
+                    ' <ModelPath>name) before printing; ordinary reports below pass the command as read.
                     ReportCommand = ExpandExecVariable(ReportCommand)
                     Call DoPrintReport(ReportCommand, FocusCol, GlobColumnsPerPage, _
                     GlobByColWidth, RPTitle, ByColTitle, SubTitle, _

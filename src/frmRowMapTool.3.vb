@@ -168,6 +168,7 @@ Partial Public Class frmRowMapTool
                     ' rows, and a later append starts at the next index.
                     If InitAction = "Clear" Then
                         GlobLastPLRowNum = NumRowNames
+                        Me.BSStart = GlobLastPLRowNum + 1
                     ElseIf InitAction = "" Then
                         Me.BSStart = GlobLastPLRowNum + 1
                     End If

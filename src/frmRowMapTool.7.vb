@@ -276,6 +276,11 @@ Partial Public Class frmRowMapTool
         Me.Close()
     End Sub
 
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, _
+                                            ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
+        Me.Close()
+    End Sub
+
     Private Sub TabPage1_Click(ByVal sender As Object, _
                                ByVal e As System.EventArgs) Handles TabPage1.Click
 

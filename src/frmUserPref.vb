@@ -60,9 +60,10 @@ Public Class frmUserPref
         GlobUserProjInpFile = txtProjectionsInpFile.Text
 
         ' Global  var set on the Menu - Variable change accordingly in case of problems
+        GlobAutoGraphRefresh = CheckAutoGraphRefresh.Checked
         If GlobAutoGraphRefresh Then
-            ' The mode comes from the GlobAutoGraphRefresh global, not from a control on this
-            ' form. True gives "Protected" and False gives "AutoCalc".
+            ' The mode follows the Auto Graph On box through GlobAutoGraphRefresh. True gives
+            ' "Protected" and False gives "AutoCalc".
             GlobAutoCalc = "Protected"
         Else
             GlobAutoCalc = "AutoCalc"

@@ -19,16 +19,24 @@ Public Class DialogTests
         Return Poll
     End Function
 
-    ''' <summary>Copies of the sample model whose cells are the sample's times each factor, in Folder.</summary>
+    ''' <summary>
+    ''' Copies of the sample model in Folder whose cells are the sample's times each factor, with a "Count" row of ones
+    ''' (the row a consolidation counts its included companies in).
+    ''' </summary>
     Private Shared Sub MakeCompanies(Folder As String, ParamArray Factors() As Integer)
-        Dim Lines() As String = File.ReadAllLines(Path.Combine(ProgramPath, "Sample", "Data", "Sample.MTX"))
+        Dim Lines As List(Of String) = File.ReadAllLines(Path.Combine(ProgramPath, "Sample", "Data", "Sample.MTX")).ToList()
+        Dim NumRows As Integer = CInt(Lines.First(Function(l) l.StartsWith("Rows=")).Substring(5)) + 1
         For Each Factor As Integer In Factors
-            File.WriteAllLines(Path.Combine(Folder, "Comp" & Factor & ".MTX"), Lines.Select(Function(l)
-                                                                                                If Not l.StartsWith("Cell=") Then Return l
-                                                                                                Dim Parts() As String = l.Split("|"c)
-                                                                                                Parts(2) = (Double.Parse(Parts(2), Globalization.CultureInfo.InvariantCulture) * Factor).ToString("R", Globalization.CultureInfo.InvariantCulture)
-                                                                                                Return String.Join("|", Parts)
-                                                                                            End Function))
+            Dim Company As List(Of String) = Lines.Select(Function(l)
+                                                               If l.StartsWith("Rows=") Then Return "Rows=" & NumRows
+                                                               If Not l.StartsWith("Cell=") Then Return l
+                                                               Dim Parts() As String = l.Split("|"c)
+                                                               Parts(2) = (Double.Parse(Parts(2), Globalization.CultureInfo.InvariantCulture) * Factor).ToString("R", Globalization.CultureInfo.InvariantCulture)
+                                                               Return String.Join("|", Parts)
+                                                           End Function).ToList()
+            Company.Add("Row=" & NumRows & "|Count||0,0,0")
+            Company.AddRange(Enumerable.Range(1, 149).Select(Function(c) "Cell=" & NumRows & "|" & c & "|1"))
+            File.WriteAllLines(Path.Combine(Folder, "Comp" & Factor & ".MTX"), Company)
         Next
     End Sub
 
@@ -78,6 +86,7 @@ Public Class DialogTests
                                               Shown = f.lblMessage.Text
                                               f.cmdOK.PerformClick()
                                           End Sub)
+            Dashboard.cmdProjections.PerformClick()
             Dashboard.cmdPriorFcsts.PerformClick()
             Assert.StartsWith("No prior forecasts found.", Shown)
         Finally
@@ -108,22 +117,31 @@ Public Class DialogTests
         End Try
     End Sub
 
+    ''' <summary>A master list of companies (FileName, Region, Size; row 2 left blank as the list builder expects) in Folder.</summary>
+    Private Shared Function MakeCompanyWorkbook(Folder As String) As String
+        MakeCompanyWorkbook = Path.Combine(Folder, "Companies.xlsx")
+        Dim Excel As Object = CreateObject("Excel.Application")
+        Dim Book As Object = Excel.Workbooks.Add()
+        Dim Rows(,) As String = {{"FileName", "Region", "Size"}, {"", "", ""}, {"Comp1.MTX", "East", "Small"}, {"Comp2.MTX", "West", "Large"}, {"Comp3.MTX", "East", "Large"}}
+        For r As Integer = 0 To 4
+            For c As Integer = 0 To 2
+                Book.ActiveSheet.Cells(r + 1, c + 1).Value = Rows(r, c)
+            Next
+        Next
+        Book.SaveAs(MakeCompanyWorkbook)
+        Excel.Quit()
+    End Function
+
     <Fact>
     Public Sub ConsolListCreatorMakesSclFromWorkbookAndPakKeepsEntries()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Dim Folder As String = NewTempFolder()
-        Dim Xlsx As String = Path.Combine(Folder, "Companies.xlsx")
+        Dim Xlsx As String = MakeCompanyWorkbook(Folder)
         Dim Scl As String = Path.Combine(Folder, "Regions.SCL")
         Dim Pak As String = Path.Combine(Folder, "Test.CPK")
-        Dim Excel As Object = CreateObject("Excel.Application")
-        Dim Book As Object = Excel.Workbooks.Add()
-        Dim Rows(,) As String = {{"FileName", "Region"}, {"", ""}, {"Comp1.MTX", "East"}, {"Comp2.MTX", "West"}, {"Comp3.MTX", "East"}}
-        For r As Integer = 0 To 4
-            Book.ActiveSheet.Cells(r + 1, 1).Value = Rows(r, 0)
-            Book.ActiveSheet.Cells(r + 1, 2).Value = Rows(r, 1)
-        Next
-        Book.SaveAs(Xlsx)
-        Excel.Quit()
+        File.Copy(Path.Combine(ProgramPath, "Sample", "UserProfile-Admin.ini"), Path.Combine(Folder, "Profile.ini"))
+        GlobSpecialProfileFileName = Path.Combine(Folder, "Profile.ini")
+        GlobDoingSpecialProfileFile = True
         Dim Timer As Timer = CloseMessageBoxes()
         Dim Reloaded As Integer = -1
         Try
@@ -149,32 +167,94 @@ Public Class DialogTests
             Assert.Equal("Comp3.MTX", ReadINIString("East.CON.MTX", "ChildName2", Scl))
             Assert.Equal(2, Reloaded)
         Finally
+            GlobDoingSpecialProfileFile = False
+            GlobSpecialProfileFileName = ""
             Timer.Stop()
             CloseDashboard()
         End Try
     End Sub
 
     <Fact>
-    Public Sub MediatorCalculatesPercentilesForEachConsolidatedNode()
+    Public Sub ListBuilderNamesTheRootAfterTheFileAndGroupsByOneOrTwoFieldsOrNone()
         Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dim Folder As String = NewTempFolder()
+            Dim Xlsx As String = MakeCompanyWorkbook(Folder)
+            Dim Flat As String = Path.Combine(Folder, "Flat.SCL"), Nested As String = Path.Combine(Folder, "Nested.SCL")
+            Assert.Equal("OK", CreateSCLFile(Xlsx, "", 0, "", "", Flat, Path.Combine(Folder, "none.ini"), "CreateList", "10/31/2026"))
+            Assert.Equal("Flat.Con.Mtx", ReadINIString("Root", "Name", Flat))
+            Assert.Equal({"Comp1.MTX", "Comp2.MTX", "Comp3.MTX"}, {1, 2, 3}.Select(Function(n) ReadINIString("Flat.Con.Mtx", "Childname" & n, Flat)))
+            Assert.Equal("OK", CreateSCLFile(Xlsx, "", 2, "Region", "Size", Nested, Path.Combine(Folder, "none.ini"), "CreateList", "10/31/2026"))
+            Assert.Equal("Nested.Con.Mtx", ReadINIString("Root", "Name", Nested))
+            Assert.Equal({"East-Large.CON.MTX", "East-Small.CON.MTX"}, {1, 2}.Select(Function(n) ReadINIString("East.CON.MTX", "ChildName" & n, Nested)))
+            Assert.Equal("Comp3.MTX", ReadINIString("East-Large.CON.MTX", "ChildName1", Nested))
+            Assert.Equal("Error - Field1 not found - Owner", CreateSCLFile(Xlsx, "", 1, "Owner", "", Nested, Path.Combine(Folder, "none.ini"), "CreateList", "10/31/2026"))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Runs the Mediator from the Modules menu on a list (its lines given) over companies 1, 2 and 4 in a temp
+    ''' folder made the data path, the open model being company 1; returns the folder.
+    ''' </summary>
+    Private Shared Function RunMediator(Dashboard As frmDashboard, ParamArray SclLines() As String) As String
         Dim Folder As String = NewTempFolder()
         MakeCompanies(Folder, 1, 2, 4)
-        Dim Scl As String = Path.Combine(Folder, "Small.SCL")
-        File.WriteAllText(Scl, "[Root]" & vbLf & "Name=Small.Con.Mtx" & vbLf & "[Small.Con.Mtx]" & vbLf & "NumChildren=3" & vbLf &
-                          "ChildName1=Comp1.MTX" & vbLf & "ChildName2=Comp2.MTX" & vbLf & "ChildName3=Comp4.MTX" & vbLf)
-        Dim SavedDataPath As String = GlobDataPath
+        For Each Node As String In {"Small.Con.Mtx", "East.CON.MTX", "West.CON.MTX"}
+            File.Copy(Path.Combine(Folder, "Comp1.MTX"), Path.Combine(Folder, Node))
+        Next
+        GetMatrix(hMatrixSales, Path.Combine(Folder, "Comp1.MTX"))
+        File.WriteAllLines(Path.Combine(Folder, "Small.SCL"), SclLines)
         GlobDataPath = Folder & "\"
+        Dim Timer As Timer = CloseMessageBoxes()
+        WhenShown(Of frmMediator)(Sub(f)
+                                      f.txtSCLFileName.Text = Path.Combine(Folder, "Small.SCL")
+                                      f.cmdCalc.PerformClick()
+                                      f.Close()
+                                  End Sub)
+        Dashboard.MediatorToolStripMenuItem.PerformClick()
+        Timer.Stop()
+        Return Folder
+    End Function
+
+    ''' <summary>Cell (1, 1) of a node's percentile file (code 11 is the median, 21 the highest), as a multiple of company 1's.</summary>
+    Private Shared Function PercentileOf(Folder As String, Node As String, CodeIndex As Integer) As Double
+        Dim Percentile As Integer = CreateMatrix(1, 0, 0)
+        GetMatrix(Percentile, Path.Combine(Folder, Node & "-" & GlobPercentileCode(CodeIndex) & ".DPF"))
+        PercentileOf = GetCleanCellVal(Percentile, 1, 1) / GetCleanCellVal(hMatrixSales, 1, 1)
+        DestroyMatrix(Percentile)
+    End Function
+
+    <Fact>
+    Public Sub MediatorCalculatesPercentilesForASmallConsolidationList()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim SavedDataPath As String = GlobDataPath
         Try
-            WhenShown(Of frmMediator)(Sub(f)
-                                          f.txtSCLFileName.Text = Scl
-                                          f.cmdCalc.PerformClick()
-                                          f.Close()
-                                      End Sub)
-            Dashboard.MediatorToolStripMenuItem.PerformClick()
-            Dim Median As Integer = CreateMatrix(1, 0, 0)
-            GetMatrix(Median, Path.Combine(Folder, "Small-" & GlobPercentileCode(11) & ".DPF"))
-            Assert.Equal(2 * GetCleanCellVal(hMatrixSales, 1, 1), GetCleanCellVal(Median, 1, 1))
-            DestroyMatrix(Median)
+            Dim Folder As String = RunMediator(Dashboard, "[Root]", "Name=Small.Con.Mtx", "[Small.Con.Mtx]", "NumChildren=3",
+                                               "ChildName1=Comp1.MTX", "ChildName2=Comp2.MTX", "ChildName3=Comp4.MTX")
+            Assert.Equal(2, PercentileOf(Folder, "Small", 11))
+            Assert.Equal(4, PercentileOf(Folder, "Small", 21))
+            Assert.True(File.Exists(Path.Combine(Folder, "Small.zip")))
+        Finally
+            GlobDataPath = SavedDataPath
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MediatorGivesEachGroupItsOwnCompaniesAndTheRootAllOfThem()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim SavedDataPath As String = GlobDataPath
+        Try
+            Dim Folder As String = RunMediator(Dashboard, "[Root]", "Name=Small.Con.Mtx", "[Small.Con.Mtx]", "NumChildren=2",
+                                               "ChildName1=East.CON.MTX", "ChildName2=West.CON.MTX",
+                                               "[East.CON.MTX]", "NumChildren=2", "ChildName1=Comp1.MTX", "ChildName2=Comp4.MTX",
+                                               "[West.CON.MTX]", "NumChildren=1", "ChildName1=Comp2.MTX")
+            Assert.Equal(2, PercentileOf(Folder, "Small", 11))
+            Assert.Equal(4, PercentileOf(Folder, "Small", 21))
+            Assert.Equal(4, PercentileOf(Folder, "East", 21))
+            Assert.Equal(2, PercentileOf(Folder, "West", 21))
         Finally
             GlobDataPath = SavedDataPath
             CloseDashboard()

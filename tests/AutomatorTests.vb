@@ -1,0 +1,267 @@
+Imports System.IO
+Imports System.Reflection
+
+''' <summary>
+''' The Automator (frmAutomation): write, save, reopen, search and run a script (.RCL) on the sample model, with the
+''' script's menu (frmBatchMenu) and prompts (frmShowPrompts); then the interpreter's rules the jobs rest on.
+''' </summary>
+Public Class AutomatorTests
+    ''' <summary>The user profile (holding the Automator's recent list) as it was before the test.</summary>
+    Private Shared Profile As String, SavedProfile As String
+
+    ''' <summary>Writes the script, makes it the Automator's most recent file and opens the Automator, which loads it.</summary>
+    Private Shared Function OpenAutomator(Script As String, Lines As String) As frmAutomation
+        File.WriteAllText(Script, Lines)
+        Profile = GetUserProfileFile(GlobModelName, "Admin")
+        If SavedProfile Is Nothing Then SavedProfile = File.ReadAllText(Profile)
+        WriteINIString(Profile, "RCLRecentFiles", "RCLRecentFiles", "1")
+        WriteINIString(Profile, "RCLRecentFiles", "RCLRecentFile1", Script)
+        GlobInsertStr = ""
+        Dim Automator As New frmAutomation
+        Automator.Show()
+        Application.DoEvents()
+        Return Automator
+    End Function
+
+    ''' <summary>Closes the windows and puts the profile back.</summary>
+    Private Shared Sub CloseAutomator()
+        CloseDashboard()
+        If SavedProfile IsNot Nothing Then File.WriteAllText(Profile, SavedProfile)
+        SavedProfile = Nothing
+    End Sub
+
+    ''' <summary>Clicks the Run icon (a picture box) and returns the run output.</summary>
+    Private Shared Function RunScript(Automator As frmAutomation) As String
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Automator.imgRun, {EventArgs.Empty})
+        Return Automator.txtRCLOutput.Text
+    End Function
+
+    ''' <summary>Answers the next message box (Mono's MessageBoxForm) with the button captioned Answer; its text goes to Seen.</summary>
+    Private Shared Sub AnswerMessageBox(Answer As String, Seen As List(Of String))
+        Dim Poll As New Timer With {.Interval = 100}
+        AddHandler Poll.Tick, Sub()
+                                  Dim Box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible)
+                                  If Box Is Nothing Then Exit Sub
+                                  Poll.Stop()
+                                  Seen.Add(CStr(Box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Box)))
+                                  Box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = Answer).PerformClick()
+                              End Sub
+        Poll.Start()
+    End Sub
+
+    Private Shared Function CellValue(RowName As String, Col As Integer) As Double
+        Dim Value As Double
+        GetCell(hMatrixSales, Value, GetRowNum(hMatrixSales, RowName), Col)
+        Return Value
+    End Function
+
+    <Fact>
+    Public Sub ScriptOpensFromRecentListIsEditedSavedAndReopened()
+        OpenDashboard()
+        Dim Script As String = Path.Combine(NewTempFolder(), "Job.RCL")
+        Try
+            Dim Automator As frmAutomation = OpenAutomator(Script, "Display one" & vbCrLf)
+            Assert.Equal("Automator: " & Script, Automator.Text)
+            Assert.Equal("Display one", Automator.rtxtCodeWindow.Text)
+            Assert.True(Automator.imgRun.Visible)
+            Automator.rtxtCodeWindow.Text = "Display one" & vbLf & "Display two"
+            Automator.SaveToolStripMenuItem.PerformClick()
+            Assert.Equal({"Display one", "Display two"}, File.ReadAllLines(Script))
+            Automator.Close()
+            Dim Reopened As frmAutomation = OpenAutomator(Script, File.ReadAllText(Script))
+            Assert.Equal(Script, Reopened.Recent1ToolStripMenuItem.Text)
+            Assert.Equal("Display one" & vbLf & "Display two", Reopened.rtxtCodeWindow.Text.Replace(vbCr, ""))
+        Finally
+            CloseAutomator()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub HelperListsTheInterpretersCommandsAndShowsTheirExample()
+        OpenDashboard()
+        Try
+            Dim Automator As frmAutomation = OpenAutomator(Path.Combine(NewTempFolder(), "Job.RCL"), "Display one")
+            Assert.Contains("PutCell", Automator.listFiles.Items.Cast(Of String)())
+            Automator.comboPath.SelectedItem = "Matrix"
+            Assert.All(Automator.listFiles.Items.Cast(Of String)(), Sub(Name) Assert.NotEqual("Display", Name))
+            Automator.listFiles.SelectedItem = "PutCell"
+            Assert.Contains("PutCell 100, ""Sales - Product A"", 1", Automator.rtxtHelpSample.Text)
+            Automator.optSystemVariableHelper.Checked = True
+            Assert.Contains("<DataPath>", Automator.listFiles.Items.Cast(Of String)())
+            Automator.optRepSpecs.Checked = True
+            Assert.Contains("Colnames", Automator.listFiles.Items.Cast(Of String)())
+            Automator.optFileHelper.Checked = True
+            Assert.Contains("Sample.MTX", Automator.listFiles.Items.Cast(Of String)())
+        Finally
+            CloseAutomator()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FindSelectsTheMatchAndReplaceChangesEveryOne()
+        OpenDashboard()
+        Try
+            Dim Automator As frmAutomation = OpenAutomator(Path.Combine(NewTempFolder(), "Job.RCL"), "Display a" & vbCrLf & "PutCell 1, 1, 1" & vbCrLf & "PutCell 2, 1, 2")
+            WhenShown(Of frmFindReplace)(Sub(Dialog)
+                                             Dialog.txtFind.Text = "putcell"
+                                             Dialog.optAll.Checked = True
+                                             Dialog.cmdOK.PerformClick()
+                                         End Sub)
+            Automator.FindToolStripMenuItem.PerformClick()
+            Assert.Equal("PutCell", Automator.rtxtCodeWindow.SelectedText)
+            WhenShown(Of frmFindReplace)(Sub(Dialog)
+                                             Dialog.txtFind.Text = "PutCell"
+                                             Dialog.txtReplace.Text = "PostCell"
+                                             Dialog.optAll.Checked = True
+                                             Dialog.cmdOK.PerformClick()
+                                         End Sub)
+            Automator.ReplaceToolStripMenuItem.PerformClick()
+            Assert.Equal("Display a|PostCell 1, 1, 1|PostCell 2, 1, 2", Automator.rtxtCodeWindow.Text.Replace(vbCr, "").Replace(vbLf, "|"))
+            Automator.UndoToolStripMenuItem.PerformClick()
+            Assert.Contains("PutCell 2", Automator.rtxtCodeWindow.Text)
+        Finally
+            CloseAutomator()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RunScriptChangesTheModelAndWritesFiles()
+        OpenDashboard()
+        Dim Folder As String = NewTempFolder()
+        Try
+            Dim Before As Double = CellValue("Sales - Product A", 2)
+            Dim Automator As frmAutomation = OpenAutomator(Path.Combine(Folder, "Job.RCL"),
+                "<Sales> = GetCell ""Sales - Product A"", 2" & vbCrLf &
+                "<Twice> = <Sales> * 2" & vbCrLf &
+                "Display Twice is <Twice>" & vbCrLf &
+                "Display Period <MM>/<YYYY>" & vbCrLf &
+                "PutCell 1234, ""Sales - Product A"", 1" & vbCrLf &
+                "PostCell 6, ""Sales - Product A"", 1" & vbCrLf &
+                "SetMatrixVar CompanyName, Automated" & vbCrLf &
+                "SaveMatrix " & Folder & "\Saved.MTX" & vbCrLf &
+                "OpenTextFile " & Folder & "\Out.txt, Write, 1" & vbCrLf &
+                "WriteLine <Sales>, 1" & vbCrLf &
+                "CloseTextFile All" & vbCrLf)
+            Dim Output As String = RunScript(Automator)
+            Assert.Equal(1240, CellValue("Sales - Product A", 1))
+            Assert.Equal("Automated", GetAPIString(GetMatrixVar(hMatrixSales, "CompanyName", "")))
+            Assert.Contains("Twice is " & Format(Before * 2, "#,##0"), Output)
+            Assert.Contains("Period " & Format(GlobLastActMonth, "00") & "/" & GlobCurrFiscalYear, Output)
+            Assert.Equal(Format(Before, "#,##0"), File.ReadAllText(Path.Combine(Folder, "Out.txt")).Trim())
+            Dim Saved As Integer = CreateMatrix(1, 0, 0)
+            Assert.NotEqual(0S, GetMatrix(Saved, Path.Combine(Folder, "Saved.MTX")))
+            Dim SavedValue As Double
+            GetCell(Saved, SavedValue, GetRowNum(Saved, "Sales - Product A"), 1)
+            Assert.Equal(1240, SavedValue)
+            DestroyMatrix(Saved)
+        Finally
+            CloseAutomator()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ScriptMenuRunsTheChosenItem()
+        OpenDashboard()
+        Try
+            Dim Automator As frmAutomation = OpenAutomator(Path.Combine(NewTempFolder(), "Menu.RCL"),
+                "StartMenu ""Pick a job""" & vbCrLf &
+                "MenuItem 1" & vbCrLf & "SetShortText ""First""" & vbCrLf & "Display one" & vbCrLf & "ExitMenu" & vbCrLf &
+                "MenuItem 2" & vbCrLf & "SetShortText ""Second""" & vbCrLf & "Display two" & vbCrLf & "ExitMenu" & vbCrLf &
+                "EndMenu" & vbCrLf & "Display after")
+            Dim Shown As New List(Of String)
+            WhenShown(Of frmBatchMenu)(Sub(Menu)
+                                           Dim Items = Menu.Controls.OfType(Of RadioButton)().ToList()
+                                           Shown.Add(Menu.lblMenuTitle.Text & ":" & String.Join(",", Items.Select(Function(b) b.Text)))
+                                           Items(1).Checked = True
+                                           Menu.cmdOK.PerformClick()
+                                       End Sub)
+            Dim Output As String = RunScript(Automator)
+            Assert.Equal({"Pick a job:First,Second"}, Shown)
+            Assert.Equal("two|after|", Output.Replace(vbCr, "").Replace(vbLf, "|"))
+        Finally
+            CloseAutomator()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ScriptPromptsPutTheAnswersInTheirVariables()
+        OpenDashboard()
+        Try
+            Dim Automator As frmAutomation = OpenAutomator(Path.Combine(NewTempFolder(), "Ask.RCL"),
+                "SetPrompt 1, Who, ""Prepared by"", Text, Bob" & vbCrLf &
+                "<Answer> = ShowPrompts ""Report settings""" & vbCrLf &
+                "Display <Answer> <Who>")
+            WhenShown(Of frmShowPrompts)(Sub(Prompts)
+                                             Dim Field As TextBox = Prompts.Controls.OfType(Of TextBox)().First(Function(t) t.Visible)
+                                             Assert.Equal("Bob", Field.Text)
+                                             Field.Text = "Carol"
+                                             Prompts.cmdOK.PerformClick()
+                                         End Sub)
+            Assert.Equal("OK Carol", RunScript(Automator).Trim())
+        Finally
+            CloseAutomator()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UnknownCommandIsReportedAndUnknownFunctionCanStopTheRun()
+        OpenDashboard()
+        Try
+            Dim Automator As frmAutomation = OpenAutomator(Path.Combine(NewTempFolder(), "Bad.RCL"),
+                "Display a" & vbCrLf & "Frobnicate 1" & vbCrLf & "Display b" & vbCrLf & "<x> = Frobnicate 1" & vbCrLf & "Display c")
+            Dim Seen As New List(Of String)
+            AnswerMessageBox("OK", Seen)
+            Dim Stopper As New Timer With {.Interval = 200}
+            AddHandler Stopper.Tick, Sub()
+                                         If Seen.Count = 1 Then Stopper.Stop() : AnswerMessageBox("No", Seen)
+                                     End Sub
+            Stopper.Start()
+            Dim Output As String = RunScript(Automator)
+            Assert.EndsWith("bad function name: Frobnicate", Seen(0))
+            Assert.StartsWith("Command not recognized: Frobnicate", Seen(1))
+            Assert.Equal("a|b|", Output.Replace(vbCr, "").Replace(vbLf, "|"))
+        Finally
+            CloseAutomator()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ArgumentsSplitOnCommasOutsideQuotesAndExpandVariables()
+        Dim Command As String = "", A(9) As String
+        CSVSeparator = ","
+        GlobNumBatchVars = 0
+        ReDim BatchVarName(10), BatchTxtVal(10), BatchCellVal(10), BatchDateVal(10), BatchDominantType(10)
+        BatchTxtVal(GetBatchVarNum("Count")) = "7"
+        BatchParse("PutCell <Count-1>, ""Row, with comma"", <Count>th,  x  ", Command, A(0), A(1), A(2), A(3), A(4), A(5), A(6), A(7), A(8), A(9), 3, 2023)
+        Assert.Equal("PutCell", Command)
+        Assert.Equal({"6", "Row, with comma", "7th", "x", ""}, A.Take(5).ToArray())
+        BatchParse("Calc", Command, A(0), A(1), A(2), A(3), A(4), A(5), A(6), A(7), A(8), A(9), 3, 2023)
+        Assert.Equal("Calc", Command)
+        Assert.Equal("", A(0))
+        Assert.Equal("2023 03 23", ExpandArgument("<YYYY> <MM> <YY>", 3, 2023))
+    End Sub
+
+    <Fact>
+    Public Sub LoaderJoinsContinuedLinesSkipsCommentBlocksAndFollowsIfAndWhile()
+        Dim Folder As String = NewTempFolder()
+        Dim Script As String = Path.Combine(Folder, "Rules.RCL")
+        File.WriteAllText(Script,
+            "{ a comment block" & vbCrLf & "Display hidden }" & vbCrLf &
+            "Display joined &" & vbCrLf & "  line" & vbCrLf &
+            "<i> = 1" & vbCrLf &
+            "WHILE <i> <= 3" & vbCrLf &
+            "IF <i> = 2" & vbCrLf & "Display two" & vbCrLf & "END" & vbCrLf & "ELSE" & vbCrLf & "Display not <i>" & vbCrLf & "END" & vbCrLf &
+            "<i> = <i> + 1" & vbCrLf &
+            "EndWhile" & vbCrLf &
+            "Exit" & vbCrLf & "Display never")
+        OpenDashboard()
+        Try
+            GlobRCLOutputStr = ""
+            GlobStopAlready = 0
+            DoBatchRunFile(New Drawing.Printing.PrintDocument, New Form, Script, 0, 0, New TextBox, New RichTextBox, New RichTextBox)
+            Assert.Equal("joined line|not 1|two|not 3|", GlobRCLOutputStr.Replace(vbCr, "").Replace(vbLf, "|"))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+End Class

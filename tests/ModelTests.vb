@@ -1,0 +1,320 @@
+Imports System.Globalization
+
+''' <summary>
+''' The main window's model jobs (paste and save, add a matrix file, export to CSV, forecasts, settings read back
+''' after a restart, a new company) on a copy of the sample model, and the engine rules they rest on.
+''' </summary>
+Public Class ModelTests
+
+    ' Sample model rows and columns the tests use: Sales - Product A, Rent, Marketing, Net Income; the last
+    ' history month (Oct 2026) and the projection months (Nov 2026 - Dec 2027).
+    Private Const SalesA As Short = 1, Rent As Short = 8, Marketing As Short = 9, NetIncome As Short = 12
+    Private Const LastHist As Short = 34, FirstProj As Short = 35, LastProj As Short = 48
+
+    ' Under Mono a file dialog and a message box are forms of their own: answers the next one that shows.
+    Private Shared Sub WhenFormShown(IsIt As Func(Of Form, Boolean), Answer As Action(Of Form))
+        Dim Poll As New Timer With {.Interval = 100}
+        AddHandler Poll.Tick, Sub()
+                                  Dim Shown As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso IsIt(f))
+                                  If Shown IsNot Nothing Then
+                                      Poll.Stop()
+                                      Answer(Shown)
+                                  End If
+                              End Sub
+        Poll.Start()
+    End Sub
+
+    Private Shared Sub WhenFileDialogShown(FileName As String)
+        WhenFormShown(Function(f) f.GetType().Name = "DialogForm",
+                      Sub(f)
+                          f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
+                          f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" Or b.Text = "Open").PerformClick()
+                      End Sub)
+    End Sub
+
+    Private Shared Sub WhenMessageShown(ButtonText As String)
+        WhenFormShown(Function(f) f.GetType().Name = "MessageBoxForm",
+                      Sub(f) f.Controls.OfType(Of Button)().First(Function(b) b.Text = ButtonText).PerformClick())
+    End Sub
+
+    ''' <summary>Starts the main window again (the program's default instance), as a restart does.</summary>
+    Private Shared Function ShowDashboard() As frmDashboard
+        Dim Dashboard As frmDashboard = WindowsApplication1.My.MyProject.Forms.frmDashboard
+        Dashboard.Show()
+        Application.DoEvents()
+        Return Dashboard
+    End Function
+
+    Private Shared Function Cell(Row As Short, Col As Short) As Double
+        Dim Value As Double
+        GetCell(hMatrixSales, Value, Row, Col)
+        Return Value
+    End Function
+
+    Private Shared Function AllCells() As Double(,)
+        Dim Rows As Integer = GetMatrixMetrics(hMatrixSales, 1), Cols As Integer = GetMatrixMetrics(hMatrixSales, 2)
+        Dim Values(Rows, Cols) As Double
+        For r As Short = 1 To Rows
+            For c As Short = 1 To Cols
+                Values(r, c) = Cell(r, c)
+            Next
+        Next
+        Return Values
+    End Function
+
+    ' ---- Jobs ----
+
+    <Fact>
+    Public Sub PastedCellIsSavedAndThereAfterReopening()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            IFMSetFocusCell(hInput, hMatrixSales, Rent, LastHist)
+            Clipboard.SetText("1234")
+            Dashboard.PasteToolStripMenuItem.PerformClick()
+            Dim Grid As DataGridView = Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First()
+            Assert.Equal("1,234", CStr(Grid.CurrentCell.Value))
+            Dashboard.SaveCompanyToolStripMenuItem.PerformClick()
+            CloseDashboard()
+            ShowDashboard()
+            Assert.Equal(1234.0, Cell(Rent, LastHist))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AddMatrixFileAddsTheSecondModelCellByCell()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dim Second As String = Path.Combine(NewTempFolder(), "Second.MTX")
+            File.Copy(Path.Combine(ProgramPath, "Sample", "Data", "Sample.MTX"), Second)
+            Dim Before As Double(,) = AllCells()
+            WhenFileDialogShown(Second)
+            Dashboard.AddMatrixFileToolStripMenuItem.PerformClick()
+            Dim After As Double(,) = AllCells()
+            For r As Integer = 1 To NetIncome
+                For c As Integer = 1 To After.GetUpperBound(1)
+                    Assert.Equal(2 * Before(r, c), After(r, c))
+                Next
+            Next
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExportToCSVWritesTheGridRows()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dim CSVFile As String = Path.Combine(NewTempFolder(), "Grid.CSV")
+            WhenFileDialogShown(CSVFile)
+            WhenMessageShown("OK")
+            Dashboard.ExportToCSVToolStripMenuItem.PerformClick()
+            Dim Grid As DataGridView = Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First()
+            Dim Cols As List(Of Short) = Grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) LookupColName(hMatrixSales, c.HeaderText)).ToList()
+            Dim Lines As List(Of String) = File.ReadAllLines(CSVFile).Skip(1).ToList()
+            Dim GridRows As List(Of String) = Grid.Rows.Cast(Of DataGridViewRow)().Where(Function(r) CStr(r.Cells(0).Value) <> "").Select(Function(r) CStr(r.HeaderCell.Value)).ToList()
+            Assert.Equal(GridRows, Lines.Select(Function(l) l.Split(","c)(0).Trim(""""c)).ToList())
+            For Each Line As String In Lines
+                Dim Fields() As String = Line.Split(","c)
+                Dim Row As Short = GetRowNum(hMatrixSales, Fields(0).Trim(""""c))
+                For i As Integer = 0 To Cols.Count - 1
+                    Assert.Equal(Cell(Row, Cols(i)), Double.Parse(Fields(i + 1), CultureInfo.InvariantCulture), 3)
+                Next
+            Next
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    ''' <summary>Puts History(c) into the history of Sales - Product A, runs the forecast option in Projections and
+    ''' returns the projection columns; Net Income must stay as it was (the forecast works in the Budget row).</summary>
+    Private Shared Function Forecast(Dashboard As frmDashboard, Opt As RadioButton, History As Func(Of Integer, Double)) As Double()
+        Dashboard.cmdProjections.PerformClick()
+        For c As Short = 1 To LastHist
+            PutCell(hMatrixSales, History(c), SalesA, c)
+        Next
+        Dim NetBefore As Double() = Enumerable.Range(1, LastProj).Select(Function(c) Cell(NetIncome, c)).ToArray()
+        IFMSetFocusCell(hInput, hMatrixSales, SalesA, FirstProj)
+        Opt.Checked = False
+        Opt.Checked = True
+        Assert.Equal(NetBefore, Enumerable.Range(1, LastProj).Select(Function(c) Cell(NetIncome, c)).ToArray())
+        Assert.Equal(History(LastHist), Cell(SalesA, LastHist))
+        Return Enumerable.Range(FirstProj, LastProj - FirstProj + 1).Select(Function(c) Cell(SalesA, c)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub SimpleTrendFillsTheProjectionsWithTheLineOfTheHistory()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dim Projected As Double() = Forecast(Dashboard, Dashboard.optSimpleTrend, Function(c) 1000 + 50 * c)
+            For c As Integer = FirstProj To LastProj
+                Assert.Equal(1000 + 50 * c, Projected(c - FirstProj), 6)
+            Next
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SeasonalFillsTheProjectionsWithTheTrendAndSeasonOfTheHistory()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dim Season As Double() = {0.8, 0.85, 0.9, 1.0, 1.05, 1.1, 1.2, 1.15, 1.05, 1.0, 0.95, 0.95}
+            Dim Expected As Func(Of Integer, Double) = Function(c) (1000 + 10 * c) * Season((c - 1) Mod 12)
+            Dim Projected As Double() = Forecast(Dashboard, Dashboard.optSeasonalForecast, Expected)
+            For c As Integer = FirstProj To LastProj
+                Assert.InRange(Projected(c - FirstProj) / Expected(c), 0.99, 1.01)
+            Next
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RecentFilesListIsReadBackAfterARestart()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dim First As String = FMFileName
+            Dim Other As String = Path.Combine(NewTempFolder(), "Other.MTX")
+            File.Copy(First, Other)
+            WhenFileDialogShown(Other)
+            Dashboard.OpenCompanyToolStripMenuItem.PerformClick()
+            CloseDashboard()
+            FMFileName = ""
+            Dashboard = ShowDashboard()
+            Assert.Equal(Other, FMFileName)
+            Assert.Equal(Other, Dashboard.RecentToolStripMenuItem.Text)
+            Assert.Equal(First, Dashboard.Recent2ToolStripMenuItem.Text)
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UserSettingsAreReadBackAfterARestart()
+        Dim Profile As String = Path.Combine(ProgramPath, "Sample", "UserProfile-Admin.ini")
+        Dim Shipped As Byte() = File.ReadAllBytes(Profile)
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            WhenShown(Of frmUserPref)(Sub(f)
+                                          f.txtBudgetText.Text = "Plan"
+                                          f.CheckEnableTwoMinuteDrill.Checked = True
+                                          f.cmdOK.PerformClick()
+                                      End Sub)
+            Dashboard.UserSettingsToolStripMenuItem.PerformClick()
+            CloseDashboard()
+            GlobBudgetGrText = "Budget"
+            GlobShowFootBall = "No"
+            ShowDashboard()
+            Assert.Equal("Plan", GlobBudgetGrText)
+            Assert.Equal("Yes", GlobShowFootBall)
+        Finally
+            CloseDashboard()
+            File.WriteAllBytes(Profile, Shipped)
+            GlobBudgetGrText = "Budget"
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NewCompanyCreatesAModelFromTheModelListAndOpensIt()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dim NewFile As String = Path.Combine(NewTempFolder(), "Acme.MTX")
+            Dim Models As New List(Of String)
+            WhenShown(Of frmNewCompany)(Sub(f)
+                                            Models.AddRange(f.comboModelName.Items.Cast(Of String)())
+                                            f.txtCompany.Text = "Acme Widgets"
+                                            f.cmdCreate.PerformClick()
+                                        End Sub)
+            WhenFileDialogShown(NewFile)
+            Dashboard.NewCompanyToolStripMenuItem.PerformClick()
+            Assert.Equal({"Sample"}, Models)
+            Assert.Equal(NewFile, FMFileName)
+            Assert.True(File.Exists(NewFile))
+            Assert.Equal("Sales - Product A", GetAPIString(GetRowName(hMatrixSales, SalesA, 0)))
+            Assert.Equal(0.0, Cell(SalesA, 1))
+            Assert.Equal("Acme Widgets", GetAPIString(GetMatrixVar(hMatrixSales, "CompName", "")))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    ' ---- Engine rules the jobs rest on ----
+
+    <Fact>
+    Public Sub AddTurnsNAIntoNAAndDivideByZeroGivesNA()
+        OpenDashboard()
+        Try
+            Dim Other As String = Path.Combine(NewTempFolder(), "Other.MTX")
+            File.Copy(Path.Combine(ProgramPath, "Sample", "Data", "Sample.MTX"), Other)
+            File.AppendAllText(Other, "Cell=8|46|" & NAConst().ToString("R", CultureInfo.InvariantCulture) & vbLf & "Cell=8|47|0" & vbLf)
+            Dim Rent45 As Double = Cell(Rent, 45), Rent47 As Double = Cell(Rent, 47)
+            DoAddMatrix(Other)
+            Assert.Equal(NAConst(), Cell(Rent, 46))
+            Assert.Equal(2 * Rent45, Cell(Rent, 45))
+            Assert.Equal(Rent47, Cell(Rent, 47))
+            DoDivideMatrix(Other)
+            Assert.Equal(NAConst(), Cell(Rent, 46))
+            Assert.Equal(2.0, Cell(Rent, 45))
+            Assert.Equal(NAConst(), Cell(Rent, 47))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MigrateTakesTheCellsOfTheSourceRowOfTheSameName()
+        OpenDashboard()
+        Try
+            ' The source holds Rent as row 9 and Marketing as row 8, with a flex name on Rent.
+            Dim Source As String = Path.Combine(NewTempFolder(), "Source.MTX")
+            File.WriteAllText(Source, File.ReadAllText(FMFileName).Replace("Row=8|Rent||", "Row=8|Marketing||").Replace("Row=9|Marketing||", "Row=9|Rent|Office rent|"))
+            Dim MarketingCells As Double() = Enumerable.Range(1, LastProj).Select(Function(c) Cell(Marketing, c)).ToArray()
+            DoMigrateMatrix(Source)
+            Assert.Equal(MarketingCells, Enumerable.Range(1, LastProj).Select(Function(c) Cell(Rent, c)).ToArray())
+            Assert.Equal("Office rent", GetAPIString(GetFlexName(hMatrixSales, Rent)))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OpeningAModelGivesItTheLogicRowsWithTheirCellsByName()
+        Dim ModelFile As String = CopySampleModel()
+        ' The file holds Rent and Marketing in each other's places: the logic puts them back, cells and all.
+        Dim Text As String = File.ReadAllText(ModelFile)
+        File.WriteAllText(ModelFile, Text.Replace("Row=8|Rent||", "Row=8|Marketing||").Replace("Row=9|Marketing||", "Row=9|Rent||"))
+        Try
+            ShowDashboard()
+            Assert.Equal(Rent, GetRowNum(hMatrixSales, "Rent"))
+            Assert.Equal(Marketing, GetRowNum(hMatrixSales, "Marketing"))
+            Assert.Equal(4500.0, Cell(Marketing, 1))
+            Assert.Equal("Budget", GetAPIString(GetRowName(hMatrixSales, GetMatrixMetrics(hMatrixSales, 1) - 1, 0)))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SavedModelKeepsNamesVariablesAndCellsWhenReopened()
+        OpenDashboard()
+        Try
+            SetMatrixVar(hMatrixSales, "CaseNote", "Plan|B")
+            SetFlexName(hMatrixSales, SalesA, "Widgets | Large")
+            PutCell(hMatrixSales, -1234.5678, SalesA, 149)
+            Dim Cells As Double(,) = AllCells()
+            WindowsApplication1.My.MyProject.Forms.frmDashboard.SaveCompanyToolStripMenuItem.PerformClick()
+            Dim SavedVars As String() = Enumerable.Range(1, GetMatrixVarCount(hMatrixSales)).Select(Function(i) GetAPIString(GetMatrixVarName(hMatrixSales, i))).ToArray()
+            CloseDashboard()
+            ShowDashboard()
+            Assert.Equal("Plan|B", GetAPIString(GetMatrixVar(hMatrixSales, "CaseNote", "")))
+            Assert.Equal("Widgets | Large", GetAPIString(GetFlexName(hMatrixSales, SalesA)))
+            Assert.Equal("Jan 2024", GetAPIString(GetColName(hMatrixSales, 1)))
+            Assert.Equal(SavedVars, Enumerable.Range(1, GetMatrixVarCount(hMatrixSales)).Select(Function(i) GetAPIString(GetMatrixVarName(hMatrixSales, i))).ToArray())
+            Assert.Equal(Cells, AllCells())
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,170 @@
+Imports System.Drawing
+Imports System.Drawing.Printing
+
+''' <summary>The Reports window: preview, print and Excel export of one report, and report packages.</summary>
+Public Class ReportsTests
+    ''' <summary>Opens Reports (its default instance, as the dashboard menu does) and runs Check on it, then closes everything.</summary>
+    Private Sub WithReports(Check As Action(Of frmReports), Optional Package As String = "")
+        OpenDashboard()
+        Try
+            If Package <> "" Then WriteINIString(GetUserProfileFile(GlobModelName, GlobUserName), "Overall", "LastReportPackage", Package)
+            Dim Reports As frmReports = WindowsApplication1.My.MyProject.Forms.frmReports
+            Reports.Show()
+            System.Windows.Forms.Application.DoEvents()
+            Check(Reports)
+        Finally
+            WriteINIString(GetUserProfileFile(GlobModelName, GlobUserName), "Overall", "LastReportPackage", "")
+            CloseDashboard()
+            WindowsApplication1.My.MyProject.Forms.frmReports = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Writes a package of four items in a temp folder: a By Column report with its column width, a graph with its
+    ''' tab cycle, a Standalone report and an Automator item whose script displays a line.
+    ''' </summary>
+    Private Function WritePackage() As String
+        Dim Folder As String = NewTempFolder()
+        Dim Rpk As String = Path.Combine(Folder, "Test.RPK")
+        File.WriteAllText(Path.Combine(Folder, "Ran.RCL"), "Display package automation ran" & vbCrLf)
+        File.WriteAllText(Rpk, String.Join(vbCrLf, {"[Overall]", "RepPack1=RepPack1", "[RepPack1]", "NumReports=4", "Description=Four items",
+            "ReportType1=ByCol", "RepName1=Profit and Loss", "ColSetName1=Current Year by Month", "RepFile1=Sample-PL.Rep", "ColSetFile1=Sample-CY.Rep", "ColumnsPerPage1=6", "ByColWidth1=15",
+            "ReportType2=Graph", "GraphType2=FocusRowGraph", "RowName2=Total Sales", "ViewState2=CompanyView", "PeriodType2=Months", "SmallMediumLarge2=Medium", "ActProjBud2=Act", "BudType2=CY",
+            "ChartingMovAvg2=No", "UsingDualScale2=No", "DailyRollState2=0", "LagNum2=0", "LockScale2=No", "OldForecast2=No", "TargetFirst2=No", "CycleNumWhichTab2=3", "CurrRowInTab2=4",
+            "ReportType3=Standalone", "RepFile3=<ModelPath>Sample-PL.Rep",
+            "ReportType4=Automator", "AutomatorFile4=" & Path.Combine(Folder, "Ran.RCL")}) & vbCrLf)
+        Return Rpk
+    End Function
+
+    ''' <summary>Answers the next framework dialog of the kind (print, save file, message box): types FileName where given, then presses Button.</summary>
+    Private Sub AnswerDialog(Button As String, Optional FileName As String = "", Optional Kind As String = "DialogForm")
+        Dim Poll As New Timer With {.Interval = 100}
+        AddHandler Poll.Tick, Sub()
+                                  Dim Dlg As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = Kind AndAlso f.Visible)
+                                  If Dlg Is Nothing Then Return
+                                  Poll.Stop()
+                                  Dim All As List(Of Control) = AllControls(Dlg)
+                                  If FileName <> "" Then All.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
+                                  All.OfType(Of Button)().First(Function(b) b.Text = Button).PerformClick()
+                              End Sub
+        Poll.Start()
+    End Sub
+
+    Private Function AllControls(Parent As Control) As List(Of Control)
+        Dim Found As New List(Of Control)
+        For Each Child As Control In Parent.Controls
+            Found.Add(Child)
+            Found.AddRange(AllControls(Child))
+        Next
+        Return Found
+    End Function
+
+    ''' <summary>Clicks a control as the user does, through its Click handlers.</summary>
+    Private Sub ClickOn(Target As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Draws the form's document through a preview controller and counts the dark pixels of its first page.</summary>
+    Private Function InkOnFirstPage(Doc As PrintDocument) As Integer
+        Dim Preview As New PreviewPrintController
+        Doc.PrintController = Preview
+        Doc.Print()
+        Dim Page As Bitmap = New Bitmap(Preview.GetPreviewPageInfo()(0).Image)
+        Dim Ink As Integer = 0
+        For x As Integer = 0 To Page.Width - 1 Step 2
+            For y As Integer = 0 To Page.Height - 1 Step 2
+                If Page.GetPixel(x, y).GetBrightness() < 0.5 Then Ink += 1
+            Next
+        Next
+        Return Ink
+    End Function
+
+    <Fact>
+    Public Sub OpeningReportsListsTheRowSetsAndPreviewsTheFirst()
+        WithReports(Sub(Reports)
+                        Assert.Equal("Profit and Loss", CStr(Reports.listReports.SelectedItem))
+                        Assert.Equal("Sample-PL.Rep", Reports.txtRepBodyFile.Text)
+                        Assert.Same(Reports.PrintDocument1, Reports.PrintPreviewControl1.Document)
+                        GlobQueueRepNum = 1
+                        Dim Ink As Integer = InkOnFirstPage(Reports.PrintDocument1)
+                        Assert.True(Ink > 500)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PrintingAReportAfterItsPreviewSendsItToThePrinter()
+        WithReports(Sub(Reports)
+                        Dim Action As PrintAction = PrintAction.PrintToPreview
+                        Dim Pages As Integer = 0
+                        AddHandler Reports.PrintDocument1.BeginPrint, Sub(s, e) Action = e.PrintAction
+                        AddHandler Reports.PrintDocument1.PrintPage, Sub(s, e) Pages += 1
+                        AnswerDialog("OK")
+                        ClickOn(Reports.pictPrint)
+                        Assert.NotEqual(PrintAction.PrintToPreview, Action)
+                        Assert.Equal(1, Pages)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExportingAReportToExcelWritesItsTitleRowsAndValues()
+        Dim Book As String = Path.Combine(NewTempFolder(), "PL.xlsx")
+        Dim Value As Double
+        WithReports(Sub(Reports)
+                        AnswerDialog("Save", Book)
+                        AnswerDialog("OK", "", "MessageBoxForm")
+                        ClickOn(Reports.pictPrintToExcel)
+                        GetCell(hMatrixSales, Value, 1, 25)
+                    End Sub)
+        Dim Excel As Object = CreateObject("Excel.Application")
+        Dim Sheet As Object = Excel.Workbooks.Open(Book).ActiveSheet
+        Assert.Equal("Profit and Loss", CStr(Sheet.Cells(1, 1).Value))
+        Assert.Equal("Jan 2026", CStr(Sheet.Cells(2, 2).Value))
+        Assert.Equal("Sales - Product A", CStr(Sheet.Cells(3, 1).Value))
+        Assert.Equal(Value, CDbl(Sheet.Cells(3, 2).Value))
+        Excel.Quit()
+    End Sub
+
+    <Fact>
+    Public Sub PrintingThePackageDrawsTheGraphItemAndRunsTheAutomatorFile()
+        Dim Rpk As String = WritePackage()
+        WithReports(Sub(Reports)
+                        Dim Pages As New List(Of String)
+                        AddHandler Reports.PrintDocument1.PrintPage, Sub(s, e) Pages.Add(Reports.dvchart.Series(0).Points.Count & "|" & Reports.dvchart.Series(0).LegendText & "|" & RepSpecData.Contains("Profit and Loss"))
+                        AnswerDialog("OK")
+                        AnswerDialog("OK", "", "MessageBoxForm")
+                        ClickOn(Reports.cmdRunRPK)
+                        Assert.Equal({"0||False", "13|Total Sales|False", "13|Total Sales|True", "13|Total Sales|True"}, Pages.ToArray())
+                        Assert.Contains("package automation ran", GlobRCLOutputStr)
+                    End Sub, Rpk)
+    End Sub
+
+    <Fact>
+    Public Sub SavedAndReopenedPackageKeepsEachItemsSettings()
+        Dim Rpk As String = WritePackage()
+        WithReports(Sub(Reports)
+                        ClickOn(Reports.cmdSave)
+                        Reports.Close()
+                        Dim Again As frmReports = WindowsApplication1.My.MyProject.Forms.frmReports
+                        Again.Show()
+                        Assert.Equal({"ByCol", "Graph", "Standalone", "Automator"}, Enumerable.Range(0, 4).Select(Function(r) CStr(GlobRPKArray(0, r))).ToArray())
+                        Assert.Equal("15", GlobRPKArray(16, 0))
+                        Assert.Equal("3", GlobRPKArray(25, 1))
+                        Assert.Equal("<ModelPath>Sample-PL.Rep", GlobRPKArray(1, 2))
+                        Assert.Equal(Path.Combine(Path.GetDirectoryName(Rpk), "Ran.RCL"), GlobRPKArray(3, 3))
+                    End Sub, Rpk)
+        Assert.Equal("15", ReadINIString("RepPack1", "ByColWidth1", Rpk))
+        Assert.Equal("3", ReadINIString("RepPack1", "CycleNumWhichTab2", Rpk))
+    End Sub
+
+    <Fact>
+    Public Sub ResetBetweenReportsPutsFontBackToTheBaseOneForPageAndExcel()
+        ResetReportParams(-1)
+        PrintFontSize(Nothing, "28")
+        GlobExcelFontName = Nothing
+        ResetReportParams(-1)
+        Assert.Equal(1, SizeActiveIndex)
+        Assert.Equal(1, FontActiveIndex)
+        Assert.Equal("Arial", GlobExcelFontName)
+        Assert.Equal(10.0F, globfont(FontActiveIndex, SizeActiveIndex, 1).Size)
+    End Sub
+End Class

@@ -1,0 +1,408 @@
+Imports System.IO
+
+''' <summary>
+''' The tool windows of the Modules and Toolbox menus: the Consolidator and its settings, Roll Over,
+''' Clone, Cleave, the Expected Life calculator and the Row Mapper, each on models and workbooks made in
+''' a temp folder.
+''' </summary>
+Public Class ToolTests
+
+    ''' <summary>Keeps closing the message boxes a job shows (under Mono a MessageBox is an open form).</summary>
+    Private Shared Function CloseMessageBoxes() As Timer
+        Dim Poll As New Timer With {.Interval = 200}
+        AddHandler Poll.Tick, Sub()
+                                  For Each Box As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name.Contains("MessageBox")).ToList()
+                                      Box.Close()
+                                  Next
+                              End Sub
+        Poll.Start()
+        Return Poll
+    End Function
+
+    ''' <summary>Writes a copy of the sample model with every cell times Factor as Folder\Name.</summary>
+    Private Shared Function MakeCompany(Folder As String, Name As String, Factor As Double) As String
+        Dim Inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
+        Dim FileName As String = Path.Combine(Folder, Name)
+        File.WriteAllLines(FileName, File.ReadAllLines(Path.Combine(ProgramPath, "Sample", "Data", "Sample.MTX")).Select(
+            Function(l)
+                If Not l.StartsWith("Cell=") Then Return l
+                Dim Parts() As String = l.Split("|"c)
+                Parts(2) = (Double.Parse(Parts(2), Inv) * Factor).ToString("R", Inv)
+                Return String.Join("|", Parts)
+            End Function))
+        Return FileName
+    End Function
+
+    ''' <summary>Cell (Row, Col) of a model file, read through a matrix of its own.</summary>
+    Private Shared Function CellOf(FileName As String, Row As Integer, Col As Integer) As Double
+        Dim h As Integer = CreateMatrix(1, 0, 0)
+        Dim v As Double
+        GetMatrix(h, FileName)
+        GetCell(h, v, Row, Col)
+        DestroyMatrix(h)
+        Return v
+    End Function
+
+    <Fact>
+    Public Sub ConsolidatorSumsTwoCompaniesIntoTheConsolidatedNode()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim Folder As String = NewTempFolder()
+        MakeCompany(Folder, "A.MTX", 1)
+        MakeCompany(Folder, "B.MTX", 2)
+        Dim Scl As String = Path.Combine(Folder, "Two.SCL")
+        Dim SavedDataPath As String = GlobDataPath
+        GlobDataPath = Folder & "\"
+        GlobConsolListFileName = ""
+        Dim Timer As Timer = CloseMessageBoxes()
+        Try
+            WhenShown(Of frmConsolidator)(Sub(f)
+                                              f.treeConsol.SelectedNode = f.treeConsol.Nodes(0)
+                                              For Each Item As ListViewItem In f.listViewMTXFiles.Items
+                                                  Item.Selected = True
+                                              Next
+                                              f.cmdMapInpMTXFile.PerformClick()
+                                              GlobConsolListFileName = Scl
+                                              f.SaveToolStripMenuItem.PerformClick()
+                                              f.cmdCalcConsol.PerformClick()
+                                              f.Close()
+                                          End Sub)
+            Dashboard.ConsolidatorToolStripMenuItem.PerformClick()
+            Assert.Equal("2", ReadINIString("Consol001.CON.MTX", "NumChildren", Scl))
+            Dim Consolidated As String = Path.Combine(Folder, "Consol001.CON.MTX")
+            Assert.Equal(CellOf(Path.Combine(Folder, "A.MTX"), 1, 1) * 3, CellOf(Consolidated, 1, 1))
+            Assert.Equal(CellOf(Path.Combine(Folder, "A.MTX"), 12, 30) * 3, CellOf(Consolidated, 12, 30))
+        Finally
+            Timer.Stop()
+            GlobDataPath = SavedDataPath
+            GlobConsolListFileName = ""
+            WindowsApplication1.My.MyProject.Forms.frmConsolidator = Nothing
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RollOverMovesTheModelOneYearOnAndArchivesTheOldYear()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim Folder As String = NewTempFolder()
+        Dim SavedArchivePath As String = GlobArchivePath
+        GlobArchivePath = Folder & "\"
+        Dim OldYear As Short = GlobCurrFiscalYear
+        Dim Before As Double
+        GetCell(hMatrixSales, Before, 1, 13)
+        Dim Timer As Timer = CloseMessageBoxes()
+        Try
+            WhenShown(Of frmRollOver)(Sub(f)
+                                          f.spinYears.Value = 1
+                                          f.cmdRollOver.PerformClick()
+                                      End Sub)
+            Dashboard.RolloverToolStripMenuItem.PerformClick()
+            Dim After As Double
+            GetCell(hMatrixSales, After, 1, 1)
+            Assert.Equal(OldYear + 1, GlobCurrFiscalYear)
+            Assert.Equal(Before, After)
+            Assert.True(File.Exists(Path.Combine(Folder, "Sample-Archive" & OldYear & ".MTX")))
+            Assert.Equal(Before, CellOf(Path.Combine(Folder, "Sample-Archive" & OldYear & ".MTX"), 1, 13))
+        Finally
+            Timer.Stop()
+            GlobArchivePath = SavedArchivePath
+            GlobCurrFiscalYear = OldYear
+            WindowsApplication1.My.MyProject.Forms.frmRollOver = Nothing
+            CloseDashboard()
+        End Try
+    End Sub
+    <Fact>
+    Public Sub CloneMakesANewModelWithTheSameRows()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim NewModel As String = "Clone" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim ModelsIni As String = File.ReadAllText(Path.Combine(ProgramPath, "models.ini"))
+        Dim Output As String = ""
+        Dim Blank As String = ""
+        Dim Timer As Timer = CloseMessageBoxes()
+        Try
+            WhenShown(Of frmCloneModel)(Sub(f)
+                                            f.comboModelToCopy.Text = "Sample"
+                                            f.txtNewModelName.Text = NewModel
+                                            f.cmdCreate.PerformClick()
+                                            Output = f.txtCloneOutput.Text
+                                            f.Close()
+                                        End Sub)
+            WindowsApplication1.My.MyProject.Forms.frmCloneModel.ShowDialog()
+            Assert.Equal("FinMod.SMD", ReadINIString(NewModel, "ControlFile", Path.Combine(ProgramPath, "models.ini")))
+            Blank = GetDataPath(NewModel, "Admin") & "Blank-" & NewModel & ".MTX"
+            Dim h As Integer = CreateMatrix(1, 0, 0)
+            GetMatrix(h, Blank)
+            Assert.Equal(GetMatrixMetrics(hMatrixSales, 1), GetMatrixMetrics(h, 1))
+            Assert.Equal("Net Income", GetAPIString(GetRowName(h, 12, 0)))
+            DestroyMatrix(h)
+        Finally
+            Timer.Stop()
+            WindowsApplication1.My.MyProject.Forms.frmCloneModel = Nothing
+            CloseDashboard()
+            File.WriteAllText(Path.Combine(ProgramPath, "models.ini"), ModelsIni)
+            If Directory.Exists(Path.Combine(ProgramPath, NewModel)) Then Directory.Delete(Path.Combine(ProgramPath, NewModel), True)
+            If File.Exists(Blank) Then File.Delete(Blank)
+        End Try
+    End Sub
+    <Fact>
+    Public Sub CleaveMakesANewModelFromTheRowsOfOneTab()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim NewModel As String = "Cleave" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim ModelsIni As String = File.ReadAllText(Path.Combine(ProgramPath, "models.ini"))
+        Dim TabList As String = Path.Combine(ProgramPath, "Sample", "Cobra.INI")
+        WriteINIString(TabList, "Overall", "NumTabs", "1")
+        WriteINIString(TabList, "Overall", "TabName1", "Summary")
+        Dim Blank As String = ""
+        Dim Timer As Timer = CloseMessageBoxes()
+        Try
+            WhenShown(Of frmCleaveModel)(Sub(f)
+                                             f.comboModelToCopy.Text = "Sample"
+                                             f.txtNewModelName.Text = NewModel
+                                             f.txtTabList.Text = TabList
+                                             f.cmdCreate.PerformClick()
+                                         End Sub)
+            WindowsApplication1.My.MyProject.Forms.frmCleaveModel.ShowDialog()
+            Assert.Equal("Cleaved", ReadINIString(NewModel, "ModelMtxType", Path.Combine(ProgramPath, "models.ini")))
+            Blank = GetDataPath(NewModel, "Admin") & "Blank-" & NewModel & ".MTX"
+            Dim h As Integer = CreateMatrix(1, 0, 0)
+            GetMatrix(h, Blank)
+            Dim Rows As New List(Of String)
+            For r As Integer = 1 To GetMatrixMetrics(h, 1)
+                Rows.Add(GetAPIString(GetRowName(h, r, 0)))
+            Next
+            DestroyMatrix(h)
+            ' The Summary tab's totals bring in the rows they are calculated from; the work rows stay behind.
+            Assert.Contains("Gross Margin", Rows)
+            Assert.Contains("Total Operating Expenses", Rows)
+            Assert.Contains("Sales - Services", Rows)
+            Assert.DoesNotContain("~WorkRow", Rows)
+            Assert.True(File.Exists(Path.Combine(ProgramPath, NewModel, NewModel & "-Projections.INP")))
+        Finally
+            Timer.Stop()
+            WindowsApplication1.My.MyProject.Forms.frmCleaveModel = Nothing
+            CloseDashboard()
+            File.WriteAllText(Path.Combine(ProgramPath, "models.ini"), ModelsIni)
+            File.Delete(TabList)
+            If Directory.Exists(Path.Combine(ProgramPath, NewModel)) Then Directory.Delete(Path.Combine(ProgramPath, NewModel), True)
+            If File.Exists(Blank) Then File.Delete(Blank)
+        End Try
+    End Sub
+    <Fact>
+    Public Sub ExpectedLifeIsComputedFromTheStartAndEndDatesInAWorkbook()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim Xlsx As String = Path.Combine(NewTempFolder(), "Customers.xlsx")
+        Using Book As New ClosedXML.Excel.XLWorkbook()
+            Dim Sheet = Book.AddWorksheet("Customers")
+            Sheet.Cell(1, 1).Value = "Started"
+            Sheet.Cell(1, 2).Value = "Ended"
+            Dim Dates(,) As String = {{"2020-01-01", ""}, {"2020-01-01", "2022-01-01"}, {"2021-01-01", ""}, {"2023-01-01", "2024-01-01"}}
+            For r As Integer = 0 To 3
+                Sheet.Cell(r + 2, 1).Value = Date.Parse(Dates(r, 0))
+                If Dates(r, 1) <> "" Then Sheet.Cell(r + 2, 2).Value = Date.Parse(Dates(r, 1))
+            Next
+            Book.SaveAs(Xlsx)
+        End Using
+        Dim Profile As String = GetUserProfileFile(GlobModelName, GlobUserName)
+        Dim SavedProfile As String = File.ReadAllText(Profile)
+        Dim Result As String = ""
+        Dim Timer As Timer = CloseMessageBoxes()
+        Try
+            WhenShown(Of frmCalcExpectedLife)(Sub(f)
+                                                  f.txtFileName.Text = Xlsx
+                                                  f.UpdateWorkSheetCombo(Xlsx)
+                                                  f.txtStartDateCol.Text = "1"
+                                                  f.txtTermDateCol.Text = "2"
+                                                  f.txtAsOfDate.Text = New Date(2025, 1, 1).ToShortDateString()
+                                                  f.cmdCalc.PerformClick()
+                                                  Result = f.lblResults.Text
+                                                  f.Close()
+                                              End Sub)
+            WindowsApplication1.My.MyProject.Forms.frmCalcExpectedLife.ShowDialog()
+            ' Surviving a year: 4/4, 3/4, 2/3, 2/2, 1/1, so 1 + .75 + .5 + .5 + .5 plus half a year.
+            Assert.Equal("Expected Life: " & Format(3.75, "##.00") & " years.", Result)
+            Dim Csv As String = Path.Combine(Path.GetDirectoryName(Xlsx), "ExpectedLife-Customers-Customers.CSV")
+            Assert.Contains("Expected Life,3.75", File.ReadAllLines(Csv))
+            Assert.Equal(Xlsx, ReadINIString("ExpLifeStickyStuff", "XLSXFileName", Profile))
+        Finally
+            Timer.Stop()
+            File.WriteAllText(Profile, SavedProfile)
+            WindowsApplication1.My.MyProject.Forms.frmCalcExpectedLife = Nothing
+            CloseDashboard()
+        End Try
+    End Sub
+    <Fact>
+    Public Sub RowMapperLoadsTheMappedLedgerLinesIntoTheModel()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim Folder As String = NewTempFolder()
+        Dim Csv As String = Path.Combine(Folder, "PL.csv")
+        File.WriteAllLines(Csv, {"~~,~Jan '26~,~Feb '26~,~TOTAL~", "~Ordinary Income/Expense~", "~Income~", "~Product A Sales~,~100.00~,~200.00~,~300.00~",
+                                 "~Consulting~,~50.00~,~60.00~,~110.00~", "~Total Income~,~150.00~,~260.00~,~410.00~"}.Select(Function(l) l.Replace("~", Chr(34))))
+        ' The sample's rows carry no classes; the mapper offers the rows of class ImportPL.
+        Dim Logic As String = Path.Combine(Folder, "Classes.XL")
+        File.WriteAllLines(Logic, File.ReadAllLines(Path.Combine(ProgramPath, "Sample", "Sample.XL")).Select(Function(l) If(l.StartsWith("~Sales - ".Replace("~", Chr(34))), l & " [ImportPL Revenue,Sales,]", l)))
+        AssociateLogicWithMatrix(hMatrixSales, Logic)
+        GlobPLImportFile = Csv
+        GlobBSImportFile = ""
+        GlobRowMapFileName = Path.Combine(Folder, "Ledger.SRM")
+        Dim Timer As Timer = CloseMessageBoxes()
+        Try
+            WhenShown(Of frmRowMapTool)(Sub(f)
+                                            f.TabControl1.SelectedIndex = 1
+                                            For Each Pair In {({"Product A Sales", "Sales - Product A"}), ({"Consulting", "Sales - Services"})}
+                                                f.listQBRowNames.ClearSelected()
+                                                f.listQBRowNames.SelectedItem = Pair(0)
+                                                f.TreeView1.SelectedNode = f.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = Pair(1))
+                                                f.cmdMap.PerformClick()
+                                            Next
+                                            f.SaveToolStripMenuItem.PerformClick()
+                                            f.TabControl1.SelectedIndex = 2
+                                            f.Close()
+                                        End Sub)
+            Dashboard.RowMapperToolStripMenuItem.PerformClick()
+            Assert.Equal("Sales - Services", ReadINIString("GLRowMapping", "MappedTo4", GlobRowMapFileName))
+            Dim Jan As Short = LookupColName(hMatrixSales, "Jan 2026")
+            Dim v As Double
+            GetCell(hMatrixSales, v, GetRowNum(hMatrixSales, "Sales - Product A"), Jan)
+            Assert.Equal(100.0, v)
+            GetCell(hMatrixSales, v, GetRowNum(hMatrixSales, "Sales - Product A"), Jan + 1)
+            Assert.Equal(200.0, v)
+            GetCell(hMatrixSales, v, GetRowNum(hMatrixSales, "Sales - Services"), Jan)
+            Assert.Equal(50.0, v)
+        Finally
+            Timer.Stop()
+            GlobPLImportFile = ""
+            GlobRowMapFileName = ""
+            WindowsApplication1.My.MyProject.Forms.frmRowMapTool = Nothing
+            CloseDashboard()
+        End Try
+    End Sub
+    <Fact>
+    Public Sub ConsolidationSettingsAveragesAddAnAverageNodeBesideTheSum()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim Folder As String = NewTempFolder()
+        MakeCompany(Folder, "A.MTX", 1)
+        MakeCompany(Folder, "B.MTX", 3)
+        Dim Scl As String = Path.Combine(Folder, "Avg.SCL")
+        File.WriteAllText(Scl, "[Level1]" & vbLf & "Parent1=Avg.CON.MTX" & vbLf & "NumParents=1" & vbLf & "[Avg.CON.MTX]" & vbLf & "NumChildren=2" & vbLf &
+                          "ChildName1=A.MTX" & vbLf & "ChildName2=B.MTX" & vbLf)
+        Dim Saved() As String = {GlobConsolPref, GlobConsolCountPref, GlobConsolListFileName}
+        Dim Profile As String = GetUserProfileFile(GlobModelName, GlobUserName)
+        Dim SavedProfile As String = File.ReadAllText(Profile)
+        Try
+            WhenShown(Of frmConsolSettings)(Sub(f)
+                                                f.checkCalcCountAvg.Checked = True
+                                                f.checkNonZeroOnly.Checked = False
+                                                f.txtDefaultConsolidationList.Text = Scl
+                                                f.cmdOK.PerformClick()
+                                            End Sub)
+            Dashboard.ConsolidationSettingsToolStripMenuItem.PerformClick()
+            Assert.Equal("Both", ReadINIString("ConsolWizard", "LastConsolPref", Profile))
+            Assert.Equal(Scl, ReadINIString("ConsolWizard", "LastConsolListUsed", Profile))
+            Assert.Equal(2S, DoConsolidateSCLFile(GlobConsolListFileName, Folder & "\", GlobConsolPref, 0, 0, GlobConsolCountPref, 0, "", ""))
+            Dim A As Double = CellOf(Path.Combine(Folder, "A.MTX"), 2, 5)
+            Assert.Equal(4 * A, CellOf(Path.Combine(Folder, "Avg.CON.MTX"), 2, 5))
+            Assert.Equal(2 * A, CellOf(Path.Combine(Folder, "Avg.AVG.MTX"), 2, 5))
+        Finally
+            GlobConsolPref = Saved(0)
+            GlobConsolCountPref = Saved(1)
+            GlobConsolListFileName = Saved(2)
+            File.WriteAllText(Profile, SavedProfile)
+            WindowsApplication1.My.MyProject.Forms.frmConsolSettings = Nothing
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ConsolidatorNestsNodesFourLevelsAtMostAndSumsEachLevel()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim Folder As String = NewTempFolder()
+        MakeCompany(Folder, "A.MTX", 1)
+        MakeCompany(Folder, "B.MTX", 2)
+        Dim Scl As String = Path.Combine(Folder, "Nested.SCL")
+        Dim SavedDataPath As String = GlobDataPath
+        GlobDataPath = Folder & "\"
+        GlobConsolListFileName = ""
+        Dim Depth As Integer = 0
+        Dim Timer As Timer = CloseMessageBoxes()
+        Try
+            WhenShown(Of frmConsolidator)(Sub(f)
+                                              Dim Root As TreeNode = f.treeConsol.Nodes(0)
+                                              Dim MapOnto = Sub(Target As TreeNode, FileName As String)
+                                                                f.treeConsol.SelectedNode = Target
+                                                                For Each Item As ListViewItem In f.listViewMTXFiles.Items
+                                                                    Item.Selected = (Item.Text = FileName)
+                                                                Next
+                                                                f.cmdMapInpMTXFile.PerformClick()
+                                                            End Sub
+                                              f.treeConsol.SelectedNode = Root
+                                              f.cmdInsert.PerformClick()
+                                              MapOnto(Root.Nodes(0), "A.MTX")
+                                              MapOnto(Root, "B.MTX")
+                                              ' An input company takes no nodes, and nodes stop at the fourth level below the root.
+                                              f.treeConsol.SelectedNode = Root.Nodes(0).Nodes(0)
+                                              f.cmdInsert.PerformClick()
+                                              Dim Node As TreeNode = Root.Nodes(0)
+                                              For i As Integer = 1 To 4
+                                                  f.treeConsol.SelectedNode = Node
+                                                  f.cmdInsert.PerformClick()
+                                                  If Node.LastNode IsNot Nothing AndAlso Node.LastNode.Text Like "ConsolNode*" Then Node = Node.LastNode
+                                              Next
+                                              Depth = Node.Level
+                                              Root.Nodes(0).LastNode.Remove()
+                                              GlobConsolListFileName = Scl
+                                              f.SaveToolStripMenuItem.PerformClick()
+                                              f.cmdCalcConsol.PerformClick()
+                                              f.Close()
+                                          End Sub)
+            Dashboard.ConsolidatorToolStripMenuItem.PerformClick()
+            Assert.Equal(4, Depth)
+            Assert.Equal("ConsolNode001.CON.MTX", ReadINIString("Level2", "Parent1", Scl))
+            Assert.Equal("1", ReadINIString("ConsolNode001.CON.MTX", "NumChildren", Scl))
+            Dim A As Double = CellOf(Path.Combine(Folder, "A.MTX"), 3, 20)
+            Assert.Equal(A, CellOf(Path.Combine(Folder, "ConsolNode001.CON.MTX"), 3, 20))
+            Assert.Equal(3 * A, CellOf(Path.Combine(Folder, "Consol001.CON.MTX"), 3, 20))
+        Finally
+            Timer.Stop()
+            GlobDataPath = SavedDataPath
+            GlobConsolListFileName = ""
+            WindowsApplication1.My.MyProject.Forms.frmConsolidator = Nothing
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FileAndFolderPartsComeApartWithEitherSeparator()
+        Assert.Equal("Sample-Archive2026", GetFileOnly("/data/models/Sample-Archive2026.MTX"))
+        Assert.Equal("Sample", GetFileOnly("C:\Models\Sample.MTX"))
+        Assert.Equal("Sample", GetFileOnly("Sample.MTX"))
+        Assert.Equal("/data/models/", GetPathOnly("/data/models/Book.xlsx"))
+        Assert.Equal("C:\Models\", GetPathOnly("C:\Models\Book.xlsx"))
+    End Sub
+
+    <Fact>
+    Public Sub RollOverOfNoYearsIsRefusedAndLeavesTheModel()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim OldYear As Short = GlobCurrFiscalYear
+        Dim Before As Double
+        GetCell(hMatrixSales, Before, 1, 1)
+        Dim Timer As Timer = CloseMessageBoxes()
+        Dim StillOpen As Boolean
+        Try
+            WhenShown(Of frmRollOver)(Sub(f)
+                                          f.spinYears.Value = 0
+                                          f.cmdRollOver.PerformClick()
+                                          StillOpen = f.Visible
+                                          f.Close()
+                                      End Sub)
+            Dashboard.RolloverToolStripMenuItem.PerformClick()
+            Dim After As Double
+            GetCell(hMatrixSales, After, 1, 1)
+            Assert.True(StillOpen)
+            Assert.Equal(OldYear, GlobCurrFiscalYear)
+            Assert.Equal(Before, After)
+        Finally
+            Timer.Stop()
+            WindowsApplication1.My.MyProject.Forms.frmRollOver = Nothing
+            CloseDashboard()
+        End Try
+    End Sub
+End Class
