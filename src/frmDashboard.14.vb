@@ -467,11 +467,12 @@ Exit_GraphInRPK:
     End Sub
 
     ''' <summary>
-    ''' Same sequence as the current-year button, with the next-year budget type.
+    ''' Same sequence as the current-year button, with the next-year budget type, set after
+    ''' cmdBudget_Click because that resets it to the current year.
     ''' </summary>
     Private Sub cmdBudTypeNY_Click(sender As Object, e As EventArgs) Handles cmdBudTypeNY.Click
-        GlobBudType = "NY"
         If GlobActProjBud <> "Bud" Then cmdBudget_Click(sender, e)
+        GlobBudType = "NY"
 
         ResetActProjBudButtons()
         ResetColSelection(False)

@@ -88,7 +88,7 @@ Partial Public Class frmDashboard
     Private Sub lblHistBudProj_Click(sender As Object, e As EventArgs) Handles lblHistBudProj.Click
 
         SetDoingLikesOnly(False)
-        ' Same backward wrap over three views: 3 -> 2 -> 1 -> 3. Starting at 1 gives 3 (Proj).
+        ' Same backward wrap over three views: 3 -> 2 -> 1 -> 3. Starting at 1 gives 3 (Bud).
         CycleNumHistBudProj = CycleNumHistBudProj - 1
         If CycleNumHistBudProj < 1 Then CycleNumHistBudProj = 3
         Timer2.Enabled = False
@@ -121,7 +121,7 @@ Partial Public Class frmDashboard
                     GlobDoingOldForecast = False
                     GlobNumOldForecastCols = 0
                 End If
-            Case 2
+            Case 3
                 GlobActProjBud = "Bud"		'These are code that is used within the tab.
                 GlobChartingMovAvg = False       'must be first
                 GlobBudType = "CY" ' default is current budget, so rows will be  named Act-P or similar
@@ -129,7 +129,7 @@ Partial Public Class frmDashboard
                     GlobSmallMediumLarge = "Medium"		'Reset to unlock oldest forecast
                     GlobDoingOldForecast = False
                 End If
-            Case 3
+            Case 2
                 GlobActProjBud = "Proj"	'Projections ACTPROJ
                 ' Save the refresh flag before forcing it off, so that case 1 can restore it
                 ' later. Projections always uses "AutoCalc", whatever the refresh setting was.
@@ -139,7 +139,7 @@ Partial Public Class frmDashboard
                 SetMatrixVar(hMatrixSales, "AutoCalc", GlobAutoCalc)
         End Select
 
-        ' Label example: counter 2 with "Bud" shows "2. " followed by the long name that
+        ' Label example: counter 3 with "Bud" shows "3. " followed by the long name that
         ' GetLongColumnType returns for "Bud".
         lblHistBudProj.Text = Format(CycleNumHistBudProj, "") & ". " & GetLongColumnType(GlobActProjBud)
 

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 
 ''' <summary>
 ''' The Automator (frmAutomation): write, save, reopen, search and run a script (.RCL) on the sample model, with the
@@ -32,22 +31,9 @@ Public Class AutomatorTests
 
     ''' <summary>Clicks the Run icon (a picture box) and returns the run output.</summary>
     Private Shared Function RunScript(Automator As frmAutomation) As String
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Automator.imgRun, {EventArgs.Empty})
+        ClickOn(Automator.imgRun)
         Return Automator.txtRCLOutput.Text
     End Function
-
-    ''' <summary>Answers the next message box (Mono's MessageBoxForm) with the button captioned Answer; its text goes to Seen.</summary>
-    Private Shared Sub AnswerMessageBox(Answer As String, Seen As List(Of String))
-        Dim Poll As New Timer With {.Interval = 100}
-        AddHandler Poll.Tick, Sub()
-                                  Dim Box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible)
-                                  If Box Is Nothing Then Exit Sub
-                                  Poll.Stop()
-                                  Seen.Add(CStr(Box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Box)))
-                                  Box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = Answer).PerformClick()
-                              End Sub
-        Poll.Start()
-    End Sub
 
     Private Shared Function CellValue(RowName As String, Col As Integer) As Double
         Dim Value As Double
@@ -210,10 +196,10 @@ Public Class AutomatorTests
             Dim Automator As frmAutomation = OpenAutomator(Path.Combine(NewTempFolder(), "Bad.RCL"),
                 "Display a" & vbCrLf & "Frobnicate 1" & vbCrLf & "Display b" & vbCrLf & "<x> = Frobnicate 1" & vbCrLf & "Display c")
             Dim Seen As New List(Of String)
-            AnswerMessageBox("OK", Seen)
+            AnswerDialog("OK", "", "MessageBoxForm", Seen)
             Dim Stopper As New Timer With {.Interval = 200}
             AddHandler Stopper.Tick, Sub()
-                                         If Seen.Count = 1 Then Stopper.Stop() : AnswerMessageBox("No", Seen)
+                                         If Seen.Count = 1 Then Stopper.Stop() : AnswerDialog("No", "", "MessageBoxForm", Seen)
                                      End Sub
             Stopper.Start()
             Dim Output As String = RunScript(Automator)

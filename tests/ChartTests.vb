@@ -4,21 +4,10 @@ Imports System.Windows.Forms.DataVisualization.Charting
 
 ''' <summary>The main window's charts: stepping rows, Auto Graph On, compare, dual scale, moving average, lock scale, views, Copy Graph, clicks.</summary>
 Public Class ChartTests
-    ''' <summary>Clicks a control as the user does, through its Click handlers.</summary>
-    Private Sub ClickOn(Target As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, {EventArgs.Empty})
-    End Sub
-
     ''' <summary>Presses the left mouse button on the chart at X, Y.</summary>
     Private Sub MouseDownOn(Chart As Chart, X As Integer, Y As Integer)
         GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Chart, {New MouseEventArgs(MouseButtons.Left, 1, X, Y, 0)})
     End Sub
-
-    ''' <summary>Opens the main window as a fresh start does, in Actuals (an earlier test may have left Projections on).</summary>
-    Private Function OpenInActuals() As frmDashboard
-        GlobActProjBud = "Act"
-        Return OpenDashboard()
-    End Function
 
     Private Function FocusRowNow() As Short
         Dim Row, Col As Short
@@ -42,7 +31,7 @@ Public Class ChartTests
 
     <Fact>
     Public Sub StepButtonsRedrawTheChartWithTheNextRowsValues()
-        Dim Dashboard As frmDashboard = OpenInActuals()
+        Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             Dim FirstRow As Short = FocusRowNow()
             ClickOn(Dashboard.pictRight)
@@ -61,7 +50,7 @@ Public Class ChartTests
 
     <Fact>
     Public Sub AutoGraphOnRedrawsTheChartWhereTheGridFocusMovesAndIsKeptForTheNextStart()
-        Dim Dashboard As frmDashboard = OpenInActuals()
+        Dim Dashboard As frmDashboard = OpenDashboard()
         Dim Profile As String = GetUserProfileFile(GlobModelName, GlobUserName)
         Dim Saved As Byte() = File.ReadAllBytes(Profile)
         Try
@@ -78,7 +67,7 @@ Public Class ChartTests
             AssertSeriesIsRow(Dashboard.dvchart.Series("Series1"), Row)
             CloseDashboard()
             GlobAutoGraphRefresh = False
-            Dashboard = OpenInActuals()
+            Dashboard = OpenDashboard()
             Assert.True(Dashboard.Timer2.Enabled)
         Finally
             File.WriteAllBytes(Profile, Saved)
@@ -89,7 +78,7 @@ Public Class ChartTests
 
     <Fact>
     Public Sub CompareChartsTheNextRowAgainstTheAnchorRow()
-        Dim Dashboard As frmDashboard = OpenInActuals()
+        Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             Dim AnchorRow As Short = FocusRowNow()
             ClickOn(Dashboard.pictCompare)
@@ -109,7 +98,7 @@ Public Class ChartTests
 
     <Fact>
     Public Sub DualScalePutsTheAnchorRowOnTheSecondaryAxis()
-        Dim Dashboard As frmDashboard = OpenInActuals()
+        Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             ClickOn(Dashboard.pictCompare)
             ClickOn(Dashboard.pictGraphScale)
@@ -128,7 +117,7 @@ Public Class ChartTests
 
     <Fact>
     Public Sub MovingAverageAddsTheRowsRollingAverageColumnsAsALine()
-        Dim Dashboard As frmDashboard = OpenInActuals()
+        Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             ' The rolling-average block follows the month, budget month, YTD and budget YTD blocks.
             Dim FirstAvgCol As Short = GetNumMonths(GlobModelName) + GetBudMonths(GlobModelName) + GetYTDMonths(GlobModelName) + GetBudYTDMonths(GlobModelName) + 1
@@ -156,7 +145,7 @@ Public Class ChartTests
 
     <Fact>
     Public Sub LockScaleKeepsTheAxisWhileSteppingToSmallerRows()
-        Dim Dashboard As frmDashboard = OpenInActuals()
+        Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             Dim YAxis As Axis = Dashboard.dvchart.ChartAreas("ChartArea1").AxisY
             Dim LockedMax As Double = YAxis.Maximum
@@ -173,7 +162,7 @@ Public Class ChartTests
 
     <Fact>
     Public Sub QuartersAndYearsChartTheRowOverTheirColumns()
-        Dim Dashboard As frmDashboard = OpenInActuals()
+        Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             Dim Row As Short = FocusRowNow()
             ClickOn(Dashboard.cmdQuarters)
@@ -189,7 +178,7 @@ Public Class ChartTests
 
     <Fact>
     Public Sub CopyGraphPutsThePictureOnTheClipboard()
-        Dim Dashboard As frmDashboard = OpenInActuals()
+        Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             Clipboard.Clear()
             Dashboard.CopyGraphToolStripMenuItem.PerformClick()
@@ -201,7 +190,7 @@ Public Class ChartTests
 
     <Fact>
     Public Sub ClickingABarMovesTheGridToItsColumnAndTheBackgroundChartsTheFocusRow()
-        Dim Dashboard As frmDashboard = OpenInActuals()
+        Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             Dim Chart As Chart = Dashboard.dvchart
             Dim Y As Integer = Chart.Height * 3 \ 4
@@ -222,7 +211,7 @@ Public Class ChartTests
 
     <Fact>
     Public Sub InBoomerModeTheChartBackgroundStepsBackOnTheLeftHalfAndOnOnTheRight()
-        Dim Dashboard As frmDashboard = OpenInActuals()
+        Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             GlobDoingBoomerMode = True
             Dim FirstRow As Short = FocusRowNow()
@@ -240,7 +229,7 @@ Public Class ChartTests
 
     <Fact>
     Public Sub FocusChartLeavesMissingValuesEmptyAndColoursProjectedAndBudgetColumns()
-        Dim Dashboard As frmDashboard = OpenInActuals()
+        Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             Dim Row As Short = FocusRowNow()
             PutCell(hMatrixSales, NAConst(), Row, GlobSelectColArray(2))
@@ -262,14 +251,13 @@ Public Class ChartTests
             Assert.Equal(GlobBudColor, Bars.Color)
             Assert.All(Bars.Points.Cast(Of DataPoint)(), Sub(p) Assert.Equal(Color.Empty, p.Color))
         Finally
-            GlobActProjBud = "Act"
             CloseDashboard()
         End Try
     End Sub
 
     <Fact>
     Public Sub LagAdvancesTheFocusRowOnTheCompareChartAndInRSquared()
-        Dim Dashboard As frmDashboard = OpenInActuals()
+        Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             ClickOn(Dashboard.pictCompare)
             Dashboard.spinLagPeriods.Value = 2

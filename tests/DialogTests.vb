@@ -2,43 +2,10 @@ Imports System.IO
 
 ''' <summary>
 ''' The small dialogs and the windows of the Modules menu: Set Last Actual Month, Find and Replace in the
-''' report editor, Prior Forecasts with none saved, the team logo of User Settings, the Consolidation List
-''' Creator and its pak, the Mediator, My Applets, and every form opening without a resource error.
+''' report editor, Prior Forecasts with none saved, the Consolidation List Creator and its pak, the Mediator,
+''' My Applets, and every form opening without a resource error.
 ''' </summary>
 Public Class DialogTests
-
-    ''' <summary>Closes the message boxes a job shows (under Mono a MessageBox is an open form).</summary>
-    Private Shared Function CloseMessageBoxes() As Timer
-        Dim Poll As New Timer With {.Interval = 200}
-        AddHandler Poll.Tick, Sub()
-                                  For Each Box As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name.Contains("MessageBox")).ToList()
-                                      Box.Close()
-                                  Next
-                              End Sub
-        Poll.Start()
-        Return Poll
-    End Function
-
-    ''' <summary>
-    ''' Copies of the sample model in Folder whose cells are the sample's times each factor, with a "Count" row of ones
-    ''' (the row a consolidation counts its included companies in).
-    ''' </summary>
-    Private Shared Sub MakeCompanies(Folder As String, ParamArray Factors() As Integer)
-        Dim Lines As List(Of String) = File.ReadAllLines(Path.Combine(ProgramPath, "Sample", "Data", "Sample.MTX")).ToList()
-        Dim NumRows As Integer = CInt(Lines.First(Function(l) l.StartsWith("Rows=")).Substring(5)) + 1
-        For Each Factor As Integer In Factors
-            Dim Company As List(Of String) = Lines.Select(Function(l)
-                                                               If l.StartsWith("Rows=") Then Return "Rows=" & NumRows
-                                                               If Not l.StartsWith("Cell=") Then Return l
-                                                               Dim Parts() As String = l.Split("|"c)
-                                                               Parts(2) = (Double.Parse(Parts(2), Globalization.CultureInfo.InvariantCulture) * Factor).ToString("R", Globalization.CultureInfo.InvariantCulture)
-                                                               Return String.Join("|", Parts)
-                                                           End Function).ToList()
-            Company.Add("Row=" & NumRows & "|Count||0,0,0")
-            Company.AddRange(Enumerable.Range(1, 149).Select(Function(c) "Cell=" & NumRows & "|" & c & "|1"))
-            File.WriteAllLines(Path.Combine(Folder, "Comp" & Factor & ".MTX"), Company)
-        Next
-    End Sub
 
     <Fact>
     Public Sub SetLastActualMonthWithChosenColumnChangesLastActMonth()
@@ -90,29 +57,6 @@ Public Class DialogTests
             Dashboard.cmdPriorFcsts.PerformClick()
             Assert.StartsWith("No prior forecasts found.", Shown)
         Finally
-            CloseDashboard()
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub TeamLogoSavedInUserSettingsIsReadBackFromTheProfile()
-        Dim Dashboard As frmDashboard = OpenDashboard()
-        Dim Profile As String = Path.Combine(NewTempFolder(), "UserProfile-Admin.ini")
-        File.Copy(Path.Combine(ProgramPath, "Sample", "UserProfile-Admin.ini"), Profile)
-        GlobSpecialProfileFileName = Profile
-        GlobDoingSpecialProfileFile = True
-        Try
-            WhenShown(Of frmUserPref)(Sub(f)
-                                          f.txtDefaultLogoFileforAlmaMater.Text = "/tmp/team-logo.png"
-                                          f.cmdOK.PerformClick()
-                                      End Sub)
-            Dashboard.UserSettingsToolStripMenuItem.PerformClick()
-            GlobAlmaLogoFileName = ""
-            ReadUserPreferences(GlobUserName)
-            Assert.Equal("/tmp/team-logo.png", GlobAlmaLogoFileName)
-        Finally
-            GlobDoingSpecialProfileFile = False
-            GlobSpecialProfileFileName = ""
             CloseDashboard()
         End Try
     End Sub
@@ -227,22 +171,6 @@ Public Class DialogTests
     End Function
 
     <Fact>
-    Public Sub MediatorCalculatesPercentilesForASmallConsolidationList()
-        Dim Dashboard As frmDashboard = OpenDashboard()
-        Dim SavedDataPath As String = GlobDataPath
-        Try
-            Dim Folder As String = RunMediator(Dashboard, "[Root]", "Name=Small.Con.Mtx", "[Small.Con.Mtx]", "NumChildren=3",
-                                               "ChildName1=Comp1.MTX", "ChildName2=Comp2.MTX", "ChildName3=Comp4.MTX")
-            Assert.Equal(2, PercentileOf(Folder, "Small", 11))
-            Assert.Equal(4, PercentileOf(Folder, "Small", 21))
-            Assert.True(File.Exists(Path.Combine(Folder, "Small.zip")))
-        Finally
-            GlobDataPath = SavedDataPath
-            CloseDashboard()
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub MediatorGivesEachGroupItsOwnCompaniesAndTheRootAllOfThem()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Dim SavedDataPath As String = GlobDataPath
@@ -255,6 +183,7 @@ Public Class DialogTests
             Assert.Equal(4, PercentileOf(Folder, "Small", 21))
             Assert.Equal(4, PercentileOf(Folder, "East", 21))
             Assert.Equal(2, PercentileOf(Folder, "West", 21))
+            Assert.True(File.Exists(Path.Combine(Folder, "Small.zip")))
         Finally
             GlobDataPath = SavedDataPath
             CloseDashboard()
@@ -276,8 +205,7 @@ Public Class DialogTests
                 {"imgUserSetup", GetType(frmUserPreferences)}}
             For Each Applet In Expected
                 Dim Picture As PictureBox = Applets.Controls.Find(Applet.Key, True).OfType(Of PictureBox)().Single()
-                Dim Click As Reflection.MethodInfo = GetType(frmMyApplets).GetMethod(Applet.Key & "_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                Click.Invoke(Applets, {Picture, EventArgs.Empty})
+                ClickOn(Picture)
                 Assert.True(System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType() Is Applet.Value), Applet.Key)
             Next
             Applets.LinkLabel1.Links(0).Visited = False

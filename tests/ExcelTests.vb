@@ -2,8 +2,7 @@ Imports ClosedXML.Excel
 
 ''' <summary>
 ''' The jobs that go through workbooks (the Excel stand-in) and Scripting.FileSystemObject: File › Export to Excel,
-''' the Excel template and File › Import Data, the Expected Life Calculator and the Row Mapper's G/L import, on a
-''' copy of the sample model.
+''' the Excel template and File › Import Data, and the Expected Life Calculator, on a copy of the sample model.
 ''' </summary>
 Public Class ExcelTests
 
@@ -22,50 +21,19 @@ Public Class ExcelTests
                                                  f.txtWorksheet.Text = ""
                                                  f.comboImportTimeperiod.Text = TimePeriod
                                                  f.checkAddNote.Checked = AddNotes
-                                                 CloseMessageBoxWhenShown()
+                                                 AnswerDialog("OK", "", "MessageBoxForm")
                                                  f.cmdImport.PerformClick()
                                              End Sub)
         Dashboard.ImportDataToolStripMenuItem.PerformClick()
     End Sub
-
-    ' Closes the next MessageBox (Mono shows it as a form of its own) once it is up.
-    Private Sub CloseMessageBoxWhenShown()
-        Dim Poll As New Timer With {.Interval = 100}
-        AddHandler Poll.Tick, Sub()
-                                  Dim Box As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" And f.Visible)
-                                  If Box IsNot Nothing Then
-                                      Poll.Stop()
-                                      Box.Close()
-                                  End If
-                              End Sub
-        Poll.Start()
-    End Sub
-
-    ' Answers the next file dialog: Mono shows it as a form with a file-name box and an Open/Save button. The
-    ' elapsed-time message that follows is closed too.
-    Private Sub AnswerFileDialog(FileName As String, ButtonText As String)
-        Dim Poll As New Timer With {.Interval = 100}
-        AddHandler Poll.Tick, Sub()
-                                  Dim Dlg As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" And f.Visible)
-                                  If Dlg Is Nothing Then Return
-                                  Poll.Stop()
-                                  AllControls(Dlg).OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) And c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
-                                  CloseMessageBoxWhenShown()
-                                  AllControls(Dlg).OfType(Of Button)().First(Function(b) b.Text = ButtonText).PerformClick()
-                              End Sub
-        Poll.Start()
-    End Sub
-
-    Private Function AllControls(Parent As Control) As IEnumerable(Of Control)
-        Return Parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
-    End Function
 
     <Fact>
     Public Sub ExportToExcelWritesTheGridsValues()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Dim FileName As String = Path.Combine(NewTempFolder(), "view.xlsx")
         Try
-            AnswerFileDialog(FileName, "Save")
+            AnswerDialog("Save", FileName)
+            AnswerDialog("OK", "", "MessageBoxForm")
             Dashboard.ExportToExcelToolStripMenuItem.PerformClick()
 
             Dim Grid As DataGridView = Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First()
@@ -237,12 +205,13 @@ Public Class ExcelTests
             End Using
             Dim Calc As New frmCalcExpectedLife
             Calc.Show()
-            AnswerFileDialog(Workbook, "Open")
+            AnswerDialog("Open", Workbook)
             Calc.Button1.PerformClick()
             Assert.Equal("Customers", Calc.comboWorkSheet.Text)
             Calc.txtStartDateCol.Text = "2"
             Calc.txtTermDateCol.Text = "3"
             Calc.txtAsOfDate.Text = "12/31/2026"
+            AnswerDialog("OK", "", "MessageBoxForm")
             Calc.cmdCalc.PerformClick()
 
             Assert.Equal("Expected Life: 2.00 years.", Calc.lblResults.Text)
@@ -251,53 +220,4 @@ Public Class ExcelTests
             CloseDashboard()
         End Try
     End Sub
-
-    ' Row Mapper › Load Data with QuickBooks: DoBatchRunQBImport reads a P&L workbook through a row map.
-    <Fact>
-    Public Sub GeneralLedgerWorkbookLoadsThroughTheRowMap()
-        Dim Dashboard As frmDashboard = OpenDashboard()
-        Dim Folder As String = NewTempFolder()
-        Try
-            Dim Logic As String = Path.Combine(Folder, "Classes.XL")
-            File.WriteAllLines(Logic, File.ReadAllLines(Path.Combine(ProgramPath, "Sample", "Sample.XL")).Select(Function(l) If(l = """Sales - Services""" Or l = """Rent""" Or l = """Marketing""", l & " [ImportPL]", l)))
-            AssociateLogicWithMatrix(hMatrixSales, Logic)
-            Dim Ledger As String = Path.Combine(Folder, "PL.xlsx")
-            Using Book As New XLWorkbook()
-                Dim Sheet = Book.Worksheets.Add("Sheet1")
-                Sheet.Cell(1, 1).Value = "Profit & Loss"
-                Sheet.Cell(3, 2).Value = "Jan 2026"
-                Sheet.Cell(3, 3).Value = "Feb 2026"
-                Sheet.Cell(3, 4).Value = "TOTAL"
-                Sheet.Cell(4, 1).Value = "Expenses"
-                Sheet.Cell(5, 1).Value = "Office Rent"
-                Sheet.Cell(5, 2).Value = 100
-                Sheet.Cell(5, 3).Value = 200
-                Sheet.Cell(5, 4).Value = 300
-                Sheet.Cell(6, 1).Value = "Ads"
-                Sheet.Cell(6, 3).Value = 20
-                Sheet.Cell(7, 1).Value = "Total Expenses"
-                Sheet.Cell(7, 2).Value = 100
-                Book.SaveAs(Ledger)
-            End Using
-            Dim RowMap As String = Path.Combine(Folder, "Map.SRM")
-            File.WriteAllText(RowMap, "[GLRowMapping]" & vbLf & "NumItems=2" & vbLf & "LastPLItem=2" & vbLf & "GLLine1=Office Rent" & vbLf & "MappedTo1=Rent" & vbLf & "GLLine2=Ads" & vbLf & "MappedTo2=Marketing" & vbLf)
-            Dim Status As New TextBox
-
-            GlobDefineImport = "QB"
-            Dim Errors As Short = DoBatchRunQBImport(hMatrixSales, RowMap, "PL", Ledger, "", Status, "", "", "")
-
-            Assert.Equal({100.0, 200.0, 0.0, 20.0}, {CellAt("Rent", "Jan 2026"), CellAt("Rent", "Feb 2026"), CellAt("Marketing", "Jan 2026"), CellAt("Marketing", "Feb 2026")})
-            ' The ImportPL rows are cleared in the months the ledger holds; other months and rows stay.
-            Assert.Equal(0, CellAt("Sales - Services", "Jan 2026"))
-            Assert.NotEqual(0, CellAt("Sales - Services", "Mar 2026"))
-            Assert.NotEqual(0, CellAt("Sales - Product A", "Jan 2026"))
-            ' The total line is not in the map: it is reported and counted.
-            Assert.Equal(1, Errors)
-            Assert.Contains("Unmapped rows:", Status.Text)
-            Assert.Contains("Total Expenses", Status.Text)
-        Finally
-            CloseDashboard()
-        End Try
-    End Sub
-
 End Class

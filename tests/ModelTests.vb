@@ -11,40 +11,6 @@ Public Class ModelTests
     Private Const SalesA As Short = 1, Rent As Short = 8, Marketing As Short = 9, NetIncome As Short = 12
     Private Const LastHist As Short = 34, FirstProj As Short = 35, LastProj As Short = 48
 
-    ' Under Mono a file dialog and a message box are forms of their own: answers the next one that shows.
-    Private Shared Sub WhenFormShown(IsIt As Func(Of Form, Boolean), Answer As Action(Of Form))
-        Dim Poll As New Timer With {.Interval = 100}
-        AddHandler Poll.Tick, Sub()
-                                  Dim Shown As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso IsIt(f))
-                                  If Shown IsNot Nothing Then
-                                      Poll.Stop()
-                                      Answer(Shown)
-                                  End If
-                              End Sub
-        Poll.Start()
-    End Sub
-
-    Private Shared Sub WhenFileDialogShown(FileName As String)
-        WhenFormShown(Function(f) f.GetType().Name = "DialogForm",
-                      Sub(f)
-                          f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
-                          f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" Or b.Text = "Open").PerformClick()
-                      End Sub)
-    End Sub
-
-    Private Shared Sub WhenMessageShown(ButtonText As String)
-        WhenFormShown(Function(f) f.GetType().Name = "MessageBoxForm",
-                      Sub(f) f.Controls.OfType(Of Button)().First(Function(b) b.Text = ButtonText).PerformClick())
-    End Sub
-
-    ''' <summary>Starts the main window again (the program's default instance), as a restart does.</summary>
-    Private Shared Function ShowDashboard() As frmDashboard
-        Dim Dashboard As frmDashboard = WindowsApplication1.My.MyProject.Forms.frmDashboard
-        Dashboard.Show()
-        Application.DoEvents()
-        Return Dashboard
-    End Function
-
     Private Shared Function Cell(Row As Short, Col As Short) As Double
         Dim Value As Double
         GetCell(hMatrixSales, Value, Row, Col)
@@ -89,7 +55,7 @@ Public Class ModelTests
             Dim Second As String = Path.Combine(NewTempFolder(), "Second.MTX")
             File.Copy(Path.Combine(ProgramPath, "Sample", "Data", "Sample.MTX"), Second)
             Dim Before As Double(,) = AllCells()
-            WhenFileDialogShown(Second)
+            AnswerDialog("Open", Second)
             Dashboard.AddMatrixFileToolStripMenuItem.PerformClick()
             Dim After As Double(,) = AllCells()
             For r As Integer = 1 To NetIncome
@@ -107,8 +73,8 @@ Public Class ModelTests
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             Dim CSVFile As String = Path.Combine(NewTempFolder(), "Grid.CSV")
-            WhenFileDialogShown(CSVFile)
-            WhenMessageShown("OK")
+            AnswerDialog("Save", CSVFile)
+            AnswerDialog("OK", "", "MessageBoxForm")
             Dashboard.ExportToCSVToolStripMenuItem.PerformClick()
             Dim Grid As DataGridView = Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First()
             Dim Cols As List(Of Short) = Grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) LookupColName(hMatrixSales, c.HeaderText)).ToList()
@@ -178,7 +144,7 @@ Public Class ModelTests
             Dim First As String = FMFileName
             Dim Other As String = Path.Combine(NewTempFolder(), "Other.MTX")
             File.Copy(First, Other)
-            WhenFileDialogShown(Other)
+            AnswerDialog("Open", Other)
             Dashboard.OpenCompanyToolStripMenuItem.PerformClick()
             CloseDashboard()
             FMFileName = ""
@@ -227,7 +193,7 @@ Public Class ModelTests
                                             f.txtCompany.Text = "Acme Widgets"
                                             f.cmdCreate.PerformClick()
                                         End Sub)
-            WhenFileDialogShown(NewFile)
+            AnswerDialog("Save", NewFile)
             Dashboard.NewCompanyToolStripMenuItem.PerformClick()
             Assert.Equal({"Sample"}, Models)
             Assert.Equal(NewFile, FMFileName)

@@ -36,34 +36,6 @@ Public Class ReportsTests
         Return Rpk
     End Function
 
-    ''' <summary>Answers the next framework dialog of the kind (print, save file, message box): types FileName where given, then presses Button.</summary>
-    Private Sub AnswerDialog(Button As String, Optional FileName As String = "", Optional Kind As String = "DialogForm")
-        Dim Poll As New Timer With {.Interval = 100}
-        AddHandler Poll.Tick, Sub()
-                                  Dim Dlg As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = Kind AndAlso f.Visible)
-                                  If Dlg Is Nothing Then Return
-                                  Poll.Stop()
-                                  Dim All As List(Of Control) = AllControls(Dlg)
-                                  If FileName <> "" Then All.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
-                                  All.OfType(Of Button)().First(Function(b) b.Text = Button).PerformClick()
-                              End Sub
-        Poll.Start()
-    End Sub
-
-    Private Function AllControls(Parent As Control) As List(Of Control)
-        Dim Found As New List(Of Control)
-        For Each Child As Control In Parent.Controls
-            Found.Add(Child)
-            Found.AddRange(AllControls(Child))
-        Next
-        Return Found
-    End Function
-
-    ''' <summary>Clicks a control as the user does, through its Click handlers.</summary>
-    Private Sub ClickOn(Target As Control)
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {EventArgs.Empty})
-    End Sub
-
     ''' <summary>Draws the form's document through a preview controller and counts the dark pixels of its first page.</summary>
     Private Function InkOnFirstPage(Doc As PrintDocument) As Integer
         Dim Preview As New PreviewPrintController

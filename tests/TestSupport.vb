@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Reflection
 
 ''' <summary>
 ''' What the tests share: a copy of the shipped sample model in a temp folder, the main window opened on it
@@ -22,21 +23,63 @@ Friend Module TestSupport
         Return ModelFile
     End Function
 
+    ''' <summary>
+    ''' Copies of the sample model in Folder whose cells are the sample's times each factor, with a "Count" row of ones
+    ''' (the row a consolidation counts its included companies in).
+    ''' </summary>
+    Friend Sub MakeCompanies(Folder As String, ParamArray Factors() As Integer)
+        Dim Lines As List(Of String) = File.ReadAllLines(Path.Combine(ProgramPath, "Sample", "Data", "Sample.MTX")).ToList()
+        Dim NumRows As Integer = CInt(Lines.First(Function(l) l.StartsWith("Rows=")).Substring(5)) + 1
+        For Each Factor As Integer In Factors
+            Dim Company As List(Of String) = Lines.Select(Function(l)
+                                                               If l.StartsWith("Rows=") Then Return "Rows=" & NumRows
+                                                               If Not l.StartsWith("Cell=") Then Return l
+                                                               Dim Parts() As String = l.Split("|"c)
+                                                               Parts(2) = (Double.Parse(Parts(2), Globalization.CultureInfo.InvariantCulture) * Factor).ToString("R", Globalization.CultureInfo.InvariantCulture)
+                                                               Return String.Join("|", Parts)
+                                                           End Function).ToList()
+            Company.Add("Row=" & NumRows & "|Count||0,0,0")
+            Company.AddRange(Enumerable.Range(1, 149).Select(Function(c) "Cell=" & NumRows & "|" & c & "|1"))
+            File.WriteAllLines(Path.Combine(Folder, "Comp" & Factor & ".MTX"), Company)
+        Next
+    End Sub
+
     ''' <summary>Opens the main window (the program's own default instance) on a fresh copy of the sample model.</summary>
     Friend Function OpenDashboard() As frmDashboard
         CopySampleModel()
+        Return ShowDashboard()
+    End Function
+
+    ''' <summary>Starts the main window (the program's default instance) on the most recent file, as a start or restart does.</summary>
+    Friend Function ShowDashboard() As frmDashboard
         Dim Dashboard As frmDashboard = WindowsApplication1.My.MyProject.Forms.frmDashboard
         Dashboard.Show()
         System.Windows.Forms.Application.DoEvents()
         Return Dashboard
     End Function
 
-    ''' <summary>Closes the main window and forgets its default instance.</summary>
+    ''' <summary>
+    ''' Puts the main window back in Actuals with its own Actuals button (where a fresh start finds it), then closes
+    ''' every window and forgets the main window's default instance.
+    ''' </summary>
     Friend Sub CloseDashboard()
+        Dim Dashboard As frmDashboard = System.Windows.Forms.Application.OpenForms.OfType(Of frmDashboard)().FirstOrDefault()
+        If Dashboard IsNot Nothing AndAlso GlobActProjBud <> "Act" Then Dashboard.cmdActuals.PerformClick()
         For Each OpenForm As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
             OpenForm.Dispose()
         Next
-        WindowsApplication1.My.MyProject.Forms.frmDashboard = Nothing
+        ' The default instances of the windows the job showed (closed dialogs stay undisposed) go too, and their
+        ' finalizers run now: under Mono a form finalized at process exit fails in GDI+.
+        Dim DefaultForms As Object = WindowsApplication1.My.MyProject.Forms
+        For Each Field As FieldInfo In DefaultForms.GetType().GetFields(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
+            Dim Instance As Form = TryCast(Field.GetValue(DefaultForms), Form)
+            If Instance IsNot Nothing Then
+                Instance.Dispose()
+                Field.SetValue(DefaultForms, Nothing)
+            End If
+        Next
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
     End Sub
 
     ''' <summary>
@@ -52,5 +95,44 @@ Friend Module TestSupport
                                   End If
                               End Sub
         Poll.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next framework dialog of a kind Mono shows as a form of its own (DialogForm: a file or print dialog;
+    ''' MessageBoxForm: a message box): types FileName where given, then presses the button captioned Button; a message
+    ''' box's text goes to Seen where given.
+    ''' </summary>
+    Friend Sub AnswerDialog(Button As String, Optional FileName As String = "", Optional Kind As String = "DialogForm", Optional Seen As List(Of String) = Nothing)
+        Dim Poll As New Timer With {.Interval = 100}
+        AddHandler Poll.Tick, Sub()
+                                  Dim Dlg As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = Kind AndAlso f.Visible)
+                                  If Dlg Is Nothing Then Return
+                                  Poll.Stop()
+                                  If Seen IsNot Nothing Then Seen.Add(CStr(Dlg.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Dlg)))
+                                  If FileName <> "" Then AllControls(Dlg).OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
+                                  AllControls(Dlg).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = Button).PerformClick()
+                              End Sub
+        Poll.Start()
+    End Sub
+
+    ''' <summary>Keeps closing the message boxes a job shows (under Mono a MessageBox is an open form) until the timer is stopped.</summary>
+    Friend Function CloseMessageBoxes() As Timer
+        Dim Poll As New Timer With {.Interval = 200}
+        AddHandler Poll.Tick, Sub()
+                                  For Each Box As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name.Contains("MessageBox")).ToList()
+                                      Box.Close()
+                                  Next
+                              End Sub
+        Poll.Start()
+        Return Poll
+    End Function
+
+    Friend Function AllControls(Parent As Control) As IEnumerable(Of Control)
+        Return Parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+    ''' <summary>Clicks a control (a picture box, a button) as the user does, through its Click handlers.</summary>
+    Friend Sub ClickOn(Target As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, {EventArgs.Empty})
     End Sub
 End Module

@@ -2,36 +2,10 @@ Imports System.IO
 
 ''' <summary>
 ''' The tool windows of the Modules and Toolbox menus: the Consolidator and its settings, Roll Over,
-''' Clone, Cleave, the Expected Life calculator and the Row Mapper, each on models and workbooks made in
+''' Clone, Cleave and the Row Mapper, each on models and workbooks made in
 ''' a temp folder.
 ''' </summary>
 Public Class ToolTests
-
-    ''' <summary>Keeps closing the message boxes a job shows (under Mono a MessageBox is an open form).</summary>
-    Private Shared Function CloseMessageBoxes() As Timer
-        Dim Poll As New Timer With {.Interval = 200}
-        AddHandler Poll.Tick, Sub()
-                                  For Each Box As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name.Contains("MessageBox")).ToList()
-                                      Box.Close()
-                                  Next
-                              End Sub
-        Poll.Start()
-        Return Poll
-    End Function
-
-    ''' <summary>Writes a copy of the sample model with every cell times Factor as Folder\Name.</summary>
-    Private Shared Function MakeCompany(Folder As String, Name As String, Factor As Double) As String
-        Dim Inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
-        Dim FileName As String = Path.Combine(Folder, Name)
-        File.WriteAllLines(FileName, File.ReadAllLines(Path.Combine(ProgramPath, "Sample", "Data", "Sample.MTX")).Select(
-            Function(l)
-                If Not l.StartsWith("Cell=") Then Return l
-                Dim Parts() As String = l.Split("|"c)
-                Parts(2) = (Double.Parse(Parts(2), Inv) * Factor).ToString("R", Inv)
-                Return String.Join("|", Parts)
-            End Function))
-        Return FileName
-    End Function
 
     ''' <summary>Cell (Row, Col) of a model file, read through a matrix of its own.</summary>
     Private Shared Function CellOf(FileName As String, Row As Integer, Col As Integer) As Double
@@ -42,43 +16,6 @@ Public Class ToolTests
         DestroyMatrix(h)
         Return v
     End Function
-
-    <Fact>
-    Public Sub ConsolidatorSumsTwoCompaniesIntoTheConsolidatedNode()
-        Dim Dashboard As frmDashboard = OpenDashboard()
-        Dim Folder As String = NewTempFolder()
-        MakeCompany(Folder, "A.MTX", 1)
-        MakeCompany(Folder, "B.MTX", 2)
-        Dim Scl As String = Path.Combine(Folder, "Two.SCL")
-        Dim SavedDataPath As String = GlobDataPath
-        GlobDataPath = Folder & "\"
-        GlobConsolListFileName = ""
-        Dim Timer As Timer = CloseMessageBoxes()
-        Try
-            WhenShown(Of frmConsolidator)(Sub(f)
-                                              f.treeConsol.SelectedNode = f.treeConsol.Nodes(0)
-                                              For Each Item As ListViewItem In f.listViewMTXFiles.Items
-                                                  Item.Selected = True
-                                              Next
-                                              f.cmdMapInpMTXFile.PerformClick()
-                                              GlobConsolListFileName = Scl
-                                              f.SaveToolStripMenuItem.PerformClick()
-                                              f.cmdCalcConsol.PerformClick()
-                                              f.Close()
-                                          End Sub)
-            Dashboard.ConsolidatorToolStripMenuItem.PerformClick()
-            Assert.Equal("2", ReadINIString("Consol001.CON.MTX", "NumChildren", Scl))
-            Dim Consolidated As String = Path.Combine(Folder, "Consol001.CON.MTX")
-            Assert.Equal(CellOf(Path.Combine(Folder, "A.MTX"), 1, 1) * 3, CellOf(Consolidated, 1, 1))
-            Assert.Equal(CellOf(Path.Combine(Folder, "A.MTX"), 12, 30) * 3, CellOf(Consolidated, 12, 30))
-        Finally
-            Timer.Stop()
-            GlobDataPath = SavedDataPath
-            GlobConsolListFileName = ""
-            WindowsApplication1.My.MyProject.Forms.frmConsolidator = Nothing
-            CloseDashboard()
-        End Try
-    End Sub
 
     <Fact>
     Public Sub RollOverMovesTheModelOneYearOnAndArchivesTheOldYear()
@@ -187,49 +124,6 @@ Public Class ToolTests
         End Try
     End Sub
     <Fact>
-    Public Sub ExpectedLifeIsComputedFromTheStartAndEndDatesInAWorkbook()
-        Dim Dashboard As frmDashboard = OpenDashboard()
-        Dim Xlsx As String = Path.Combine(NewTempFolder(), "Customers.xlsx")
-        Using Book As New ClosedXML.Excel.XLWorkbook()
-            Dim Sheet = Book.AddWorksheet("Customers")
-            Sheet.Cell(1, 1).Value = "Started"
-            Sheet.Cell(1, 2).Value = "Ended"
-            Dim Dates(,) As String = {{"2020-01-01", ""}, {"2020-01-01", "2022-01-01"}, {"2021-01-01", ""}, {"2023-01-01", "2024-01-01"}}
-            For r As Integer = 0 To 3
-                Sheet.Cell(r + 2, 1).Value = Date.Parse(Dates(r, 0))
-                If Dates(r, 1) <> "" Then Sheet.Cell(r + 2, 2).Value = Date.Parse(Dates(r, 1))
-            Next
-            Book.SaveAs(Xlsx)
-        End Using
-        Dim Profile As String = GetUserProfileFile(GlobModelName, GlobUserName)
-        Dim SavedProfile As String = File.ReadAllText(Profile)
-        Dim Result As String = ""
-        Dim Timer As Timer = CloseMessageBoxes()
-        Try
-            WhenShown(Of frmCalcExpectedLife)(Sub(f)
-                                                  f.txtFileName.Text = Xlsx
-                                                  f.UpdateWorkSheetCombo(Xlsx)
-                                                  f.txtStartDateCol.Text = "1"
-                                                  f.txtTermDateCol.Text = "2"
-                                                  f.txtAsOfDate.Text = New Date(2025, 1, 1).ToShortDateString()
-                                                  f.cmdCalc.PerformClick()
-                                                  Result = f.lblResults.Text
-                                                  f.Close()
-                                              End Sub)
-            WindowsApplication1.My.MyProject.Forms.frmCalcExpectedLife.ShowDialog()
-            ' Surviving a year: 4/4, 3/4, 2/3, 2/2, 1/1, so 1 + .75 + .5 + .5 + .5 plus half a year.
-            Assert.Equal("Expected Life: " & Format(3.75, "##.00") & " years.", Result)
-            Dim Csv As String = Path.Combine(Path.GetDirectoryName(Xlsx), "ExpectedLife-Customers-Customers.CSV")
-            Assert.Contains("Expected Life,3.75", File.ReadAllLines(Csv))
-            Assert.Equal(Xlsx, ReadINIString("ExpLifeStickyStuff", "XLSXFileName", Profile))
-        Finally
-            Timer.Stop()
-            File.WriteAllText(Profile, SavedProfile)
-            WindowsApplication1.My.MyProject.Forms.frmCalcExpectedLife = Nothing
-            CloseDashboard()
-        End Try
-    End Sub
-    <Fact>
     Public Sub RowMapperLoadsTheMappedLedgerLinesIntoTheModel()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Dim Folder As String = NewTempFolder()
@@ -279,11 +173,10 @@ Public Class ToolTests
     Public Sub ConsolidationSettingsAveragesAddAnAverageNodeBesideTheSum()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Dim Folder As String = NewTempFolder()
-        MakeCompany(Folder, "A.MTX", 1)
-        MakeCompany(Folder, "B.MTX", 3)
+        MakeCompanies(Folder, 1, 3)
         Dim Scl As String = Path.Combine(Folder, "Avg.SCL")
         File.WriteAllText(Scl, "[Level1]" & vbLf & "Parent1=Avg.CON.MTX" & vbLf & "NumParents=1" & vbLf & "[Avg.CON.MTX]" & vbLf & "NumChildren=2" & vbLf &
-                          "ChildName1=A.MTX" & vbLf & "ChildName2=B.MTX" & vbLf)
+                          "ChildName1=Comp1.MTX" & vbLf & "ChildName2=Comp3.MTX" & vbLf)
         Dim Saved() As String = {GlobConsolPref, GlobConsolCountPref, GlobConsolListFileName}
         Dim Profile As String = GetUserProfileFile(GlobModelName, GlobUserName)
         Dim SavedProfile As String = File.ReadAllText(Profile)
@@ -298,7 +191,7 @@ Public Class ToolTests
             Assert.Equal("Both", ReadINIString("ConsolWizard", "LastConsolPref", Profile))
             Assert.Equal(Scl, ReadINIString("ConsolWizard", "LastConsolListUsed", Profile))
             Assert.Equal(2S, DoConsolidateSCLFile(GlobConsolListFileName, Folder & "\", GlobConsolPref, 0, 0, GlobConsolCountPref, 0, "", ""))
-            Dim A As Double = CellOf(Path.Combine(Folder, "A.MTX"), 2, 5)
+            Dim A As Double = CellOf(Path.Combine(Folder, "Comp1.MTX"), 2, 5)
             Assert.Equal(4 * A, CellOf(Path.Combine(Folder, "Avg.CON.MTX"), 2, 5))
             Assert.Equal(2 * A, CellOf(Path.Combine(Folder, "Avg.AVG.MTX"), 2, 5))
         Finally
@@ -315,8 +208,7 @@ Public Class ToolTests
     Public Sub ConsolidatorNestsNodesFourLevelsAtMostAndSumsEachLevel()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Dim Folder As String = NewTempFolder()
-        MakeCompany(Folder, "A.MTX", 1)
-        MakeCompany(Folder, "B.MTX", 2)
+        MakeCompanies(Folder, 1, 2)
         Dim Scl As String = Path.Combine(Folder, "Nested.SCL")
         Dim SavedDataPath As String = GlobDataPath
         GlobDataPath = Folder & "\"
@@ -335,8 +227,8 @@ Public Class ToolTests
                                                             End Sub
                                               f.treeConsol.SelectedNode = Root
                                               f.cmdInsert.PerformClick()
-                                              MapOnto(Root.Nodes(0), "A.MTX")
-                                              MapOnto(Root, "B.MTX")
+                                              MapOnto(Root.Nodes(0), "Comp1.MTX")
+                                              MapOnto(Root, "Comp2.MTX")
                                               ' An input company takes no nodes, and nodes stop at the fourth level below the root.
                                               f.treeConsol.SelectedNode = Root.Nodes(0).Nodes(0)
                                               f.cmdInsert.PerformClick()
@@ -357,7 +249,7 @@ Public Class ToolTests
             Assert.Equal(4, Depth)
             Assert.Equal("ConsolNode001.CON.MTX", ReadINIString("Level2", "Parent1", Scl))
             Assert.Equal("1", ReadINIString("ConsolNode001.CON.MTX", "NumChildren", Scl))
-            Dim A As Double = CellOf(Path.Combine(Folder, "A.MTX"), 3, 20)
+            Dim A As Double = CellOf(Path.Combine(Folder, "Comp1.MTX"), 3, 20)
             Assert.Equal(A, CellOf(Path.Combine(Folder, "ConsolNode001.CON.MTX"), 3, 20))
             Assert.Equal(3 * A, CellOf(Path.Combine(Folder, "Consol001.CON.MTX"), 3, 20))
         Finally

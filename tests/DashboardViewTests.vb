@@ -1,0 +1,422 @@
+Imports System.IO
+
+''' <summary>
+''' The main window's view and forecast jobs not covered elsewhere (modes, ranges, zoom, find, logic, slideshow,
+''' the other forecast methods and Undo, copy projections to budget, notes, help, licence) on a copy of the sample model.
+''' </summary>
+Public Class DashboardViewTests
+
+    Private Const SalesA As Short = 1, Rent As Short = 8, LastHist As Short = 34, FirstProj As Short = 35, LastProj As Short = 48
+
+    Private Shared Function Cell(Row As Short, Col As Short) As Double
+        Dim Value As Double
+        GetCell(hMatrixSales, Value, Row, Col)
+        Return Value
+    End Function
+
+    Private Shared Function Headers(Dashboard As frmDashboard) As List(Of String)
+        Dim Grid As DataGridView = Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First()
+        Return Grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.HeaderText).ToList()
+    End Function
+
+    <Fact>
+    Public Sub ModeButtonsShowTheirOwnColumns()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dim Act As List(Of String) = Headers(Dashboard)
+            Dashboard.cmdProjections.PerformClick()
+            Dim Proj As List(Of String) = Headers(Dashboard)
+            Dashboard.cmdBudTypeNY.PerformClick()
+            Assert.Equal("NY", GlobBudType)
+            Dashboard.cmdBudTypeCY.PerformClick()
+            Dim CY As List(Of String) = Headers(Dashboard)
+            Assert.Equal("Bud", GlobActProjBud)
+            Assert.NotEqual(Act, Proj)
+            Assert.NotEqual(Proj, CY)
+            Assert.Contains("Jan 2026 Bud", CY)
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SmallMediumLargeWidenTheRangeAndThePlusPictureAddsAColumn()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dashboard.cmdSmall.PerformClick()
+            Dim Small As Integer = Headers(Dashboard).Count
+            Dashboard.cmdMedium.PerformClick()
+            Dim Medium As Integer = Headers(Dashboard).Count
+            Dashboard.cmdLarge.PerformClick()
+            Dim Large As List(Of String) = Headers(Dashboard)
+            Assert.True(Small < Medium AndAlso Medium < Large.Count, Small & " " & Medium & " " & Large.Count)
+            Dashboard.cmdMedium.PerformClick()
+            ClickOn(Dashboard.pictLeftPlus)
+            Assert.Equal("Custom", GlobSmallMediumLarge)
+            Assert.Equal(Medium + 1, Headers(Dashboard).Count)
+            ClickOn(Dashboard.pictLeftMinus)
+            Assert.Equal(Medium, Headers(Dashboard).Count)
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ZoomScalesTheGridFont()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dim Grid As DataGridView = Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First()
+            Dashboard.ToolStripMenuItem10.PerformClick()
+            Dim Small As Single = Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First().Font.Size
+            Dashboard.ToolStripMenuItem5.PerformClick()
+            Assert.True(Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First().Font.Size > Small)
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FindMovesToTheRowAndKeepsTheSearch()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dashboard.comboRecentSearch.Text = "rent"
+            ClickOn(Dashboard.pictFindRow)
+            Dim Row As Short, Col As Short
+            IFMGetFocusCell(hInput, Row, Col)
+            Assert.Equal(Rent, Row)
+            Assert.Contains("rent", Dashboard.comboRecentSearch.Items.Cast(Of Object)().Select(Function(i) CStr(i)))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ShowLogicPrintsTheFocusRowsLogic()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            IFMSetFocusCell(hInput, hMatrixSales, 12, LastHist)
+            Dashboard.cmdFX.PerformClick()
+            Assert.NotEqual("", Dashboard.txtFunction.Text.Trim())
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PlayStepsTheChartOnATimerAndPauseStopsIt()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            ClickOn(Dashboard.PictPlay)
+            Assert.True(Dashboard.Timer1.Enabled)
+            Assert.True(Dashboard.pictPause.Visible)
+            ClickOn(Dashboard.pictPause)
+            Assert.False(Dashboard.Timer1.Enabled)
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BoomerModeAndSplitScreenSwitchTheLayout()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dashboard.BoomerModeToolStripMenuItem.PerformClick()
+            Assert.True(Dashboard.cmdHistBudProj.Visible)
+            Dashboard.cmdHistBudProj.PerformClick()
+            Assert.Equal("Proj", GlobActProjBud)
+            Dashboard.cmdHistBudProj.PerformClick()
+            Assert.Equal("Bud", GlobActProjBud)
+            ' The label steps back the other way.
+            ClickOn(Dashboard.lblHistBudProj)
+            Assert.Equal("Proj", GlobActProjBud)
+            ClickOn(Dashboard.lblHistBudProj)
+            Assert.Equal("Act", GlobActProjBud)
+            ClickOn(Dashboard.lblHistBudProj)
+            Assert.Equal("Bud", GlobActProjBud)
+            Dashboard.BoomerModeToolStripMenuItem.PerformClick()
+            Assert.False(Dashboard.cmdHistBudProj.Visible)
+            ' Split -> Grid -> Graph -> Split.
+            Dim Widths As New List(Of Integer)
+            For i As Integer = 1 To 3
+                Dashboard.SplitScreenToolStripMenuItem.PerformClick()
+                Widths.Add(Dashboard.SplitContainer1.SplitterDistance)
+            Next
+            Assert.Equal(GlobViewModeStr, "Split")
+            Assert.True(Widths(0) > Widths(2) AndAlso Widths(2) > Widths(1), String.Join(" ", Widths))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    ''' <summary>Puts History(c) into Sales - Product A, runs the method in Projections and returns the projections.</summary>
+    Private Shared Function Forecast(Dashboard As frmDashboard, Opt As RadioButton, History As Func(Of Integer, Double)) As Double()
+        Dashboard.cmdProjections.PerformClick()
+        For c As Short = 1 To LastHist
+            PutCell(hMatrixSales, History(c), SalesA, c)
+        Next
+        IFMSetFocusCell(hInput, hMatrixSales, SalesA, FirstProj)
+        Opt.Checked = False
+        Opt.Checked = True
+        Return Enumerable.Range(FirstProj, LastProj - FirstProj + 1).Select(Function(c) Cell(SalesA, CShort(c))).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub YTDAverageFillsTheProjectionsWithTheYearsAverageAndUndoPutsThemBack()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dim Before As Double() = Enumerable.Range(FirstProj, LastProj - FirstProj + 1).Select(Function(c) Cell(SalesA, CShort(c))).ToArray()
+            ' Stepping onto the row keeps its projections for Undo.
+            Dashboard.cmdProjections.PerformClick()
+            IFMSetFocusCell(hInput, hMatrixSales, SalesA, FirstProj)
+            ClickOn(Dashboard.pictRight)
+            ClickOn(Dashboard.pictLeft)
+            Dim Projected As Double() = Forecast(Dashboard, Dashboard.optYTDAverage, Function(c) c)
+            ' Oct 2026 is the tenth actual month: the year's months are columns 25-34.
+            Assert.All(Projected, Sub(v) Assert.Equal(29.5, v, 6))
+            Dashboard.UndoToolStripMenuItem.PerformClick()
+            Assert.Equal(Before, Enumerable.Range(FirstProj, LastProj - FirstProj + 1).Select(Function(c) Cell(SalesA, CShort(c))).ToArray())
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PercentGrowthAndMovingAverageFollowTheirNumbers()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dashboard.txtPercentGrowth.Text = "10"
+            Dim Grown As Double() = Forecast(Dashboard, Dashboard.optPercentGrowth, Function(c) 100 + c)
+            For c As Integer = FirstProj To LastHist + 12
+                Assert.Equal((100 + c - 12) * 1.1, Grown(c - FirstProj), 6)
+            Next
+            Dashboard.txtMovingAverage.Text = "3"
+            Dim Averaged As Double() = Forecast(Dashboard, Dashboard.optMovingAverage, Function(c) c)
+            Assert.All(Averaged, Sub(v) Assert.Equal(33.0, v, 6))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CopyProjectionsToCurrentYearBudgetAsksAndCopiesTheYearsMonths()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dashboard.cmdProjections.PerformClick()
+            ' The current year is columns 25-36 (Jan-Oct actual, Nov-Dec projected); its budget is 49-60.
+            Dim Year As Double() = Enumerable.Range(25, 12).Select(Function(c) Cell(SalesA, CShort(c))).ToArray()
+            Assert.NotEqual(Year, Enumerable.Range(49, 12).Select(Function(c) Cell(SalesA, CShort(c))).ToArray())
+            AnswerDialog("Yes", "", "MessageBoxForm")
+            Dashboard.CopyProjectionsToCurrentYearBudgetToolStripMenuItem.PerformClick()
+            Assert.Equal(Year, Enumerable.Range(49, 12).Select(Function(c) Cell(SalesA, CShort(c))).ToArray())
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ForecastSettingsOpensTheForecastPeriods()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dim Seen As Boolean = False
+            WhenShown(Of frmAskForecastPeriods)(Sub(f)
+                                                    Seen = True
+                                                    f.Close()
+                                                End Sub)
+            Dashboard.ForecastSettingsToolStripMenuItem.PerformClick()
+            Assert.True(Seen)
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub EnteredNoteIsKeptForTheFocusCellAndShowNotesToggles()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            IFMSetFocusCell(hInput, hMatrixSales, Rent, LastHist)
+            ClickOn(Dashboard.pictRight)
+            ClickOn(Dashboard.pictLeft)
+            Dim RowShown As String = "", ColShown As String = ""
+            WhenShown(Of frmEnterEditNote)(Sub(f)
+                                               RowShown = f.lblRowName.Text
+                                               ColShown = f.lblColName.Text
+                                               f.txtNote.Text = "Rent went up"
+                                               f.cmdOK.PerformClick()
+                                           End Sub)
+            Dashboard.EnterEditNoteToolStripMenuItem.PerformClick()
+            Assert.Equal("Row: " & GetAPIString(GetRowName(hMatrixSales, Rent, 1)), RowShown)
+            Assert.Equal("Rent went up", GetNote(RowShown.Substring(5), ColShown))
+            Dim Shown As Boolean = Dashboard.ShowNotesToolStripMenuItem.Checked
+            Dashboard.ShowNotesToolStripMenuItem.PerformClick()
+            Assert.Equal(Not Shown, Dashboard.ShowNotesToolStripMenuItem.Checked)
+            Assert.Equal(Not Shown, GlobShowingNotes <> 0)
+            Dashboard.ShowNotesToolStripMenuItem.PerformClick()
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub HelpShowsTheWebPageAndLicenseShowsTheLicence()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dashboard.HelpToolStripMenuItem2.PerformClick()
+            Application.DoEvents()
+            Assert.NotEmpty(Application.OpenForms.OfType(Of frmDisplayWebPage)())
+            Dim Seen As Boolean = False
+            WhenShown(Of frmLicense)(Sub(f)
+                                         Seen = True
+                                         f.Close()
+                                     End Sub)
+            Dashboard.HelpToolStripMenuItem.PerformClick()
+            Assert.True(Seen)
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ConsolidationListGivesTreeCalcAndByRowByColumnViews()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim Saved() As String = {GlobDataPath, GlobConsolListFileName}
+        Dim Profile As String = GetUserProfileFile(GlobModelName, GlobUserName)
+        Dim SavedProfile As String = File.ReadAllText(Profile)
+        Try
+            Dim Folder As String = NewTempFolder()
+            GlobDataPath = Folder & "\"
+            MakeCompanies(Folder, 1, 3)
+            GlobConsolListFileName = Path.Combine(Folder, "Two.SCL")
+            File.WriteAllText(GlobConsolListFileName, "[Root]" & vbLf & "Name=Two.CON.MTX" & vbLf & "NumLevels=1" & vbLf & "[Level1]" & vbLf & "Parent1=Two.CON.MTX" & vbLf &
+                              "NumParents=1" & vbLf & "[Two.CON.MTX]" & vbLf & "NumChildren=2" & vbLf & "ChildName1=Comp1.MTX" & vbLf & "ChildName2=Comp3.MTX" & vbLf)
+            ' The consolidator writes the by-row logic when it saves a list.
+            CreateByRowLogic(GlobConsolListFileName, GetByRowFileName(GlobConsolListFileName, ".LOG"), GlobConsolPref, GlobShowTopLevelForecast)
+            Dashboard.ShowConsolidationTreeToolStripMenuItem.PerformClick()
+            Assert.Equal({"Comp1.MTX", "Comp3.MTX"}, AllNodes(Dashboard.treeConsol.Nodes).Select(Function(n) n.Text).Where(Function(t) t Like "Comp*").ToArray())
+            Dashboard.ShowConsolidationTreeToolStripMenuItem.PerformClick()
+            AnswerDialog("OK", "", "MessageBoxForm")
+            ClickOn(Dashboard.cmdCalcConsolidation)
+            Assert.True(File.Exists(Path.Combine(Folder, "Two.CON.MTX")))
+
+            IFMSetFocusCell(hInput, hMatrixSales, Rent, LastHist)
+            Dim A As Double = Cell(Rent, LastHist)
+            ClickOn(Dashboard.cmdByRow)
+            Assert.Equal("ByRowView", GlobViewState)
+            Dim ByRow As Func(Of String, Double) = Function(Name)
+                                                       Dim Value As Double
+                                                       GetCell(hMatrixByRow, Value, GetRowNum(hMatrixByRow, Name), LastHist)
+                                                       Return Value
+                                                   End Function
+            Assert.Equal({4 * A, A, 3 * A}, {ByRow("Two.CON.MTX"), ByRow("Comp1.MTX"), ByRow("Comp3.MTX")})
+            ClickOn(Dashboard.cmdByColumn)
+            Assert.Equal("ByColView", GlobViewState)
+            Dim Comp1, Comp3 As Double
+            GetCell(hMatrixByCol, Comp1, SalesA, LookupColName(hMatrixByCol, "Comp1.MTX"))
+            GetCell(hMatrixByCol, Comp3, SalesA, LookupColName(hMatrixByCol, "Comp3.MTX"))
+            Assert.NotEqual(0.0, Comp1)
+            Assert.Equal(3 * Comp1, Comp3)
+            ClickOn(Dashboard.cmdCompany)
+            Assert.Equal("CompanyView", GlobViewState)
+        Finally
+            GlobDataPath = Saved(0)
+            GlobConsolListFileName = Saved(1)
+            File.WriteAllText(Profile, SavedProfile)
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FillWithBudgetPutsTheBudgetMonthsIntoTheProjectionsThatHaveOne()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            ' Nov and Dec 2026 have budget columns (59, 60); Jan 2027 on has none and stays.
+            Dim Budget() As Double = {Cell(SalesA, 59), Cell(SalesA, 60)}
+            Dim Jan As Double = Cell(SalesA, FirstProj + 2)
+            Dim Projected As Double() = Forecast(Dashboard, Dashboard.optFillwithBudget, Function(c) Cell(SalesA, CShort(c)))
+            Assert.Equal(Budget, Projected.Take(2).ToArray())
+            Assert.Equal(Jan, Projected(2))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WhichTabAndTimeDelayStepTheTabAndSetTheSlideshowInterval()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            ClickOn(Dashboard.cmdWhichTab)
+            Assert.Equal(2S, IFMGetActiveTab(hInput))
+            ClickOn(Dashboard.cmdWhichTab)
+            Assert.Equal(1S, IFMGetActiveTab(hInput))
+            ' Under Mono the InputBox is a plain form captioned with its title.
+            Dim Poll As New Timer With {.Interval = 100}
+            AddHandler Poll.Tick, Sub()
+                                      Dim Box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = "Time Delay for Slide Show" AndAlso f.Visible)
+                                      If Box Is Nothing Then Return
+                                      Poll.Stop()
+                                      AllControls(Box).OfType(Of TextBox)().First().Text = "1.5"
+                                      Box.AcceptButton.PerformClick()
+                                  End Sub
+            Poll.Start()
+            Dashboard.TimeDelayForSlideshowToolStripMenuItem.PerformClick()
+            Assert.Equal(1500, Dashboard.Timer1.Interval)
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LikedGraphIsTheOneLikesOnlyShowsAndUnlikeRemovesIt()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim Likes As String = GlobLikesRPKFile.Replace("\", "/")
+        Try
+            IFMSetFocusCell(hInput, hMatrixSales, Rent, LastHist)
+            ClickOn(Dashboard.pictRight)
+            ClickOn(Dashboard.pictLeft)
+            WhenShown(Of frmEnterEditNote)(Sub(f) f.cmdOK.PerformClick())
+            ClickOn(Dashboard.pictLike)
+            Assert.True(File.Exists(Likes))
+            ClickOn(Dashboard.pictRight)
+            Dashboard.LikesOnlyToolStripMenuItem.PerformClick()
+            Assert.Equal(GetAPIString(GetRowName(hMatrixSales, Rent, 1)), Dashboard.dvchart.Titles(0).Text)
+            Assert.True(GlobIsLiked)
+            ClickOn(Dashboard.pictLike)
+            Assert.Equal("0", ReadINIString("RepPack1", "NumReports", Likes))
+            Dashboard.LikesOnlyToolStripMenuItem.PerformClick()
+        Finally
+            CloseDashboard()
+            File.Delete(Likes)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GraphSettingsKeepEachQuadrantsChoiceInTheProfile()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim Profile As String = GetUserProfileFile(GlobModelName, GlobUserName)
+        Dim SavedProfile As String = File.ReadAllText(Profile)
+        Try
+            WhenShown(Of frmGraphSettings)(Sub(f)
+                                               f.comboPeriodType2.SelectedItem = "Bud"
+                                               f.comboTimeHorizon2.SelectedItem = "Large"
+                                               f.cmdOK.PerformClick()
+                                           End Sub)
+            Dashboard.GraphSettingsToolStripMenuItem.PerformClick()
+            Application.DoEvents()
+            Assert.Equal("Bud", ReadINIString("4QuadrantSettings", "ActBudProj2", Profile))
+            Dim Shown As String = ""
+            WhenShown(Of frmGraphSettings)(Sub(f)
+                                               Shown = f.comboPeriodType2.Text & " " & f.comboTimeHorizon2.Text & " " & f.comboPeriodType1.Text
+                                               f.cmdCancel.PerformClick()
+                                           End Sub)
+            Dashboard.GraphSettingsToolStripMenuItem.PerformClick()
+            Application.DoEvents()
+            Assert.Equal("Bud Large Act", Shown)
+        Finally
+            File.WriteAllText(Profile, SavedProfile)
+            CloseDashboard()
+        End Try
+    End Sub
+
+    Private Shared Function AllNodes(Nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
+        Return Nodes.Cast(Of TreeNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
+    End Function
+End Class
