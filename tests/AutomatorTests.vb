@@ -88,20 +88,9 @@ Public Class AutomatorTests
         OpenDashboard()
         Try
             Dim Automator As frmAutomation = OpenAutomator(Path.Combine(NewTempFolder(), "Job.RCL"), "Display a" & vbCrLf & "PutCell 1, 1, 1" & vbCrLf & "PutCell 2, 1, 2")
-            WhenShown(Of frmFindReplace)(Sub(Dialog)
-                                             Dialog.txtFind.Text = "putcell"
-                                             Dialog.optAll.Checked = True
-                                             Dialog.cmdOK.PerformClick()
-                                         End Sub)
-            Automator.FindToolStripMenuItem.PerformClick()
+            FindReplace(Automator.FindToolStripMenuItem, "putcell")
             Assert.Equal("PutCell", Automator.rtxtCodeWindow.SelectedText)
-            WhenShown(Of frmFindReplace)(Sub(Dialog)
-                                             Dialog.txtFind.Text = "PutCell"
-                                             Dialog.txtReplace.Text = "PostCell"
-                                             Dialog.optAll.Checked = True
-                                             Dialog.cmdOK.PerformClick()
-                                         End Sub)
-            Automator.ReplaceToolStripMenuItem.PerformClick()
+            FindReplace(Automator.ReplaceToolStripMenuItem, "PutCell", "PostCell")
             Assert.Equal("Display a|PostCell 1, 1, 1|PostCell 2, 1, 2", Automator.rtxtCodeWindow.Text.Replace(vbCr, "").Replace(vbLf, "|"))
             Automator.UndoToolStripMenuItem.PerformClick()
             Assert.Contains("PutCell 2", Automator.rtxtCodeWindow.Text)

@@ -8,12 +8,6 @@ Public Class DashboardFileTests
 
     Private Const SalesA As Short = 1, Rent As Short = 8, FirstProj As Short = 35
 
-    Private Shared Function Cell(Row As Short, Col As Short) As Double
-        Dim Value As Double
-        GetCell(hMatrixSales, Value, Row, Col)
-        Return Value
-    End Function
-
     <Fact>
     Public Sub SaveAsWritesTheModelUnderTheNewNameAndWorksOnIt()
         Dim Dashboard As frmDashboard = OpenDashboard()

@@ -8,12 +8,6 @@ Public Class DashboardViewTests
 
     Private Const SalesA As Short = 1, Rent As Short = 8, LastHist As Short = 34, FirstProj As Short = 35, LastProj As Short = 48
 
-    Private Shared Function Cell(Row As Short, Col As Short) As Double
-        Dim Value As Double
-        GetCell(hMatrixSales, Value, Row, Col)
-        Return Value
-    End Function
-
     Private Shared Function Headers(Dashboard As frmDashboard) As List(Of String)
         Dim Grid As DataGridView = Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First()
         Return Grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.HeaderText).ToList()
@@ -148,18 +142,6 @@ Public Class DashboardViewTests
         End Try
     End Sub
 
-    ''' <summary>Puts History(c) into Sales - Product A, runs the method in Projections and returns the projections.</summary>
-    Private Shared Function Forecast(Dashboard As frmDashboard, Opt As RadioButton, History As Func(Of Integer, Double)) As Double()
-        Dashboard.cmdProjections.PerformClick()
-        For c As Short = 1 To LastHist
-            PutCell(hMatrixSales, History(c), SalesA, c)
-        Next
-        IFMSetFocusCell(hInput, hMatrixSales, SalesA, FirstProj)
-        Opt.Checked = False
-        Opt.Checked = True
-        Return Enumerable.Range(FirstProj, LastProj - FirstProj + 1).Select(Function(c) Cell(SalesA, CShort(c))).ToArray()
-    End Function
-
     <Fact>
     Public Sub YTDAverageFillsTheProjectionsWithTheYearsAverageAndUndoPutsThemBack()
         Dim Dashboard As frmDashboard = OpenDashboard()
@@ -217,13 +199,7 @@ Public Class DashboardViewTests
     Public Sub ForecastSettingsOpensTheForecastPeriods()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
-            Dim Seen As Boolean = False
-            WhenShown(Of frmAskForecastPeriods)(Sub(f)
-                                                    Seen = True
-                                                    f.Close()
-                                                End Sub)
-            Dashboard.ForecastSettingsToolStripMenuItem.PerformClick()
-            Assert.True(Seen)
+            Assert.True(Opens(Of frmAskForecastPeriods)(Dashboard.ForecastSettingsToolStripMenuItem))
         Finally
             CloseDashboard()
         End Try
@@ -263,13 +239,7 @@ Public Class DashboardViewTests
             Dashboard.HelpToolStripMenuItem2.PerformClick()
             Application.DoEvents()
             Assert.NotEmpty(Application.OpenForms.OfType(Of frmDisplayWebPage)())
-            Dim Seen As Boolean = False
-            WhenShown(Of frmLicense)(Sub(f)
-                                         Seen = True
-                                         f.Close()
-                                     End Sub)
-            Dashboard.HelpToolStripMenuItem.PerformClick()
-            Assert.True(Seen)
+            Assert.True(Opens(Of frmLicense)(Dashboard.HelpToolStripMenuItem))
         Finally
             CloseDashboard()
         End Try

@@ -31,13 +31,7 @@ Public Class DialogTests
             GlobInsertStr = RepFile
             Dim Editor As New frmEdit
             Editor.Show()
-            WhenShown(Of frmFindReplace)(Sub(f)
-                                             f.txtFind.Text = "Sales"
-                                             f.txtReplace.Text = "Revenue"
-                                             f.optAll.Checked = True
-                                             f.cmdOK.PerformClick()
-                                         End Sub)
-            Editor.ReplaceToolStripMenuItem.PerformClick()
+            FindReplace(Editor.ReplaceToolStripMenuItem, "Sales", "Revenue")
             Assert.Equal(vbLf & "Print 'Revenue'" & vbLf & "Print 'Revenue total'", Editor.rtxtCodeWindow.Text.Replace(vbCr, ""))
         Finally
             CloseDashboard()

@@ -11,12 +11,6 @@ Public Class ModelTests
     Private Const SalesA As Short = 1, Rent As Short = 8, Marketing As Short = 9, NetIncome As Short = 12
     Private Const LastHist As Short = 34, FirstProj As Short = 35, LastProj As Short = 48
 
-    Private Shared Function Cell(Row As Short, Col As Short) As Double
-        Dim Value As Double
-        GetCell(hMatrixSales, Value, Row, Col)
-        Return Value
-    End Function
-
     Private Shared Function AllCells() As Double(,)
         Dim Rows As Integer = GetMatrixMetrics(hMatrixSales, 1), Cols As Integer = GetMatrixMetrics(hMatrixSales, 2)
         Dim Values(Rows, Cols) As Double
@@ -92,22 +86,6 @@ Public Class ModelTests
             CloseDashboard()
         End Try
     End Sub
-
-    ''' <summary>Puts History(c) into the history of Sales - Product A, runs the forecast option in Projections and
-    ''' returns the projection columns; Net Income must stay as it was (the forecast works in the Budget row).</summary>
-    Private Shared Function Forecast(Dashboard As frmDashboard, Opt As RadioButton, History As Func(Of Integer, Double)) As Double()
-        Dashboard.cmdProjections.PerformClick()
-        For c As Short = 1 To LastHist
-            PutCell(hMatrixSales, History(c), SalesA, c)
-        Next
-        Dim NetBefore As Double() = Enumerable.Range(1, LastProj).Select(Function(c) Cell(NetIncome, c)).ToArray()
-        IFMSetFocusCell(hInput, hMatrixSales, SalesA, FirstProj)
-        Opt.Checked = False
-        Opt.Checked = True
-        Assert.Equal(NetBefore, Enumerable.Range(1, LastProj).Select(Function(c) Cell(NetIncome, c)).ToArray())
-        Assert.Equal(History(LastHist), Cell(SalesA, LastHist))
-        Return Enumerable.Range(FirstProj, LastProj - FirstProj + 1).Select(Function(c) Cell(SalesA, c)).ToArray()
-    End Function
 
     <Fact>
     Public Sub SimpleTrendFillsTheProjectionsWithTheLineOfTheHistory()

@@ -44,6 +44,53 @@ Friend Module TestSupport
         Next
     End Sub
 
+    ''' <summary>A cell of the open model.</summary>
+    Friend Function Cell(Row As Short, Col As Short) As Double
+        Dim Value As Double
+        GetCell(hMatrixSales, Value, Row, Col)
+        Return Value
+    End Function
+
+    ''' <summary>Puts History(c) into the history of Sales - Product A (row 1, months 1-34), runs the forecast option in
+    ''' Projections and returns the projection columns (35-48); Net Income (row 12) must stay as it was (the forecast
+    ''' works in the Budget row).</summary>
+    Friend Function Forecast(Dashboard As frmDashboard, Opt As RadioButton, History As Func(Of Integer, Double)) As Double()
+        Const SalesA As Short = 1, NetIncome As Short = 12, LastHist As Short = 34, FirstProj As Short = 35, LastProj As Short = 48
+        Dashboard.cmdProjections.PerformClick()
+        For c As Short = 1 To LastHist
+            PutCell(hMatrixSales, History(c), SalesA, c)
+        Next
+        Dim NetBefore As Double() = Enumerable.Range(1, LastProj).Select(Function(c) Cell(NetIncome, CShort(c))).ToArray()
+        IFMSetFocusCell(hInput, hMatrixSales, SalesA, FirstProj)
+        Opt.Checked = False
+        Opt.Checked = True
+        Assert.Equal(NetBefore, Enumerable.Range(1, LastProj).Select(Function(c) Cell(NetIncome, CShort(c))).ToArray())
+        Assert.Equal(History(LastHist), Cell(SalesA, LastHist))
+        Return Enumerable.Range(FirstProj, LastProj - FirstProj + 1).Select(Function(c) Cell(SalesA, CShort(c))).ToArray()
+    End Function
+
+    ''' <summary>Clicks Item and tells whether it opened a window of type T (closed again).</summary>
+    Friend Function Opens(Of T As Form)(Item As ToolStripMenuItem) As Boolean
+        Dim Seen As Boolean = False
+        WhenShown(Of T)(Sub(f)
+                            Seen = True
+                            f.Close()
+                        End Sub)
+        Item.PerformClick()
+        Return Seen
+    End Function
+
+    ''' <summary>Clicks Item (a Find or Replace menu item) and answers the Find/Replace window: find Find, replace with ReplaceWith where given, all.</summary>
+    Friend Sub FindReplace(Item As ToolStripMenuItem, Find As String, Optional ReplaceWith As String = Nothing)
+        WhenShown(Of frmFindReplace)(Sub(f)
+                                         f.txtFind.Text = Find
+                                         If ReplaceWith IsNot Nothing Then f.txtReplace.Text = ReplaceWith
+                                         f.optAll.Checked = True
+                                         f.cmdOK.PerformClick()
+                                     End Sub)
+        Item.PerformClick()
+    End Sub
+
     ''' <summary>Opens the main window (the program's own default instance) on a fresh copy of the sample model.</summary>
     Friend Function OpenDashboard() As frmDashboard
         CopySampleModel()

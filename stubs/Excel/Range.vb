@@ -32,13 +32,13 @@ Namespace Microsoft.Office.Interop.Excel
             Me.R2 = If(R2 = 0, R1, R2) : Me.C2 = If(C2 = 0, C1, C2)
         End Sub
 
-        Private ReadOnly Property Cell As IXLCell
+        Friend ReadOnly Property Cell As IXLCell
             Get
                 Return Sheet.Sheet.Cell(R1, C1)
             End Get
         End Property
 
-        Private ReadOnly Property XL As IXLRange
+        Friend ReadOnly Property XL As IXLRange
             Get
                 Return Sheet.Sheet.Range(R1, C1, R2, C2)
             End Get
@@ -198,13 +198,13 @@ Namespace Microsoft.Office.Interop.Excel
 
         Private ReadOnly Property Style As IXLFont
             Get
-                Return Owner.Sheet.Sheet.Cell(Owner.R1, Owner.C1).Style.Font
+                Return Owner.Cell.Style.Font
             End Get
         End Property
 
         Private ReadOnly Property AllCells As IXLFont
             Get
-                Return Owner.Sheet.Sheet.Range(Owner.R1, Owner.C1, Owner.R2, Owner.C2).Style.Font
+                Return Owner.XL.Style.Font
             End Get
         End Property
 
@@ -252,7 +252,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Private ReadOnly Property AllCells As IXLFill
             Get
-                Return Owner.Sheet.Sheet.Range(Owner.R1, Owner.C1, Owner.R2, Owner.C2).Style.Fill
+                Return Owner.XL.Style.Fill
             End Get
         End Property
 
@@ -271,7 +271,7 @@ Namespace Microsoft.Office.Interop.Excel
         ' An index into Excel's 56-colour palette; xlColorIndexNone (-4142) for no fill.
         Public Property ColorIndex As Object
             Get
-                Dim Fill = Owner.Sheet.Sheet.Cell(Owner.R1, Owner.C1).Style.Fill
+                Dim Fill = Owner.Cell.Style.Fill
                 If Fill.PatternType = XLFillPatternValues.None Then Return -4142
                 If Fill.BackgroundColor.ColorType = XLColorType.Indexed Then Return Fill.BackgroundColor.Indexed - 7
                 For i As Integer = 1 To 56
