@@ -290,9 +290,8 @@ Partial Module GlobalFunctionsAndSubs
     Public Sub SetExecVariable(ByVal VarName As String, ByVal VarValue As String)
         Dim SizeOfVarArray As Short, NewVarNumber As Short
 
-        ' NewVarNumber is passed for GetNewExecVarNum to set. If it stays 0, the value is stored
-        ' in ExecVar(0).
-        Call GetNewExecVarNum(VarName, SizeOfVarArray, NewVarNumber)
+        ' NewVarNumber is passed for GetNewExecVarNum to set to the variable's slot.
+        Call GetNewExecVarNum(VarName, NewVarNumber, SizeOfVarArray)
         ExecVar(NewVarNumber) = VarValue
     End Sub
 
