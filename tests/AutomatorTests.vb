@@ -135,6 +135,27 @@ Public Class AutomatorTests
     End Sub
 
     <Fact>
+    Public Sub ScriptWritesAWorkbookSavesItAndSavesItAgain()
+        OpenDashboard()
+        Dim Book As String = Path.Combine(NewTempFolder(), "Book.xlsx")
+        Try
+            Dim Automator As frmAutomation = OpenAutomator(Path.Combine(NewTempFolder(), "Job.RCL"),
+                "NewXLSFile" & vbCrLf &
+                "WriteCellXLS 11, 1, 1" & vbCrLf &
+                "SaveXLSFile " & Book & vbCrLf &
+                "WriteCellXLS 22, 2, 1" & vbCrLf &
+                "SaveXLSFile " & Book & vbCrLf &
+                "CloseXLSFile" & vbCrLf)
+            RunScript(Automator)
+            Using Saved As New ClosedXML.Excel.XLWorkbook(Book)
+                Assert.Equal({"11", "22"}, {Saved.Worksheet(1).Cell(1, 1).GetString(), Saved.Worksheet(1).Cell(2, 1).GetString()})
+            End Using
+        Finally
+            CloseAutomator()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ScriptMenuRunsTheChosenItem()
         OpenDashboard()
         Try

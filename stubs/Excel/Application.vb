@@ -135,10 +135,11 @@ Namespace Microsoft.Office.Interop.Excel
                 WriteCsv()
             Else
                 ' Written as an .xlsx package whatever the extension; a name ending .xls gets that
-                ' content too.
-                Using Stream As New FileStream(FileName, FileMode.Create)
-                    Book.SaveAs(Stream)
-                End Using
+                ' content too. ClosedXML starts the next save from the stream it saved to last, so
+                ' that stream is one that stays open.
+                Dim Stream As New MemoryStream()
+                Book.SaveAs(Stream)
+                File.WriteAllBytes(FileName, Stream.ToArray())
             End If
         End Sub
 
