@@ -48,7 +48,7 @@ Public Class ToolTests
         End Try
     End Sub
     <Fact>
-    Public Sub CloneMakesANewModelWithTheSameRows()
+    Public Sub CloneMakesANewModelWithTheSameRowsAndItsOwnHistory()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Dim NewModel As String = "Clone" & Guid.NewGuid().ToString("N").Substring(0, 6)
         Dim ModelsIni As String = File.ReadAllText(Path.Combine(ProgramPath, "models.ini"))
@@ -59,12 +59,15 @@ Public Class ToolTests
             WhenShown(Of frmCloneModel)(Sub(f)
                                             f.comboModelToCopy.Text = "Sample"
                                             f.txtNewModelName.Text = NewModel
+                                            f.comboHistMonths.Text = "36"
                                             f.cmdCreate.PerformClick()
                                             Output = f.txtCloneOutput.Text
                                             f.Close()
                                         End Sub)
             WindowsApplication1.My.MyProject.Forms.frmCloneModel.ShowDialog()
             Assert.Equal("FinMod.SMD", ReadINIString(NewModel, "ControlFile", Path.Combine(ProgramPath, "models.ini")))
+            Assert.Contains("NumHistMonths=36", File.ReadAllLines(GetControlFileName(NewModel)))
+            Assert.Equal(36, GetNumHistMonths(NewModel))
             Blank = GetDataPath(NewModel, "Admin") & "Blank-" & NewModel & ".MTX"
             Dim h As Integer = CreateMatrix(1, 0, 0)
             GetMatrix(h, Blank)

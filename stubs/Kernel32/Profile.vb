@@ -1,8 +1,9 @@
 ' Stand-in for kernel32 GetPrivateProfileString / WritePrivateProfileString (their Declares in
 ' src/GlobalFunctionsAndSubs.vb and GlobalFunctionsAndSubs.69.vb are fenced by ENGINE_DLL): Windows
-' INI files read and written in place. Sections and keys match without regard to case; a missing
-' file, section or key gives the default; a write creates the file and the section and replaces or
-' appends the key; a Nothing value deletes the key and a Nothing key the section.
+' INI files read and written in place. Sections and keys match without regard to case or to the
+' spaces around their names (a write keeps the names without them); a missing file, section or
+' key gives the default; a write creates the file and the section and replaces or appends the key;
+' a Nothing value deletes the key and a Nothing key the section.
 Imports System.IO
 
 Partial Module GlobalFunctionsAndSubs
@@ -28,7 +29,7 @@ Partial Module GlobalFunctionsAndSubs
             t = Lines(i).Trim
             e = t.IndexOf("]"c)
             If t.StartsWith("[") And e > 0 Then
-                If String.Equals(t.Substring(1, e - 1).Trim, If(Section, ""), StringComparison.OrdinalIgnoreCase) Then Return i
+                If String.Equals(t.Substring(1, e - 1).Trim, Trim(Section), StringComparison.OrdinalIgnoreCase) Then Return i
             End If
         Next
         Return -1
@@ -48,7 +49,7 @@ Partial Module GlobalFunctionsAndSubs
         Dim i, e As Integer
         For i = s + 1 To ProfileSectionEnd(Lines, s) - 1
             e = Lines(i).IndexOf("="c)
-            If e > 0 AndAlso String.Equals(Lines(i).Substring(0, e).Trim, If(Key, ""), StringComparison.OrdinalIgnoreCase) Then Return i
+            If e > 0 AndAlso String.Equals(Lines(i).Substring(0, e).Trim, Trim(Key), StringComparison.OrdinalIgnoreCase) Then Return i
         Next
         Return -1
     End Function
@@ -77,6 +78,8 @@ Partial Module GlobalFunctionsAndSubs
     ' Returns non-zero on success.
     Public Function WritePrivateProfileString(ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lplFilename As String) As Integer
         If lpApplicationName Is Nothing Or lplFilename = "" Then Return 0
+        lpApplicationName = Trim(lpApplicationName)
+        If lpKeyName IsNot Nothing Then lpKeyName = Trim(lpKeyName)
         Dim Lines As List(Of String) = ReadProfileLines(lplFilename)
         If Lines Is Nothing Then Return 0
         Dim s As Integer = ProfileSection(Lines, lpApplicationName)
