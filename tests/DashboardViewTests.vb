@@ -56,14 +56,16 @@ Public Class DashboardViewTests
     End Sub
 
     <Fact>
-    Public Sub ZoomScalesTheGridFont()
+    Public Sub ZoomScalesTheCellTextAndRows()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
-            Dim Grid As DataGridView = Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First()
             Dashboard.ToolStripMenuItem10.PerformClick()
-            Dim Small As Single = Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First().Font.Size
+            Dim Row As DataGridViewRow = Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First().Rows(0)
+            Dim SmallText As Single = Row.Cells(0).InheritedStyle.Font.Size, SmallRow As Integer = Row.Height
             Dashboard.ToolStripMenuItem5.PerformClick()
-            Assert.True(Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First().Font.Size > Small)
+            Row = Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First().Rows(0)
+            Assert.True(Row.Cells(0).InheritedStyle.Font.Size > SmallText, SmallText & " " & Row.Cells(0).InheritedStyle.Font.Size)
+            Assert.True(Row.Height > SmallRow, SmallRow & " " & Row.Height)
         Finally
             CloseDashboard()
         End Try

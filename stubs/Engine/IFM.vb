@@ -333,9 +333,17 @@ Partial Module EncoreFunctions
         f.Grid.Dock = DockStyle.Fill
         FontSize = CSng(Val(GetAPIString(GetMatrixVar(f.hMatrix, "INPFontSize", ""))))
         If FontSize > 0 Then f.Grid.Font = New Font(f.Grid.Font.FontFamily, FontSize)
+        ' Mono's grid gives its cell and header styles a font of their own when it is made: they take the
+        ' grid's font (the zoom), and rows, column headers and columns a size to fit it.
+        f.Grid.DefaultCellStyle.Font = f.Grid.Font
+        f.Grid.RowHeadersDefaultCellStyle.Font = f.Grid.Font
+        f.Grid.ColumnHeadersDefaultCellStyle.Font = f.Grid.Font
+        f.Grid.RowTemplate.Height = f.Grid.Font.Height + 9
+        f.Grid.ColumnHeadersHeight = f.Grid.RowTemplate.Height
         For Each c As Short In t.Cols
             Col = New DataGridViewTextBoxColumn
             Col.SortMode = DataGridViewColumnSortMode.NotSortable
+            Col.Width = Col.Width * f.Grid.Font.Height \ Control.DefaultFont.Height
             f.Grid.Columns.Add(Col)
         Next
         For i = 1 To If(t.Cols.Count > 0, t.Rows.Count, 0)
