@@ -119,20 +119,16 @@ Public Class ChartTests
     Public Sub MovingAverageAddsTheRowsRollingAverageColumnsAsALine()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
-            ' The rolling-average block follows the month, budget month, YTD and budget YTD blocks.
-            Dim FirstAvgCol As Short = GetNumMonths(GlobModelName) + GetBudMonths(GlobModelName) + GetYTDMonths(GlobModelName) + GetBudYTDMonths(GlobModelName) + 1
             Dim Row As Short = FocusRowNow()
-            For i As Integer = 1 To UBound(GlobSelectColArray)
-                PutCell(hMatrixSales, 1000 + i, Row, FirstAvgCol + GlobSelectColArray(i) - 1)
-            Next
+            Assert.True(Dashboard.pictRoll.Visible)
             ClickOn(Dashboard.pictRoll)
             Dim Average As Series = Dashboard.dvchart.Series("Series2")
             Assert.Equal("Moving Avg", Average.LegendText)
             Assert.Equal(SeriesChartType.Line, Average.ChartType)
-            Dim CellVal As Double
+            ' The sample's rolling averages are those of the three months to each month shown.
             For i As Integer = 1 To UBound(GlobSelectColArray)
-                GetCell(hMatrixSales, CellVal, Row, FirstAvgCol + GlobSelectColArray(i) - 1)
-                Assert.Equal(CellVal, Average.Points(i - 1).YValues(0))
+                Dim Col As Short = GlobSelectColArray(i)
+                Assert.Equal((Cell(Row, Col - 2S) + Cell(Row, Col - 1S) + Cell(Row, Col)) / 3, Average.Points(i - 1).YValues(0), 6)
             Next
             AssertSeriesIsRow(Dashboard.dvchart.Series("Series1"), Row)
             ClickOn(Dashboard.pictRoll)

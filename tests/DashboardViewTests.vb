@@ -196,6 +196,28 @@ Public Class DashboardViewTests
     End Sub
 
     <Fact>
+    Public Sub NextYearBudgetIsShownAndTheNextYearCopiesFillItAndTakeItBack()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            ' Next year is projected in columns 37-48; its budget is 61-72.
+            Dim Projected As Double() = Enumerable.Range(37, 12).Select(Function(c) Cell(SalesA, CShort(c))).ToArray()
+            Assert.NotEqual(Projected, Enumerable.Range(61, 12).Select(Function(c) Cell(SalesA, CShort(c))).ToArray())
+            ' Budget › NY shows this year's months, then next year's budget months.
+            Dashboard.cmdBudTypeNY.PerformClick()
+            Assert.Equal(Enumerable.Range(61, 12).Select(Function(c) GetAPIString(GetColName(hMatrixSales, CShort(c)))), Headers(Dashboard).Skip(12))
+            AnswerDialog("Yes", "", "MessageBoxForm")
+            Dashboard.CopyProjectionsToNextYearBudgetToolStripMenuItem.PerformClick()
+            Assert.Equal(Projected, Enumerable.Range(61, 12).Select(Function(c) Cell(SalesA, CShort(c))).ToArray())
+            PutCell(hMatrixSales, 1234, SalesA, 61)
+            AnswerDialog("Yes", "", "MessageBoxForm")
+            Dashboard.CopyNextYearBudgetToProjectionsToolStripMenuItem.PerformClick()
+            Assert.Equal(1234.0, Cell(SalesA, 37))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ForecastSettingsOpensTheForecastPeriods()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
@@ -298,12 +320,10 @@ Public Class DashboardViewTests
     Public Sub FillWithBudgetPutsTheBudgetMonthsIntoTheProjectionsThatHaveOne()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
-            ' Nov and Dec 2026 have budget columns (59, 60); Jan 2027 on has none and stays.
-            Dim Budget() As Double = {Cell(SalesA, 59), Cell(SalesA, 60)}
-            Dim Jan As Double = Cell(SalesA, FirstProj + 2)
+            ' Nov and Dec 2026 take the current year's budget (59, 60), Jan-Dec 2027 the next year's (61-72).
+            Dim Budget() As Double = Enumerable.Range(59, 14).Select(Function(c) Cell(SalesA, CShort(c))).ToArray()
             Dim Projected As Double() = Forecast(Dashboard, Dashboard.optFillwithBudget, Function(c) Cell(SalesA, CShort(c)))
-            Assert.Equal(Budget, Projected.Take(2).ToArray())
-            Assert.Equal(Jan, Projected(2))
+            Assert.Equal(Budget, Projected)
         Finally
             CloseDashboard()
         End Try

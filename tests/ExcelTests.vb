@@ -63,18 +63,16 @@ Public Class ExcelTests
         Dim Dashboard As frmDashboard = OpenDashboard()
         Dim Folder As String = NewTempFolder()
         Try
-            ' The template lists the rows whose class begins "ImportPL": the logic gives two rows that class.
-            Dim Logic As String = Path.Combine(Folder, "Classes.XL")
-            File.WriteAllLines(Logic, File.ReadAllLines(Path.Combine(ProgramPath, "Sample", "Sample.XL")).Select(Function(l) If(l.StartsWith("""Sales - Product") Or l = """Rent""", l & " [ImportPL]", l)))
-            AssociateLogicWithMatrix(hMatrixSales, Logic)
+            ' The template lists the rows whose class begins "ImportPL": the sample's sales and cost lines.
             Dim Template As String = Path.Combine(Folder, "Template.xlsx")
             DoCreateExcelTemplate(Template, "No", "Yes", "No", "Jan 2027", "Mar 2027", "Yes")
 
             Using Book As New XLWorkbook(Template)
                 Dim Sheet = Book.Worksheet(1)
                 Assert.Equal({"Jan 2027", "Feb 2027", "Mar 2027"}, {Sheet.Cell(1, 2).GetString(), Sheet.Cell(1, 3).GetString(), Sheet.Cell(1, 4).GetString()})
-                Assert.Equal({"Income Statement Items:", "", "Sales - Product A", "Sales - Product B", "Rent"}, Enumerable.Range(2, 5).Select(Function(r) Sheet.Cell(r, 1).GetString()))
-                Assert.Equal(CellAt("Rent", "Mar 2027"), Sheet.Cell(6, 4).GetDouble())
+                Assert.Equal({"Income Statement Items:", "", "Sales - Product A", "Sales - Product B", "Sales - Services", "Cost of Goods Sold", "Salaries and Wages", "Rent"},
+                             Enumerable.Range(2, 8).Select(Function(r) Sheet.Cell(r, 1).GetString()))
+                Assert.Equal(CellAt("Rent", "Mar 2027"), Sheet.Cell(9, 4).GetDouble())
                 Sheet.Cell(5, 3).Value = 12345.5
                 Book.Save()
             End Using

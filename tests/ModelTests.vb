@@ -234,7 +234,7 @@ Public Class ModelTests
             Assert.Equal(Rent, GetRowNum(hMatrixSales, "Rent"))
             Assert.Equal(Marketing, GetRowNum(hMatrixSales, "Marketing"))
             Assert.Equal(4500.0, Cell(Marketing, 1))
-            Assert.Equal("Budget", GetAPIString(GetRowName(hMatrixSales, GetMatrixMetrics(hMatrixSales, 1) - 1, 0)))
+            Assert.Equal("Count", GetAPIString(GetRowName(hMatrixSales, GetMatrixMetrics(hMatrixSales, 1), 0)))
         Finally
             CloseDashboard()
         End Try

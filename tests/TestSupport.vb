@@ -24,22 +24,19 @@ Friend Module TestSupport
     End Function
 
     ''' <summary>
-    ''' Copies of the sample model in Folder whose cells are the sample's times each factor, with a "Count" row of ones
-    ''' (the row a consolidation counts its included companies in).
+    ''' Copies of the sample model in Folder whose cells are the sample's times each factor, but for the shipped "Count"
+    ''' row of ones (the row a consolidation counts its included companies in).
     ''' </summary>
     Friend Sub MakeCompanies(Folder As String, ParamArray Factors() As Integer)
-        Dim Lines As List(Of String) = File.ReadAllLines(Path.Combine(ProgramPath, "Sample", "Data", "Sample.MTX")).ToList()
-        Dim NumRows As Integer = CInt(Lines.First(Function(l) l.StartsWith("Rows=")).Substring(5)) + 1
+        Dim Lines As String() = File.ReadAllLines(Path.Combine(ProgramPath, "Sample", "Data", "Sample.MTX"))
+        Dim CountCells As String = "Cell=" & Lines.First(Function(l) l Like "Row=*|Count|*").Split("|"c)(0).Substring(4) & "|"
         For Each Factor As Integer In Factors
             Dim Company As List(Of String) = Lines.Select(Function(l)
-                                                               If l.StartsWith("Rows=") Then Return "Rows=" & NumRows
-                                                               If Not l.StartsWith("Cell=") Then Return l
+                                                               If Not l.StartsWith("Cell=") OrElse l.StartsWith(CountCells) Then Return l
                                                                Dim Parts() As String = l.Split("|"c)
                                                                Parts(2) = (Double.Parse(Parts(2), Globalization.CultureInfo.InvariantCulture) * Factor).ToString("R", Globalization.CultureInfo.InvariantCulture)
                                                                Return String.Join("|", Parts)
                                                            End Function).ToList()
-            Company.Add("Row=" & NumRows & "|Count||0,0,0")
-            Company.AddRange(Enumerable.Range(1, 149).Select(Function(c) "Cell=" & NumRows & "|" & c & "|1"))
             File.WriteAllLines(Path.Combine(Folder, "Comp" & Factor & ".MTX"), Company)
         Next
     End Sub

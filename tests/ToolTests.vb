@@ -130,10 +130,6 @@ Public Class ToolTests
         Dim Csv As String = Path.Combine(Folder, "PL.csv")
         File.WriteAllLines(Csv, {"~~,~Jan '26~,~Feb '26~,~TOTAL~", "~Ordinary Income/Expense~", "~Income~", "~Product A Sales~,~100.00~,~200.00~,~300.00~",
                                  "~Consulting~,~50.00~,~60.00~,~110.00~", "~Total Income~,~150.00~,~260.00~,~410.00~"}.Select(Function(l) l.Replace("~", Chr(34))))
-        ' The sample's rows carry no classes; the mapper offers the rows of class ImportPL.
-        Dim Logic As String = Path.Combine(Folder, "Classes.XL")
-        File.WriteAllLines(Logic, File.ReadAllLines(Path.Combine(ProgramPath, "Sample", "Sample.XL")).Select(Function(l) If(l.StartsWith("~Sales - ".Replace("~", Chr(34))), l & " [ImportPL Revenue,Sales,]", l)))
-        AssociateLogicWithMatrix(hMatrixSales, Logic)
         GlobPLImportFile = Csv
         GlobBSImportFile = ""
         GlobRowMapFileName = Path.Combine(Folder, "Ledger.SRM")
