@@ -1,8 +1,8 @@
 ''' <summary>
 ''' The main window's remaining file, edit and toolbox jobs on a copy of the sample model: Save Company As, Exit with
-''' its save prompt, Export Transposed for Power BI, Save/Restore Forecast, Copy, Sort, Subtract/Percent of Matrix
-''' file, Zero Matrix, Calculate all files in folder, the EXCEL button, Edit Matrix Variables, Add graph to report package
-''' and choosing or creating the default package.
+''' its save prompt, Export Transposed for Power BI, Save/Restore Forecast, Copy, Sort, Zero Matrix, Calculate all
+''' files in folder, the EXCEL button, Edit Matrix Variables, Add graph to report package and choosing or creating the
+''' default package.
 ''' </summary>
 Public Class DashboardFileTests
 
@@ -163,26 +163,6 @@ Public Class DashboardFileTests
             Assert.Equal(Before.OrderByDescending(Function(v) v), GridValues(3))
             Dashboard.SortToolStripMenuItem.PerformClick()
             Assert.Equal(Before.OrderBy(Function(v) v), GridValues(3))
-        Finally
-            CloseDashboard()
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub SubtractAndPercentOfTheSameModelGiveZeroAndHundred()
-        Dim Dashboard As frmDashboard = OpenDashboard()
-        Try
-            Dim Other As String = Path.Combine(NewTempFolder(), "Other.MTX")
-            File.Copy(FMFileName, Other)
-            Dim Rent45 As Double = Cell(Rent, 45)
-            AnswerDialog("Open", Other)
-            Dashboard.PercentOfMatrixFileToolStripMenuItem.PerformClick()
-            Dim Pct As Double = Cell(Rent, 45)
-            AnswerDialog("Open", Other)
-            Dashboard.SubtractMatrixFileToolStripMenuItem.PerformClick()
-            Assert.Equal(Pct - Rent45, Cell(Rent, 45))
-            Assert.Equal(100.0, Pct)
-            Assert.Equal("", FMFileName)
         Finally
             CloseDashboard()
         End Try

@@ -2,7 +2,8 @@ Imports System.IO
 
 ''' <summary>
 ''' The main window's view and forecast jobs not covered elsewhere (modes, ranges, zoom, find, logic, slideshow,
-''' the other forecast methods and Undo, copy projections to budget, notes, help, licence) on a copy of the sample model.
+''' the other forecast methods and Undo, forecast settings, copies between projections and budget, notes, help, licence)
+''' on a copy of the sample model.
 ''' </summary>
 Public Class DashboardViewTests
 
@@ -90,7 +91,8 @@ Public Class DashboardViewTests
         Try
             IFMSetFocusCell(hInput, hMatrixSales, 12, LastHist)
             Dashboard.cmdFX.PerformClick()
-            Assert.NotEqual("", Dashboard.txtFunction.Text.Trim())
+            Assert.StartsWith("1. ", Dashboard.txtFunction.Text)
+            Assert.EndsWith("Net Income" & vbCrLf & """Net Income"" = ""Gross Margin"" - ""Total Operating Expenses""", Dashboard.txtFunction.Text)
         Finally
             CloseDashboard()
         End Try
@@ -196,12 +198,42 @@ Public Class DashboardViewTests
     End Sub
 
     <Fact>
-    Public Sub ForecastSettingsOpensTheForecastPeriods()
+    Public Sub CopyCurrentYearBudgetToProjectionsFillsTheYearsProjectedMonths()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
-            Assert.True(Opens(Of frmAskForecastPeriods)(Dashboard.ForecastSettingsToolStripMenuItem))
+            Dashboard.cmdProjections.PerformClick()
+            ' Nov and Dec 2026 (columns 35-36) take their budget (59-60); 2027 stays as it was.
+            Dim Budget As Double() = {Cell(SalesA, 59), Cell(SalesA, 60)}, Jan2027 As Double = Cell(SalesA, 37)
+            Assert.NotEqual(Budget, {Cell(SalesA, 35), Cell(SalesA, 36)})
+            AnswerDialog("Yes", "", "MessageBoxForm")
+            Dashboard.CopyCurrentYearBudgetToProjectionsToolStripMenuItem.PerformClick()
+            Assert.Equal(Budget, {Cell(SalesA, 35), Cell(SalesA, 36)})
+            Assert.Equal(Jan2027, Cell(SalesA, 37))
         Finally
             CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ForecastSettingsKeepTheForecastToTheChosenMonths()
+        Dim Profile As String = Path.Combine(ProgramPath, "Sample", "UserProfile-Admin.ini"), Shipped As Byte() = File.ReadAllBytes(Profile)
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dim Before As Double() = Enumerable.Range(FirstProj, LastProj - FirstProj + 1).Select(Function(c) Cell(SalesA, CShort(c))).ToArray()
+            WhenShown(Of frmAskForecastPeriods)(Sub(f)
+                                                    f.comboFirstForecastMonth.SelectedItem = "Jan 2027"
+                                                    f.comboLastForecastMonth.SelectedItem = "Jun 2027"
+                                                    f.cmdOK.PerformClick()
+                                                End Sub)
+            Dashboard.ForecastSettingsToolStripMenuItem.PerformClick()
+            Dim Projected As Double() = Forecast(Dashboard, Dashboard.optSimpleTrend, Function(c) 1000 + 50 * c)
+            ' Jan - Jun 2027 are columns 37-42.
+            For c As Integer = FirstProj To LastProj
+                Assert.Equal(If(c >= 37 AndAlso c <= 42, 1000 + 50 * c, Before(c - FirstProj)), Projected(c - FirstProj), 6)
+            Next
+        Finally
+            CloseDashboard()
+            File.WriteAllBytes(Profile, Shipped)
         End Try
     End Sub
 

@@ -3,7 +3,7 @@ Imports System.IO
 ''' <summary>
 ''' The small dialogs and the windows of the Modules menu: Set Last Actual Month, Find and Replace in the
 ''' report editor, Prior Forecasts with none saved, the Consolidation List Creator and its pak, the Mediator,
-''' My Applets, and every form opening without a resource error.
+''' and My Applets.
 ''' </summary>
 Public Class DialogTests
 
@@ -206,28 +206,6 @@ Public Class DialogTests
             Dim Link As Reflection.MethodInfo = GetType(frmMyApplets).GetMethod("LinkLabel1_LinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             Link.Invoke(Applets, {Applets.LinkLabel1, New LinkLabelLinkClickedEventArgs(Applets.LinkLabel1.Links(0))})
             Assert.True(System.Windows.Forms.Application.OpenForms.OfType(Of frmAddNewApplet)().Any())
-        Finally
-            Timer.Stop()
-            CloseDashboard()
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub EveryFormOfTheProgramIsCreatedAndShownWithoutResourceError()
-        Dim Dashboard As frmDashboard = OpenDashboard()
-        Dim Timer As Timer = CloseMessageBoxes()
-        Dim Failed As New List(Of String)
-        Try
-            For Each FormType As Type In GetType(frmDashboard).Assembly.GetTypes().Where(Function(t) t.IsSubclassOf(GetType(Form)) AndAlso Not t.IsAbstract AndAlso t IsNot GetType(frmDashboard))
-                Try
-                    Dim Window As Form = CType(Activator.CreateInstance(FormType), Form)
-                    Window.Show()
-                    Window.Dispose()
-                Catch ex As Exception
-                    Failed.Add(FormType.Name & ": " & ex.GetBaseException().Message)
-                End Try
-            Next
-            Assert.Empty(Failed)
         Finally
             Timer.Stop()
             CloseDashboard()

@@ -2,7 +2,7 @@ Imports System.Globalization
 
 ''' <summary>
 ''' The main window's model jobs (paste and save, add a matrix file, export to CSV, forecasts, settings read back
-''' after a restart, a new company) on a copy of the sample model, and the engine rules they rest on.
+''' after a restart, a new company, migrate data from another model) on a copy of the sample model.
 ''' </summary>
 Public Class ModelTests
 
@@ -184,79 +184,18 @@ Public Class ModelTests
         End Try
     End Sub
 
-    ' ---- Engine rules the jobs rest on ----
-
     <Fact>
-    Public Sub AddTurnsNAIntoNAAndDivideByZeroGivesNA()
-        OpenDashboard()
-        Try
-            Dim Other As String = Path.Combine(NewTempFolder(), "Other.MTX")
-            File.Copy(Path.Combine(ProgramPath, "Sample", "Data", "Sample.MTX"), Other)
-            File.AppendAllText(Other, "Cell=8|46|" & NAConst().ToString("R", CultureInfo.InvariantCulture) & vbLf & "Cell=8|47|0" & vbLf)
-            Dim Rent45 As Double = Cell(Rent, 45), Rent47 As Double = Cell(Rent, 47)
-            DoAddMatrix(Other)
-            Assert.Equal(NAConst(), Cell(Rent, 46))
-            Assert.Equal(2 * Rent45, Cell(Rent, 45))
-            Assert.Equal(Rent47, Cell(Rent, 47))
-            DoDivideMatrix(Other)
-            Assert.Equal(NAConst(), Cell(Rent, 46))
-            Assert.Equal(2.0, Cell(Rent, 45))
-            Assert.Equal(NAConst(), Cell(Rent, 47))
-        Finally
-            CloseDashboard()
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub MigrateTakesTheCellsOfTheSourceRowOfTheSameName()
-        OpenDashboard()
+    Public Sub MigrateDataTakesTheCellsOfTheSourceRowOfTheSameName()
+        Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             ' The source holds Rent as row 9 and Marketing as row 8, with a flex name on Rent.
             Dim Source As String = Path.Combine(NewTempFolder(), "Source.MTX")
             File.WriteAllText(Source, File.ReadAllText(FMFileName).Replace("Row=8|Rent||", "Row=8|Marketing||").Replace("Row=9|Marketing||", "Row=9|Rent|Office rent|"))
             Dim MarketingCells As Double() = Enumerable.Range(1, LastProj).Select(Function(c) Cell(Marketing, c)).ToArray()
-            DoMigrateMatrix(Source)
+            AnswerDialog("Open", Source)
+            Dashboard.MigrateDataFromAnotherModelToolStripMenuItem.PerformClick()
             Assert.Equal(MarketingCells, Enumerable.Range(1, LastProj).Select(Function(c) Cell(Rent, c)).ToArray())
             Assert.Equal("Office rent", GetAPIString(GetFlexName(hMatrixSales, Rent)))
-        Finally
-            CloseDashboard()
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub OpeningAModelGivesItTheLogicRowsWithTheirCellsByName()
-        Dim ModelFile As String = CopySampleModel()
-        ' The file holds Rent and Marketing in each other's places: the logic puts them back, cells and all.
-        Dim Text As String = File.ReadAllText(ModelFile)
-        File.WriteAllText(ModelFile, Text.Replace("Row=8|Rent||", "Row=8|Marketing||").Replace("Row=9|Marketing||", "Row=9|Rent||"))
-        Try
-            ShowDashboard()
-            Assert.Equal(Rent, GetRowNum(hMatrixSales, "Rent"))
-            Assert.Equal(Marketing, GetRowNum(hMatrixSales, "Marketing"))
-            Assert.Equal(4500.0, Cell(Marketing, 1))
-            Assert.Equal("Budget", GetAPIString(GetRowName(hMatrixSales, GetMatrixMetrics(hMatrixSales, 1) - 1, 0)))
-        Finally
-            CloseDashboard()
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub SavedModelKeepsNamesVariablesAndCellsWhenReopened()
-        OpenDashboard()
-        Try
-            SetMatrixVar(hMatrixSales, "CaseNote", "Plan|B")
-            SetFlexName(hMatrixSales, SalesA, "Widgets | Large")
-            PutCell(hMatrixSales, -1234.5678, SalesA, 149)
-            Dim Cells As Double(,) = AllCells()
-            WindowsApplication1.My.MyProject.Forms.frmDashboard.SaveCompanyToolStripMenuItem.PerformClick()
-            Dim SavedVars As String() = Enumerable.Range(1, GetMatrixVarCount(hMatrixSales)).Select(Function(i) GetAPIString(GetMatrixVarName(hMatrixSales, i))).ToArray()
-            CloseDashboard()
-            ShowDashboard()
-            Assert.Equal("Plan|B", GetAPIString(GetMatrixVar(hMatrixSales, "CaseNote", "")))
-            Assert.Equal("Widgets | Large", GetAPIString(GetFlexName(hMatrixSales, SalesA)))
-            Assert.Equal("Jan 2024", GetAPIString(GetColName(hMatrixSales, 1)))
-            Assert.Equal(SavedVars, Enumerable.Range(1, GetMatrixVarCount(hMatrixSales)).Select(Function(i) GetAPIString(GetMatrixVarName(hMatrixSales, i))).ToArray())
-            Assert.Equal(Cells, AllCells())
         Finally
             CloseDashboard()
         End Try

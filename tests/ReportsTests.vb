@@ -1,7 +1,10 @@
 Imports System.Drawing
 Imports System.Drawing.Printing
 
-''' <summary>The Reports window: preview, print and Excel export of one report, and report packages.</summary>
+''' <summary>
+''' The Reports window: preview, print and Excel export of one report, report packages with their insert dialogs and
+''' graph editor, and the report list editor.
+''' </summary>
 Public Class ReportsTests
     ''' <summary>Opens Reports (its default instance, as the dashboard menu does) and runs Check on it, then closes everything.</summary>
     Private Sub WithReports(Check As Action(Of frmReports), Optional Package As String = "")
@@ -36,19 +39,18 @@ Public Class ReportsTests
         Return Rpk
     End Function
 
-    ''' <summary>Draws the form's document through a preview controller and counts the dark pixels of its first page.</summary>
+    ''' <summary>Draws the form's document through a preview controller and counts the inked pixel rows of its first page.</summary>
     Private Function InkOnFirstPage(Doc As PrintDocument) As Integer
         Dim Preview As New PreviewPrintController
         Doc.PrintController = Preview
         Doc.Print()
-        Dim Page As Bitmap = New Bitmap(Preview.GetPreviewPageInfo()(0).Image)
-        Dim Ink As Integer = 0
-        For x As Integer = 0 To Page.Width - 1 Step 2
-            For y As Integer = 0 To Page.Height - 1 Step 2
-                If Page.GetPixel(x, y).GetBrightness() < 0.5 Then Ink += 1
-            Next
-        Next
-        Return Ink
+        Return InkedRows(Preview.GetPreviewPageInfo()(0).Image)
+    End Function
+
+    ''' <summary>The pixel rows of a previewed page that hold dark pixels: the taller the text, the more.</summary>
+    Private Function InkedRows(Image As Image) As Integer
+        Dim Page As New Bitmap(Image)
+        Return Enumerable.Range(0, Page.Height).Count(Function(y) Enumerable.Range(0, Page.Width \ 2).Any(Function(x) Page.GetPixel(2 * x, y).GetBrightness() < 0.5))
     End Function
 
     <Fact>
@@ -59,7 +61,7 @@ Public Class ReportsTests
                         Assert.Same(Reports.PrintDocument1, Reports.PrintPreviewControl1.Document)
                         GlobQueueRepNum = 1
                         Dim Ink As Integer = InkOnFirstPage(Reports.PrintDocument1)
-                        Assert.True(Ink > 500)
+                        Assert.True(Ink > 100, Ink.ToString())
                     End Sub)
     End Sub
 
@@ -129,14 +131,119 @@ Public Class ReportsTests
     End Sub
 
     <Fact>
-    Public Sub ResetBetweenReportsPutsFontBackToTheBaseOneForPageAndExcel()
-        ResetReportParams(-1)
-        PrintFontSize(Nothing, "28")
-        GlobExcelFontName = Nothing
-        ResetReportParams(-1)
-        Assert.Equal(1, SizeActiveIndex)
-        Assert.Equal(1, FontActiveIndex)
-        Assert.Equal("Arial", GlobExcelFontName)
-        Assert.Equal(10.0F, globfont(FontActiveIndex, SizeActiveIndex, 1).Size)
+    Public Sub AReportAfterATitlePagePrintsInItsOwnFont()
+        ' The title page prints in 28 point; the report after it starts again from the base font, as it does after
+        ' another report. A one-line report ending its page comes first, as the first page starts where the last
+        ' print or preview stopped and the sample report does not end its page.
+        Dim Folder As String = NewTempFolder()
+        Dim Rpk As String = Path.Combine(Folder, "Title.RPK")
+        File.WriteAllText(Path.Combine(Folder, "Line.Rep"), "Text 'Monthly Review'" & vbCrLf & "FormFeed" & vbCrLf)
+        File.WriteAllText(Rpk, String.Join(vbCrLf, {"[Overall]", "RepPack1=RepPack1", "[RepPack1]", "NumReports=4",
+            "ReportType1=Standalone", "RepFile1=" & Path.Combine(Folder, "Line.Rep"), "ReportType2=Standalone", "RepFile2=<ModelPath>Sample-PL.Rep",
+            "ReportType3=TITLE PAGE", "TitleOne3=Sample Company", "ReportType4=Standalone", "RepFile4=<ModelPath>Sample-PL.Rep"}) & vbCrLf)
+        WithReports(Sub(Reports)
+                        Dim Preview As New PreviewPrintController
+                        ' The package goes to the printer through a standard controller; its pages are drawn for the preview instead.
+                        AddHandler Reports.PrintDocument1.BeginPrint, Sub(s, e) Reports.PrintDocument1.PrintController = Preview
+                        AnswerDialog("OK")
+                        AnswerDialog("OK", "", "MessageBoxForm")
+                        ClickOn(Reports.cmdRunRPK)
+                        Dim Pages As Integer() = Preview.GetPreviewPageInfo().Select(Function(p) InkedRows(p.Image)).ToArray()
+                        Assert.Equal(4, Pages.Length)
+                        Assert.Equal(Pages(1), Pages(3))
+                    End Sub, Rpk)
+    End Sub
+
+    <Fact>
+    Public Sub ReportListEditorAddsAReportToTheRowSets()
+        Dim ControlFile As String = Path.Combine(ProgramPath, "Sample", "FinMod.SMD"), Shipped As Byte() = File.ReadAllBytes(ControlFile)
+        Try
+            WithReports(Sub(Reports)
+                            WhenShown(Of frmEditReportList)(Sub(f)
+                                                                WhenShown(Of frmInsertReport)(Sub(i)
+                                                                                                  i.txtDescription.Text = "Current Year"
+                                                                                                  i.txtFileName.Text = "Sample-CY.Rep"
+                                                                                                  i.cmdOK.PerformClick()
+                                                                                              End Sub)
+                                                                f.cmdInsert.PerformClick()
+                                                                f.cmdSave.PerformClick()
+                                                            End Sub)
+                            ClickOn(Reports.cmdEditRepList)
+                            Assert.Equal({"Current Year", "Profit and Loss"}, Reports.listReports.Items.Cast(Of String)().ToArray())
+                        End Sub)
+            Assert.Equal("Sample-CY.Rep", ReadINIString("Reports", "Rep1", ControlFile))
+            Assert.Equal("Sample-PL.Rep", ReadINIString("Reports", "Rep2", ControlFile))
+        Finally
+            File.WriteAllBytes(ControlFile, Shipped)
+        End Try
+    End Sub
+
+    ''' <summary>Runs Answer on the package's Insert window, clicked from Reports, then saves the package.</summary>
+    Private Sub InsertIntoPackage(Rpk As String, Answer As Action(Of frmInsertRPK))
+        WithReports(Sub(Reports)
+                        WhenShown(Of frmInsertRPK)(Answer)
+                        ClickOn(Reports.cmdInsertDividerRPK)
+                        ClickOn(Reports.cmdSave)
+                    End Sub, Rpk)
+    End Sub
+
+    <Fact>
+    Public Sub InsertedTitlePageGoesAtTheTopOfThePackageWithItsTitles()
+        Dim Rpk As String = WritePackage()
+        InsertIntoPackage(Rpk, Sub(f)
+                                   WhenShown(Of frmInsertTitlePage)(Sub(t)
+                                                                        t.txtTitle1.Text = "Acme Widgets"
+                                                                        t.txtTitle2.Text = "Monthly Review"
+                                                                        t.cmdInsert.PerformClick()
+                                                                    End Sub)
+                                   f.optTitlePage.Checked = True
+                                   f.cmdInsert.PerformClick()
+                               End Sub)
+        Assert.Equal("5", ReadINIString("RepPack1", "NumReports", Rpk))
+        Assert.Equal("TITLE PAGE", ReadINIString("RepPack1", "ReportType1", Rpk))
+        Assert.Equal("Acme Widgets", ReadINIString("RepPack1", "TitleOne1", Rpk))
+        Assert.Equal("Monthly Review", ReadINIString("RepPack1", "TitleTwo1", Rpk))
+        Assert.Equal("ByCol", ReadINIString("RepPack1", "ReportType2", Rpk))
+    End Sub
+
+    <Fact>
+    Public Sub InsertedGraphControlKeepsItsGraphsPerPageAndFourQuadrantChoice()
+        Dim Rpk As String = WritePackage()
+        InsertIntoPackage(Rpk, Sub(f)
+                                   WhenShown(Of frmInsertGraphFormatControl)(Sub(g)
+                                                                                 g.txtTitle1.Text = "Sales graphs"
+                                                                                 g.spinMaxGraphs.Value = 4
+                                                                                 g.CheckDoing4QuadSpecial.Checked = True
+                                                                                 g.cmdInsert.PerformClick()
+                                                                             End Sub)
+                                   f.optGraphControl.Checked = True
+                                   f.cmdInsert.PerformClick()
+                               End Sub)
+        Assert.Equal("GRAPH CONTROL", ReadINIString("RepPack1", "ReportType1", Rpk))
+        Assert.Equal("Sales graphs", ReadINIString("RepPack1", "TitleOne1", Rpk))
+        Assert.Equal("4", ReadINIString("RepPack1", "GraphsPerPage1", Rpk))
+        Assert.Equal("Yes", ReadINIString("RepPack1", "4QuadSpecial1", Rpk))
+    End Sub
+
+    <Fact>
+    Public Sub GraphEditorOpenedByRightClickChangesTheGraphItem()
+        Dim Rpk As String = WritePackage()
+        WithReports(Sub(Reports)
+                        WhenShown(Of frmEditGraphSpec)(Sub(f)
+                                                           f.txtRowName.Text = "Net Income"
+                                                           f.checkVsRow.Checked = True
+                                                           f.txtVsRowName.Text = "Total Sales"
+                                                           f.comboTimePeriodType.SelectedItem = "Quarters"
+                                                           f.cmdUpdate.PerformClick()
+                                                       End Sub)
+                        Dim Grid As DataGridView = Reports.gridReportPackage
+                        Grid.CurrentCell = Grid.Rows(1).Cells(1)
+                        GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid, {New MouseEventArgs(MouseButtons.Right, 1, 10, 10, 0)})
+                        ClickOn(Reports.cmdSave)
+                    End Sub, Rpk)
+        Assert.Equal("AnchorRowGraph", ReadINIString("RepPack1", "GraphType2", Rpk))
+        Assert.Equal("Net Income", ReadINIString("RepPack1", "RowName2", Rpk))
+        Assert.Equal("Total Sales", ReadINIString("RepPack1", "AnchorRowName2", Rpk))
+        Assert.Equal("Quarters", ReadINIString("RepPack1", "PeriodType2", Rpk))
     End Sub
 End Class

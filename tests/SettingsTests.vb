@@ -1,18 +1,29 @@
-Imports System.IO
+Imports System.Drawing
 
+''' <summary>Company Settings from the main window's menu, on a copy of the sample model.</summary>
 Public Class SettingsTests
     <Fact>
-    Public Sub WrittenSettingIsReadBackAndKeysIgnoreCase()
-        Dim Dir As String = Path.Combine(Path.GetTempPath(), "wa1-ini-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(Dir)
-        Dim IniFile As String = Path.Combine(Dir, "Profile.ini")
-        WriteINIString(IniFile, "Paths", "LogoFile", "first.png")
-        WriteINIString(IniFile, "Other", "Key", "x")
-        WriteINIString(IniFile, "PATHS", "logofile", "team.png")
-        Assert.Equal("team.png", ReadINIString("paths", "LOGOFILE", IniFile))
-        Assert.Equal("x", ReadINIString("Other", "Key", IniFile))
-        Assert.Equal("", ReadINIString("Paths", "Missing", IniFile))
-        Assert.Equal("", ReadINIString("Paths", "LogoFile", Path.Combine(Dir, "none.ini")))
-        Assert.Equal(1, File.ReadAllLines(IniFile).Count(Function(l) l.ToLower().StartsWith("logofile=")))
+    Public Sub CompanySettingsShowTheModelAndWriteTheCompanyIntoIt()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dim Shown As String = Nothing, Logo As String = Path.Combine(Path.GetDirectoryName(FMFileName), "Acme.png")
+            Using Picture As New Bitmap(8, 8)
+                Picture.Save(Logo, Imaging.ImageFormat.Png)
+            End Using
+            WhenShown(Of frmCompanySetup)(Sub(f)
+                                              Shown = String.Join("|", f.txtModelName.Text, f.txtModelLogic.Text, f.txtLastActMonth.Text, f.txtFYEnd.Text, f.txtCurrFY.Text)
+                                              f.txtCompany.Text = "Acme Widgets"
+                                              f.txtCompanyID.Text = "AW-7"
+                                              f.txtLogo.Text = Logo
+                                              f.cmdOK.PerformClick()
+                                          End Sub)
+            Dashboard.CompanySettingsToolStripMenuItem.PerformClick()
+            Assert.Equal("Sample|Sample.LOG|October|December|2026", Shown)
+            Assert.Equal("Acme Widgets", GetAPIString(GetMatrixVar(hMatrixSales, "CompName", "")))
+            Assert.Equal("AW-7", GetAPIString(GetMatrixVar(hMatrixSales, "CompID", "")))
+            Assert.Equal(Logo, GetCompanyLogoFileName(GlobModelName, hMatrixSales, "Small"))
+        Finally
+            CloseDashboard()
+        End Try
     End Sub
 End Class

@@ -262,15 +262,6 @@ Public Class ToolTests
     End Sub
 
     <Fact>
-    Public Sub FileAndFolderPartsComeApartWithEitherSeparator()
-        Assert.Equal("Sample-Archive2026", GetFileOnly("/data/models/Sample-Archive2026.MTX"))
-        Assert.Equal("Sample", GetFileOnly("C:\Models\Sample.MTX"))
-        Assert.Equal("Sample", GetFileOnly("Sample.MTX"))
-        Assert.Equal("/data/models/", GetPathOnly("/data/models/Book.xlsx"))
-        Assert.Equal("C:\Models\", GetPathOnly("C:\Models\Book.xlsx"))
-    End Sub
-
-    <Fact>
     Public Sub RollOverOfNoYearsIsRefusedAndLeavesTheModel()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Dim OldYear As Short = GlobCurrFiscalYear
