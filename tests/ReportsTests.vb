@@ -159,16 +159,18 @@ Public Class ReportsTests
         Dim ControlFile As String = Path.Combine(ProgramPath, "Sample", "FinMod.SMD"), Shipped As Byte() = File.ReadAllBytes(ControlFile)
         Try
             WithReports(Sub(Reports)
-                            WhenShown(Of frmEditReportList)(Sub(f)
-                                                                WhenShown(Of frmInsertReport)(Sub(i)
-                                                                                                  i.txtDescription.Text = "Current Year"
-                                                                                                  i.txtFileName.Text = "Sample-CY.Rep"
-                                                                                                  i.cmdOK.PerformClick()
-                                                                                              End Sub)
-                                                                f.cmdInsert.PerformClick()
-                                                                f.cmdSave.PerformClick()
-                                                            End Sub)
-                            ClickOn(Reports.cmdEditRepList)
+                            ' The editor's Modules menu item is hidden at the free tier: it is opened as that item does.
+                            GlobInsertStr = "Reports"
+                            Dim Editor As New frmEditReportList
+                            Editor.Show()
+                            WhenShown(Of frmInsertReport)(Sub(f)
+                                                              f.txtDescription.Text = "Current Year"
+                                                              f.txtFileName.Text = "Sample-CY.Rep"
+                                                              f.cmdOK.PerformClick()
+                                                          End Sub)
+                            Editor.cmdInsert.PerformClick()
+                            Editor.cmdSave.PerformClick()
+                            ClickOn(Reports.cmdNormal)
                             Assert.Equal({"Current Year", "Profit and Loss"}, Reports.listReports.Items.Cast(Of String)().ToArray())
                         End Sub)
             Assert.Equal("Sample-CY.Rep", ReadINIString("Reports", "Rep1", ControlFile))
