@@ -227,15 +227,16 @@ Partial Module GlobalFunctionsAndSubs
     End Sub
 
     ''' <summary>
-    ''' Splits a full path at its last backslash. Example: "C:\Models\Plan.v1.mdl" gives ProjPath
-    ''' "C:\Models\" with the trailing backslash, and ProjName "Plan.v1", since only the text from
-    ''' the last dot on is dropped. With no backslash, both ByRef arguments keep their values.
+    ''' Splits a full path at its last backslash (or slash, as Mono writes paths). Example:
+    ''' "C:\Models\Plan.v1.mdl" gives ProjPath "C:\Models\" with the trailing backslash, and ProjName
+    ''' "Plan.v1", since only the text from the last dot on is dropped. With neither, both ByRef
+    ''' arguments keep their values.
     ''' </summary>
     Public Sub ExtractProjectParts(FullFile As String, ByRef ProjPath As String, ByRef ProjName As String)
         Dim i As Short
 
         For i = Len(FullFile) To 1 Step -1
-            If Mid(FullFile, i, 1) = "\" Then
+            If Mid(FullFile, i, 1) = "\" Or Mid(FullFile, i, 1) = "/" Then
                 ProjName = Mid(FullFile, i + 1)
                 If InStrRev(ProjName, ".") <> 0 Then ProjName = Left(ProjName, InStrRev(ProjName, ".") - 1)
                 ProjPath = Left(FullFile, i)

@@ -122,8 +122,9 @@ Partial Module ReportingFunctions
         ' figure out if the file has what kind of extension has been specified in 
         ' the function name after the $
         TmpString = DoBatchFileParsing("ExtensionOnly", CSFFileName)
-        ' if no directory given then add path of directory of report spec file
-        If InStr(CSFFileName, ":", CompareMethod.Text) = 0 And InStr(CSFFileName, "\\", CompareMethod.Text) = 0 Then
+        ' if no directory given then add path of directory of report spec file (a full path has a drive, a "\\"
+        ' share or, under Mono, a leading "/")
+        If InStr(CSFFileName, ":", CompareMethod.Text) = 0 And InStr(CSFFileName, "\\", CompareMethod.Text) = 0 And Left(CSFFileName, 1) <> "/" Then
             CSFFileName = ExtractPath(RepSpecFile) & CSFFileName
         End If 'files from the current directory will not have : as second character.
 

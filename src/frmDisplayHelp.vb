@@ -3,20 +3,26 @@ Imports System.Windows.Forms
 ''' <summary>
 ''' Applet that lists the help articles by title and opens the chosen one in the help window
 ''' frmDisplayWebPage. The titles come from the same sequence file the help window reads
-''' (AppPath\SWNet-KB-Sequence.INI, a section per article number with a Title key), walked from
-''' article 2, the start of the help, up to the first number without a title.
+''' (AppPath\SWNet-KB-Sequence.INI, a section per article number with Title and Next keys), walked
+''' along the Next links from article 2, the start of the help, until an article without a title or
+''' one already listed.
 ''' </summary>
 Public Class frmDisplayHelp
+    ''' <summary>The article number of each entry of listArticles.</summary>
+    Dim ArticleNums As New List(Of Integer)
+
     Private Sub frmDisplayHelp_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim IniFileName As String = AppPath + "\" + "SWNet-KB-Sequence.INI"
         Dim TitleStr As String
         Dim I As Integer = 2
 
         listArticles.Items.Clear()
+        ArticleNums.Clear()
         TitleStr = ReadINIString(Format(I), "Title", IniFileName, 0)
-        Do While TitleStr <> ""
+        Do While TitleStr <> "" And Not ArticleNums.Contains(I)
             listArticles.Items.Add(TitleStr)
-            I = I + 1
+            ArticleNums.Add(I)
+            I = CInt(Val(ReadINIString(Format(I), "Next", IniFileName, 0)))
             TitleStr = ReadINIString(Format(I), "Title", IniFileName, 0)
         Loop
     End Sub
@@ -27,8 +33,7 @@ Public Class frmDisplayHelp
     ''' </summary>
     Private Sub cmdDisplay_Click(sender As Object, e As EventArgs) Handles cmdDisplay.Click
         If listArticles.SelectedIndex >= 0 Then
-            ' The titles run without a gap from article 2, so entry 0 is article 2.
-            GlobArticleNum = listArticles.SelectedIndex + 2
+            GlobArticleNum = ArticleNums(listArticles.SelectedIndex)
         Else
             GlobArticleNum = 2
         End If

@@ -206,7 +206,7 @@ Public Class DashboardViewTests
     End Sub
 
     <Fact>
-    Public Sub EnteredNoteIsKeptForTheFocusCellAndShowNotesToggles()
+    Public Sub EnteredNoteIsKeptForTheFocusCellThroughSaveAndReopenAndShowNotesToggles()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             IFMSetFocusCell(hInput, hMatrixSales, Rent, LastHist)
@@ -227,7 +227,66 @@ Public Class DashboardViewTests
             Assert.Equal(Not Shown, Dashboard.ShowNotesToolStripMenuItem.Checked)
             Assert.Equal(Not Shown, GlobShowingNotes <> 0)
             Dashboard.ShowNotesToolStripMenuItem.PerformClick()
+            Dashboard.SaveCompanyToolStripMenuItem.PerformClick()
+            CloseDashboard()
+            GlobNumNotes = 0  ' a restart begins with no notes in memory
+            ShowDashboard()
+            Assert.Equal("Rent went up", GetNote(RowShown.Substring(5), ColShown))
         Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub HelpWindowShowsTheArticleTitleFindsAnotherAndDisplayHelpListsThem()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dashboard.HelpToolStripMenuItem2.PerformClick()
+            Dim Help As frmDisplayWebPage = Application.OpenForms.OfType(Of frmDisplayWebPage)().First()
+            Assert.Equal("Navigating the Grid", Help.lblArticleTitle.Text)
+            Help.comboRecentSearch.Text = "Report"
+            ClickOn(Help.pictFindRow)
+            Assert.Equal("Reporting", Help.lblArticleTitle.Text)
+            Dim Topics As frmDisplayHelp = WindowsApplication1.My.MyProject.Forms.frmDisplayHelp
+            Topics.Show()
+            Topics.listArticles.SelectedItem = "Clone or Cleave a Model"
+            Topics.cmdDisplay.PerformClick()
+            Assert.Equal(135, GlobArticleNum)
+            Assert.Equal("Clone or Cleave a Model", Application.OpenForms.OfType(Of frmDisplayWebPage)().First().lblArticleTitle.Text)
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ByRowAndByColumnViewsShowTheShippedListsCompaniesInTheirGrids()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim Saved As String = GlobConsolListFileName
+        Dim Profile As String = GetUserProfileFile(GlobModelName, GlobUserName)
+        Dim SavedProfile As String = File.ReadAllText(Profile)
+        Try
+            WhenShown(Of frmConsolSettings)(Sub(f)
+                                                f.txtDefaultConsolidationList.Text = Path.Combine(ProgramPath, "Sample", "Data", "Sample.SCL")
+                                                f.cmdOK.PerformClick()
+                                            End Sub)
+            Dashboard.ConsolidationSettingsToolStripMenuItem.PerformClick()
+            Dim RowNames As Func(Of String()) = Function() Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First().Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.HeaderCell.Value)).ToArray()
+            ClickOn(Dashboard.cmdByColumn)
+            Assert.Equal({"Sample.MTX", "West.MTX"}, Headers(Dashboard).ToArray())
+            Assert.Contains("Net Income", RowNames())
+            ClickOn(Dashboard.cmdByRow)
+            For Each Mode As Button In {Dashboard.cmdActuals, Dashboard.cmdProjections, Dashboard.cmdBudget}
+                Mode.PerformClick()
+                Assert.Equal({"Sample.CON.MTX", "Sample.MTX", "West.MTX"}, RowNames())
+            Next
+            Dashboard.cmdActuals.PerformClick()
+            ' The focus is on the consolidated node, whose file no consolidation has made yet: the copy stays open.
+            ClickOn(Dashboard.cmdCompany)
+            Assert.Equal("CompanyView", GlobViewState)
+        Finally
+            GlobConsolListFileName = Saved
+            File.WriteAllText(Profile, SavedProfile)
+            WindowsApplication1.My.MyProject.Forms.frmConsolSettings = Nothing
             CloseDashboard()
         End Try
     End Sub

@@ -36,14 +36,17 @@ Public Class ReportsTests
         Return Rpk
     End Function
 
-    ''' <summary>Draws the form's document through a preview controller and counts the dark pixels of its first page.</summary>
-    Private Function InkOnFirstPage(Doc As PrintDocument) As Integer
+    ''' <summary>
+    ''' Draws the form's document through a preview controller and counts the dark pixels of its first page (when
+    ''' ValuesOnly, right of its first quarter, where a report's values stand).
+    ''' </summary>
+    Private Function InkOnFirstPage(Doc As PrintDocument, Optional ValuesOnly As Boolean = False) As Integer
         Dim Preview As New PreviewPrintController
         Doc.PrintController = Preview
         Doc.Print()
         Dim Page As Bitmap = New Bitmap(Preview.GetPreviewPageInfo()(0).Image)
         Dim Ink As Integer = 0
-        For x As Integer = 0 To Page.Width - 1 Step 2
+        For x As Integer = If(ValuesOnly, Page.Width \ 4, 0) To Page.Width - 1 Step 2
             For y As Integer = 0 To Page.Height - 1 Step 2
                 If Page.GetPixel(x, y).GetBrightness() < 0.5 Then Ink += 1
             Next
@@ -60,6 +63,26 @@ Public Class ReportsTests
                         GlobQueueRepNum = 1
                         Dim Ink As Integer = InkOnFirstPage(Reports.PrintDocument1)
                         Assert.True(Ink > 500)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ByRowAndByColumnReportsPrintTheValuesOfTheShippedListsCompanies()
+        Dim List As String = Path.Combine(ProgramPath, "Sample", "Data", "Sample.SCL")
+        WithReports(Sub(Reports)
+                        ClickOn(Reports.cmdByRow)
+                        AnswerDialog("Open", List)
+                        Reports.cmdBrowseSCLFileNameByRow.PerformClick()
+                        Reports.listReports.SelectedItem = "Net Income"
+                        Reports.cmdRunByRow.PerformClick()
+                        GlobQueueRepNum = 1
+                        Assert.True(InkOnFirstPage(Reports.PrintDocument1, True) > 800)
+                        ClickOn(Reports.cmdByCol)
+                        AnswerDialog("Open", List)
+                        Reports.cmdBrowseSCLFileNameByCol.PerformClick()
+                        Reports.cmdRunByCol.PerformClick()
+                        GlobQueueRepNum = 1
+                        Assert.True(InkOnFirstPage(Reports.PrintDocument1, True) > 800)
                     End Sub)
     End Sub
 
@@ -101,11 +124,11 @@ Public Class ReportsTests
         Dim Rpk As String = WritePackage()
         WithReports(Sub(Reports)
                         Dim Pages As New List(Of String)
-                        AddHandler Reports.PrintDocument1.PrintPage, Sub(s, e) Pages.Add(Reports.dvchart.Series(0).Points.Count & "|" & Reports.dvchart.Series(0).LegendText & "|" & RepSpecData.Contains("Profit and Loss"))
+                        AddHandler Reports.PrintDocument1.PrintPage, Sub(s, e) Pages.Add(Reports.dvchart.Series(0).Points.Count & "|" & Reports.dvchart.Series(0).LegendText & "|" & RepSpecData.Contains("CompareColumns"))
                         AnswerDialog("OK")
                         AnswerDialog("OK", "", "MessageBoxForm")
                         ClickOn(Reports.cmdRunRPK)
-                        Assert.Equal({"0||False", "13|Total Sales|False", "13|Total Sales|True", "13|Total Sales|True"}, Pages.ToArray())
+                        Assert.Equal({"0||True", "13|Total Sales|True", "13|Total Sales|False", "13|Total Sales|False"}, Pages.ToArray())
                         Assert.Contains("package automation ran", GlobRCLOutputStr)
                     End Sub, Rpk)
     End Sub

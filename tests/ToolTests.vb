@@ -77,17 +77,17 @@ Public Class ToolTests
             CloseDashboard()
             File.WriteAllText(Path.Combine(ProgramPath, "models.ini"), ModelsIni)
             If Directory.Exists(Path.Combine(ProgramPath, NewModel)) Then Directory.Delete(Path.Combine(ProgramPath, NewModel), True)
-            If File.Exists(Blank) Then File.Delete(Blank)
+            For Each Saved As String In {Blank, Path.ChangeExtension(Blank, ".DMF")}
+                If File.Exists(Saved) Then File.Delete(Saved)
+            Next
         End Try
     End Sub
     <Fact>
-    Public Sub CleaveMakesANewModelFromTheRowsOfOneTab()
+    Public Sub CleaveMakesANewModelFromTheRowsOfTheListedTabs()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Dim NewModel As String = "Cleave" & Guid.NewGuid().ToString("N").Substring(0, 6)
         Dim ModelsIni As String = File.ReadAllText(Path.Combine(ProgramPath, "models.ini"))
         Dim TabList As String = Path.Combine(ProgramPath, "Sample", "Cobra.INI")
-        WriteINIString(TabList, "Overall", "NumTabs", "1")
-        WriteINIString(TabList, "Overall", "TabName1", "Summary")
         Dim Blank As String = ""
         Dim Timer As Timer = CloseMessageBoxes()
         Try
@@ -107,20 +107,24 @@ Public Class ToolTests
                 Rows.Add(GetAPIString(GetRowName(h, r, 0)))
             Next
             DestroyMatrix(h)
-            ' The Summary tab's totals bring in the rows they are calculated from; the work rows stay behind.
+            ' The shipped tab list names both tabs: the new model has their rows and its layout their tabs; the work rows stay behind.
+            Assert.Contains("Cost of Goods Sold", Rows)
             Assert.Contains("Gross Margin", Rows)
-            Assert.Contains("Total Operating Expenses", Rows)
             Assert.Contains("Sales - Services", Rows)
             Assert.DoesNotContain("~WorkRow", Rows)
+            Dim Layout As String = File.ReadAllText(Path.Combine(ProgramPath, NewModel, NewModel & "-Dataviewer.INP"))
+            Assert.Contains("Tab ""Profit and Loss""", Layout)
+            Assert.Contains("Tab ""Summary""", Layout)
             Assert.True(File.Exists(Path.Combine(ProgramPath, NewModel, NewModel & "-Projections.INP")))
         Finally
             Timer.Stop()
             WindowsApplication1.My.MyProject.Forms.frmCleaveModel = Nothing
             CloseDashboard()
             File.WriteAllText(Path.Combine(ProgramPath, "models.ini"), ModelsIni)
-            File.Delete(TabList)
             If Directory.Exists(Path.Combine(ProgramPath, NewModel)) Then Directory.Delete(Path.Combine(ProgramPath, NewModel), True)
-            If File.Exists(Blank) Then File.Delete(Blank)
+            For Each Saved As String In {Blank, Path.ChangeExtension(Blank, ".DMF")}
+                If File.Exists(Saved) Then File.Delete(Saved)
+            Next
         End Try
     End Sub
     <Fact>

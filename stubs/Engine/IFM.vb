@@ -14,7 +14,7 @@ Option Compare Text
 '                                      BudColSelection, HistDays). None: DefCols, else all columns.
 '   Decimals <n|variable>              decimals of the rows after it. None: the Decimals variable.
 '   Section 'Title'                    a heading row (no cells, address 0/0)
-'   AutoRows <row#|"name"> [- <row#|"name2">] [Protected] [Decimals <n|variable>]
+'   AutoRows <row#|"name"|variable> [- <row#|"name2"|variable>] [Protected] [Decimals <n|variable>]
 '                                      one row, or every matrix row from the first to the second
 '   Include <"path"|variable>          reads another .INP fragment here, e.g. Include IncludeFileName
 '                                      (the variable holds a quoted path; a missing file is skipped)
@@ -511,10 +511,11 @@ Partial Module EncoreFunctions
         Return Text
     End Function
 
-    ' "name" (looked up in the matrix) or a row number; 0 when there is no such row.
+    ' "name" (looked up in the matrix), a row number or a matrix variable holding one (LastRow); 0
+    ' when there is no such row.
     Private Function IFMRowRef(ByVal f As IFMForm, ByVal Token As String) As Short
         If Left(Token, 1) = """" Then Return GetRowNum(f.hMatrix, IFMUnquote(Token))
-        Return CShort(Math.Max(0, Math.Min(Val(Token), Short.MaxValue)))
+        Return CShort(Math.Max(0, Math.Min(Val(IFMValue(f, Token)), Short.MaxValue)))
     End Function
 
     ' Splits the rest of an AutoRows line into quoted names, "-" and plain words.
