@@ -40,17 +40,21 @@ Public Class ReportsTests
     End Function
 
     ''' <summary>Draws the form's document through a preview controller and counts the inked pixel rows of its first page.</summary>
-    Private Function InkOnFirstPage(Doc As PrintDocument) As Integer
+    Private Function InkOnFirstPage(Doc As PrintDocument, Optional ValuesOnly As Boolean = False) As Integer
         Dim Preview As New PreviewPrintController
         Doc.PrintController = Preview
         Doc.Print()
-        Return InkedRows(Preview.GetPreviewPageInfo()(0).Image)
+        Return InkedRows(Preview.GetPreviewPageInfo()(0).Image, ValuesOnly)
     End Function
 
-    ''' <summary>The pixel rows of a previewed page that hold dark pixels: the taller the text, the more.</summary>
-    Private Function InkedRows(Image As Image) As Integer
+    ''' <summary>
+    ''' The pixel rows of a previewed page that hold dark pixels (when ValuesOnly, right of its first quarter, where a
+    ''' report's values stand): the taller the text, the more.
+    ''' </summary>
+    Private Function InkedRows(Image As Image, Optional ValuesOnly As Boolean = False) As Integer
         Dim Page As New Bitmap(Image)
-        Return Enumerable.Range(0, Page.Height).Count(Function(y) Enumerable.Range(0, Page.Width \ 2).Any(Function(x) Page.GetPixel(2 * x, y).GetBrightness() < 0.5))
+        Dim Left As Integer = If(ValuesOnly, Page.Width \ 4, 0)
+        Return Enumerable.Range(0, Page.Height).Count(Function(y) Enumerable.Range(0, (Page.Width - Left) \ 2).Any(Function(x) Page.GetPixel(Left + 2 * x, y).GetBrightness() < 0.5))
     End Function
 
     <Fact>
@@ -62,6 +66,26 @@ Public Class ReportsTests
                         GlobQueueRepNum = 1
                         Dim Ink As Integer = InkOnFirstPage(Reports.PrintDocument1)
                         Assert.True(Ink > 100, Ink.ToString())
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ByRowAndByColumnReportsPrintTheValuesOfTheShippedListsCompanies()
+        Dim List As String = Path.Combine(ProgramPath, "Sample", "Data", "Sample.SCL")
+        WithReports(Sub(Reports)
+                        ClickOn(Reports.cmdByRow)
+                        AnswerDialog("Open", List)
+                        Reports.cmdBrowseSCLFileNameByRow.PerformClick()
+                        Reports.listReports.SelectedItem = "Net Income"
+                        Reports.cmdRunByRow.PerformClick()
+                        GlobQueueRepNum = 1
+                        Assert.True(InkOnFirstPage(Reports.PrintDocument1, True) > 25)
+                        ClickOn(Reports.cmdByCol)
+                        AnswerDialog("Open", List)
+                        Reports.cmdBrowseSCLFileNameByCol.PerformClick()
+                        Reports.cmdRunByCol.PerformClick()
+                        GlobQueueRepNum = 1
+                        Assert.True(InkOnFirstPage(Reports.PrintDocument1, True) > 25)
                     End Sub)
     End Sub
 
@@ -103,11 +127,11 @@ Public Class ReportsTests
         Dim Rpk As String = WritePackage()
         WithReports(Sub(Reports)
                         Dim Pages As New List(Of String)
-                        AddHandler Reports.PrintDocument1.PrintPage, Sub(s, e) Pages.Add(Reports.dvchart.Series(0).Points.Count & "|" & Reports.dvchart.Series(0).LegendText & "|" & RepSpecData.Contains("Profit and Loss"))
+                        AddHandler Reports.PrintDocument1.PrintPage, Sub(s, e) Pages.Add(Reports.dvchart.Series(0).Points.Count & "|" & Reports.dvchart.Series(0).LegendText & "|" & RepSpecData.Contains("CompareColumns"))
                         AnswerDialog("OK")
                         AnswerDialog("OK", "", "MessageBoxForm")
                         ClickOn(Reports.cmdRunRPK)
-                        Assert.Equal({"0||False", "13|Total Sales|False", "13|Total Sales|True", "13|Total Sales|True"}, Pages.ToArray())
+                        Assert.Equal({"0||True", "13|Total Sales|True", "13|Total Sales|False", "13|Total Sales|False"}, Pages.ToArray())
                         Assert.Contains("package automation ran", GlobRCLOutputStr)
                     End Sub, Rpk)
     End Sub
