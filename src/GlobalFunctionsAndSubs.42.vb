@@ -231,11 +231,13 @@ Partial Module GlobalFunctionsAndSubs
 	''' Replaces a leading OldModelPathName in OldPathName, ignoring case, with NewModelPathName and
 	''' keeps the rest. For example, "C:\M\ModelA\Data" with old "C:\M\ModelA" and new "C:\M\ModelB"
 	''' gives "C:\M\ModelB\Data". A path that equals the old model path, or does not start with it,
-	''' maps to NewModelPathName alone.
+	''' maps to NewModelPathName alone. Placeholders such as &lt;AppPath&gt; in OldPathName are expanded
+	''' first.
 	''' </summary>
 	Public Function GetNewPathName(ByVal OldPathName As String, ByVal OldModelPathName As String, ByVal NewModelPathName As String) As String
 
 		'get new directory name based on new model name
+		OldPathName = ExpandArgument(OldPathName, GlobLastActMonth, GlobCurrFiscalYear)
 
 		If InStr(OldPathName, OldModelPathName, vbTextCompare) = 1 Then
 			If Len(OldPathName) > Len(OldModelPathName) Then

@@ -595,9 +595,8 @@ Partial Module GlobalFunctionsAndSubs
         'ZeroMatrix is in EncoreFunctions
         numerrs = ZeroMatrix(hMatrixSales)
 
-        ' The ZeroMatrix result in numerrs is not tested before saving. FinModPath is joined to
-        ' the file name with no separator added, so the name lands directly after whatever
-        ' GetDataPath returns.
+        ' The ZeroMatrix result in numerrs is not tested before saving. FinModPath, the new
+        ' model's data path from its profile, ends in a separator, so the name is joined on.
         FinModPath = GetDataPath(NewModelName, "Admin")
         'SaveMatrix files have an MTX Ext 
         DoSaveMatrixBatch(FinModPath & "Blank-" & NewModelName & ".MTX", "")

@@ -230,7 +230,7 @@ Module Module2
     ''' derived control need a cast or late binding.
     ''' </summary>
     Public PrintInfoBox As Control ' dim this way to avoid linking with form
-    Public CSVSeparator As String
+    Public CSVSeparator As String = ","
     Public LicenseFileName As String ' contains path also
     Public AppPath As String, LastTempFile As String
     Public GlobImportingQBBudget As Short ' Flag

@@ -230,7 +230,7 @@ Partial Public Class frmDashboard
         Dim DoneRowMoves As Boolean, RowOffset As Short, ColOffset As Short
 
         Cursor.Current = Cursors.WaitCursor
-        If Clipboard.GetDataObject.GetDataPresent(DataFormats.Text) Then
+        If Clipboard.GetDataObject IsNot Nothing AndAlso Clipboard.GetDataObject.GetDataPresent(DataFormats.Text) Then
 
             sText = Clipboard.GetText
             ' Metric 2 of the sales matrix is the highest column written. ColCtr counts from the

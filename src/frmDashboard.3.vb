@@ -604,7 +604,7 @@ Partial Public Class frmDashboard
 
     ''' <summary>
     ''' Writes the count and entries to the current user's profile under RecentSearches; entries are
-    ''' written for indexes 1 to MTXNumRecentFiles.
+    ''' written for indexes 1 to GlobNumRecentSearches.
     ''' </summary>
     Private Sub WriteRecentSearchStrings()
 
@@ -616,7 +616,7 @@ Partial Public Class frmDashboard
 
         SectionName = "RecentSearches"
         Call WriteINIString(FileString, SectionName, "NumRecentSearches", Format(GlobNumRecentSearches, ""))
-        For i = 1 To MTXNumRecentFiles
+        For i = 1 To GlobNumRecentSearches
             Call WriteINIString(FileString, SectionName, "Search" & Format(i, ""), GlobRecentSearchStr(i))
         Next i
 

@@ -568,6 +568,8 @@ Partial Public Class frmDashboard
             pictLike.Image = pictLikeBlank.Image
         End If
 
+        ' A graph of another row counts as viewed for the two-minute drill.
+        If FocusRow <> OldFocusRow Then GlobNumViewed2MD = GlobNumViewed2MD + 1
         ' These values become the baseline for the next call's change check and for its fallback
         ' when no visible row is found.
         OldFocusRow = FocusRow

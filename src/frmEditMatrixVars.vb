@@ -50,6 +50,8 @@ Public Class frmEditMatrixVars
         ' Writes to whatever name is in txtMatrixVarName, so editing that box saves under the
         ' typed name rather than the selected one.
         SetMatrixVar(hMatrixSales, (txtMatrixVarName.Text), (txtVarValue.Text))
+        ' The program's settings are read back from the matrix, so Save writes the new value.
+        GetMatrixVarsFromFile(hMatrixSales)
         Close()
     End Sub
 

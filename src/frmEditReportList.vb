@@ -262,7 +262,7 @@ Public Class frmEditReportList
             gridRepList.ColumnCount = 3
             gridRepList.Columns(0).Name = "Column Set Name"
             gridRepList.Columns(1).Name = "File Name"
-            gridRepList.Columns(2).Width = 0
+            gridRepList.Columns(2).Width = gridRepList.Columns(2).MinimumWidth
         End If
 
         ' Sorting is turned off because saved key numbers follow row order, so a header-click sort

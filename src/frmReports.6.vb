@@ -219,8 +219,9 @@ Partial Public Class frmReports
         GlobQueueRepNum = 1
         GlobLastRepInQueue = 1
         Me.PrintPreviewControl1.StartPage = 1
-        ' Refreshing the control makes it render the pages of PrintDocument1, which prints from
-        ' the queue set up above.
+        ' The control's old pages are dropped, so the refresh renders the pages of PrintDocument1,
+        ' which prints from the queue set up above.
+        Me.PrintPreviewControl1.InvalidatePreview()
         Me.PrintPreviewControl1.Refresh()
         GlobDoingEndDoc = 0 : GlobNeedPrinterEnddoc = 0
     End Sub
@@ -289,6 +290,7 @@ Partial Public Class frmReports
         GlobQueueRepNum = 1
         GlobLastRepInQueue = 1
         Me.PrintPreviewControl1.StartPage = 1
+        Me.PrintPreviewControl1.InvalidatePreview()
         Me.PrintPreviewControl1.Refresh()
         GlobDoingEndDoc = 0 : GlobNeedPrinterEnddoc = 0
 
@@ -401,6 +403,7 @@ Partial Public Class frmReports
         GlobQueueRepNum = 1
         GlobLastRepInQueue = 1
         Me.PrintPreviewControl1.StartPage = 1
+        Me.PrintPreviewControl1.InvalidatePreview()
         Me.PrintPreviewControl1.Refresh()
         GlobDoingEndDoc = 0 : GlobNeedPrinterEnddoc = 0
 

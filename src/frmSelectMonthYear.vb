@@ -31,7 +31,7 @@ Public Class frmSelectMonthYear
 
         SelectMonth = GlobImportmonth
         For I = 1 To 12
-            comboLastAct.Items.Add(MonthName(I))
+            comboLastAct.Items.Add(DateAndTime.MonthName(I))
         Next I
         txtYear.Text = Format(GlobImportYear, "")
         If GlobFYEnd <> 12 Then

@@ -133,16 +133,17 @@ Public Class DashboardFileTests
     End Sub
 
     <Fact>
-    Public Sub EditMatrixVariablesWritesTheEditedValueIntoTheModel()
+    Public Sub EditMatrixVariablesWritesTheEditedValueIntoTheSavedModel()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             WhenShown(Of frmEditMatrixVars)(Sub(f)
-                                                f.listMatrixVarNames.SelectedItem = "ModelName"
-                                                f.txtVarValue.Text = "Other"
+                                                f.listMatrixVarNames.SelectedItem = "CompName"
+                                                f.txtVarValue.Text = "Acme Widgets"
                                                 f.cmdOK.PerformClick()
                                             End Sub)
             Dashboard.EditMatrixVariablesToolStripMenuItem.PerformClick()
-            Assert.Equal("Other", GetAPIString(GetMatrixVar(hMatrixSales, "ModelName", "")))
+            Dashboard.SaveCompanyToolStripMenuItem.PerformClick()
+            Assert.Contains("Var=CompName|Acme Widgets", File.ReadAllLines(FMFileName))
         Finally
             WindowsApplication1.My.MyProject.Forms.frmEditMatrixVars = Nothing ' the closed dialog's default instance
             CloseDashboard()

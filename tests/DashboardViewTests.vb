@@ -85,6 +85,65 @@ Public Class DashboardViewTests
     End Sub
 
     <Fact>
+    Public Sub ThreeSearchesComeBackAfterARestart()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim Profile As String = GetUserProfileFile(GlobModelName, GlobUserName)
+        Dim Saved As String = File.ReadAllText(Profile)
+        Try
+            For Each Search As String In {"rent", "marketing", "utilities"}
+                Dashboard.comboRecentSearch.Text = Search
+                ClickOn(Dashboard.pictFindRow)
+            Next
+            CloseDashboard()
+            Dashboard = ShowDashboard()
+            Assert.Equal({"utilities", "marketing", "rent"}, Dashboard.comboRecentSearch.Items.Cast(Of String)().Take(3))
+        Finally
+            CloseDashboard()
+            File.WriteAllText(Profile, Saved)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TwoMinuteDrillCountsTheGraphsStepped()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            ' The arrows that step the graphs are shown in Boomer mode.
+            Dashboard.BoomerModeToolStripMenuItem.PerformClick()
+            ClickOn(Dashboard.pictFootball)
+            Dashboard.cmdGoRight.PerformClick()
+            Dashboard.cmdGoRight.PerformClick()
+            Dim Limit As Date = Now.AddSeconds(3)
+            Do While Dashboard.lblGrCount.Text <> "2" AndAlso Now < Limit
+                Application.DoEvents()
+            Loop
+            Assert.Equal("2", Dashboard.lblGrCount.Text)
+        Finally
+            GlobDoing2MD = False
+            Dashboard.BoomerModeToolStripMenuItem.PerformClick()
+            CloseDashboard()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The main window's Load checks the licence before the profile is read; a new application domain gives
+    ''' GetLicenseStatus the program's state at that point.
+    ''' </summary>
+    <Fact>
+    Public Sub ExpiredLicenceAtStartUpIsExpired()
+        Dim Fresh As AppDomain = AppDomain.CreateDomain("StartUp", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        Try
+            Fresh.DoCallBack(AddressOf StatusOfExpiredLicence)
+            Assert.Equal(-1, CInt(Fresh.GetData("Status")))
+        Finally
+            AppDomain.Unload(Fresh)
+        End Try
+    End Sub
+
+    Private Shared Sub StatusOfExpiredLicence()
+        AppDomain.CurrentDomain.SetData("Status", GetLicenseStatus("1/1/2000,Org,John,Sample,Pro"))
+    End Sub
+
+    <Fact>
     Public Sub ShowLogicPrintsTheFocusRowsLogic()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try

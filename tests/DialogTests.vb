@@ -213,6 +213,38 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub SelectMonthYearListsTheMonths()
+        OpenDashboard()
+        Try
+            Dim Applets As New frmMyApplets
+            Applets.Show()
+            Assert.Empty(WindowErrors(Sub() ClickOn(Applets.imgSelectMonthYear)))
+            Dim Months As ComboBox = System.Windows.Forms.Application.OpenForms.OfType(Of frmSelectMonthYear)().Single().comboLastAct
+            Assert.Equal(LongMONTHNAMES.Skip(1).Take(12), Months.Items.Cast(Of String)())
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    ''' <summary>The Column Set List Editor, opened as its menu item does (hidden at the free tier).</summary>
+    <Fact>
+    Public Sub ColumnSetListEditorListsTheColumnSets()
+        OpenDashboard()
+        Try
+            Dim Listed As New List(Of String)
+            WhenShown(Of frmEditReportList)(Sub(f)
+                                                Listed.AddRange(f.gridRepList.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value) & "|" & CStr(r.Cells(1).Value)))
+                                                f.Close()
+                                            End Sub)
+            GlobInsertStr = "ColSets"
+            Assert.Empty(WindowErrors(Sub() WindowsApplication1.My.MyProject.Forms.frmEditReportList.ShowDialog()))
+            Assert.Contains("Current Year by Month|Sample-CY.Rep", Listed)
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub EveryFormOfTheProgramIsCreatedAndShownWithoutResourceError()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Dim Timer As Timer = CloseMessageBoxes()

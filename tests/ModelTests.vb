@@ -43,6 +43,20 @@ Public Class ModelTests
     End Sub
 
     <Fact>
+    Public Sub PasteWithAnEmptyClipboardSaysSo()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Clipboard.Clear()
+            Dim Seen As New List(Of String)
+            AnswerDialog("OK", "", "MessageBoxForm", Seen)
+            Dashboard.PasteToolStripMenuItem.PerformClick()
+            Assert.Equal({"Clipboard Empty."}, Seen.ToArray())
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AddMatrixFileAddsTheSecondModelCellByCell()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try

@@ -97,6 +97,41 @@ Public Class ReportsTests
     End Sub
 
     <Fact>
+    Public Sub ReportSpecVariablesKeepTheirValues()
+        Dim Spec As String = Path.Combine(ProgramPath, "Sample", "Vars.Rep")
+        File.WriteAllText(Spec, "Set Who = ""Acme Widgets""" & vbCrLf & "Text '<Who>'" & vbCrLf & "Text '<RepName>'" & vbCrLf)
+        Dim Book As String = Path.Combine(NewTempFolder(), "Vars.xlsx")
+        Try
+            WithReports(Sub(Reports)
+                            Reports.txtRepBodyFile.Text = "Vars.Rep"
+                            AnswerDialog("Save", Book)
+                            AnswerDialog("OK", "", "MessageBoxForm")
+                            ClickOn(Reports.pictPrintToExcel)
+                        End Sub)
+        Finally
+            File.Delete(Spec)
+        End Try
+        Dim Excel As Object = CreateObject("Excel.Application")
+        Dim Sheet As Object = Excel.Workbooks.Open(Book).ActiveSheet
+        Assert.Equal({"Acme Widgets", "Profit and Loss"}, {CStr(Sheet.Cells(1, 1).Value), CStr(Sheet.Cells(2, 1).Value)})
+        Excel.Quit()
+    End Sub
+
+    <Fact>
+    Public Sub PreviewFollowsTheChosenPackageItem()
+        WithReports(Sub(Reports)
+                        Dim Legends As New List(Of String)
+                        AddHandler Reports.PrintDocument1.PrintPage, Sub(s, e) Legends.Add(Reports.dvchart.Series(0).LegendText)
+                        Dim Grid As DataGridView = Reports.gridReportPackage
+                        Grid.CurrentCell = Grid.Rows(1).Cells(2)
+                        Dim Cell As Rectangle = Grid.GetCellDisplayRectangle(2, 1, False)
+                        GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid, {New MouseEventArgs(MouseButtons.Left, 1, Cell.X + 5, Cell.Y + 5, 0)})
+                        System.Windows.Forms.Application.DoEvents()
+                        Assert.Equal({"Total Sales"}, Legends.ToArray())
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub PrintingThePackageDrawsTheGraphItemAndRunsTheAutomatorFile()
         Dim Rpk As String = WritePackage()
         WithReports(Sub(Reports)

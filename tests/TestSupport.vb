@@ -162,6 +162,22 @@ Friend Module TestSupport
         Poll.Start()
     End Sub
 
+    ''' <summary>
+    ''' Runs Job and returns the exceptions that escaped the windows' event handlers meanwhile (under Mono each would
+    ''' otherwise stop the job in an error window that waits for the user).
+    ''' </summary>
+    Friend Function WindowErrors(Job As Action) As List(Of Exception)
+        Dim Errors As New List(Of Exception)
+        Dim Record As Threading.ThreadExceptionEventHandler = Sub(s, e) Errors.Add(e.Exception)
+        AddHandler System.Windows.Forms.Application.ThreadException, Record
+        Try
+            Job()
+        Finally
+            RemoveHandler System.Windows.Forms.Application.ThreadException, Record
+        End Try
+        Return Errors
+    End Function
+
     ''' <summary>Keeps closing the message boxes a job shows (under Mono a MessageBox is an open form) until the timer is stopped.</summary>
     Friend Function CloseMessageBoxes() As Timer
         Dim Poll As New Timer With {.Interval = 200}

@@ -65,7 +65,8 @@ Public Class ToolTests
                                         End Sub)
             WindowsApplication1.My.MyProject.Forms.frmCloneModel.ShowDialog()
             Assert.Equal("FinMod.SMD", ReadINIString(NewModel, "ControlFile", Path.Combine(ProgramPath, "models.ini")))
-            Blank = GetDataPath(NewModel, "Admin") & "Blank-" & NewModel & ".MTX"
+            Blank = Path.Combine(ProgramPath, NewModel, "Data", "Blank-" & NewModel & ".MTX")
+            Assert.True(File.Exists(Blank))
             Dim h As Integer = CreateMatrix(1, 0, 0)
             GetMatrix(h, Blank)
             Assert.Equal(GetMatrixMetrics(hMatrixSales, 1), GetMatrixMetrics(h, 1))
