@@ -68,7 +68,8 @@ Public Class ToolTests
             Assert.Equal("FinMod.SMD", ReadINIString(NewModel, "ControlFile", Path.Combine(ProgramPath, "models.ini")))
             Assert.Contains("NumHistMonths=36", File.ReadAllLines(GetControlFileName(NewModel)))
             Assert.Equal(36, GetNumHistMonths(NewModel))
-            Blank = GetDataPath(NewModel, "Admin") & "Blank-" & NewModel & ".MTX"
+            Blank = Path.Combine(ProgramPath, NewModel, "Data", "Blank-" & NewModel & ".MTX")
+            Assert.True(File.Exists(Blank))
             Dim h As Integer = CreateMatrix(1, 0, 0)
             GetMatrix(h, Blank)
             Assert.Equal(GetMatrixMetrics(hMatrixSales, 1), GetMatrixMetrics(h, 1))
