@@ -472,6 +472,7 @@ Partial Module GlobalFunctionsAndSubs
             GlobKeyLinesFileName = ExpandArgument(GlobKeyLinesFileName, GlobLastActMonth, GlobCurrFiscalYear)
             GlobLogoPath = ExpandArgument(GlobLogoPath, GlobLastActMonth, GlobCurrFiscalYear)
             GlobComparisonGroupPath = ExpandArgument(GlobComparisonGroupPath, GlobLastActMonth, GlobCurrFiscalYear)
+            GlobProjLoggingPath = ExpandArgument(GlobProjLoggingPath, GlobLastActMonth, GlobCurrFiscalYear)
             GlobDoingRelativePaths = 0
 
             SectionStr = "Overall"

@@ -426,17 +426,17 @@ err_:
 
         Title1 = ExpandArgument(Title1, GlobLastActMonth, GlobCurrFiscalYear)
 
-        globprinterpos.X = (ev.PageBounds.Width - ComputeTextWidth(Title1)) / 2
+        globprinterpos.X = (ev.PageBounds.Width - ev.Graphics.MeasureString(Title1, globfont(FontActiveIndex, SizeActiveIndex, StyleActiveIndex)).Width) / 2
         If Title2 = "" Then
-            globprinterpos.Y = (ev.PageBounds.Height - globfont(FontActiveIndex, SizeActiveIndex, StyleActiveIndex).Height) / 2
+            globprinterpos.Y = ev.MarginBounds.Top + (ev.MarginBounds.Height - globfont(FontActiveIndex, SizeActiveIndex, StyleActiveIndex).Height) / 2
         Else
-            globprinterpos.Y = (ev.PageBounds.Height - globfont(FontActiveIndex, SizeActiveIndex, StyleActiveIndex).Height) / 2 - 2 * globfont(FontActiveIndex, SizeActiveIndex, StyleActiveIndex).Height
+            globprinterpos.Y = ev.MarginBounds.Top + (ev.MarginBounds.Height - globfont(FontActiveIndex, SizeActiveIndex, StyleActiveIndex).Height) / 2 - 2 * globfont(FontActiveIndex, SizeActiveIndex, StyleActiveIndex).Height
         End If
         PrintPrint(ev, Title1)
         If Title2 <> "" Then
             Title2 = ExpandArgument(Title2, GlobLastActMonth, GlobCurrFiscalYear)
             PrintSkip(ev, "2")
-            globprinterpos.X = (ev.PageBounds.Width - ComputeTextWidth(Title2)) / 2
+            globprinterpos.X = (ev.PageBounds.Width - ev.Graphics.MeasureString(Title2, globfont(FontActiveIndex, SizeActiveIndex, StyleActiveIndex)).Width) / 2
             PrintPrint(ev, Title2)
         End If
         PrintBold("Off")

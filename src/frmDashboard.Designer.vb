@@ -856,6 +856,7 @@ Partial Class frmDashboard
         Me.lblGraphLevelNote.Size = New System.Drawing.Size(186, 31)
         Me.lblGraphLevelNote.TabIndex = 84
         Me.lblGraphLevelNote.Text = "Graph Level Note"
+        Me.lblGraphLevelNote.UseCompatibleTextRendering = True
         Me.lblGraphLevelNote.Visible = False
         '
         'lblLikesOnly

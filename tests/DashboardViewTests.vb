@@ -180,6 +180,25 @@ Public Class DashboardViewTests
     End Sub
 
     <Fact>
+    Public Sub PriorForecastsPutsAForecastSavedInAnEarlierMonthBesideTheProjections()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        ' A forecast saved in Oct 2026, the last actual month, is one month back from the next forecast.
+        Dim Saved As String = GlobProjLoggingPath & "Sample 2026-10-20-0900.CSV"
+        Try
+            Dashboard.cmdProjections.PerformClick()
+            SaveProjLoggingFile(FMFileName, "Yes", Saved)
+            Dim Projected As Double = Cell(SalesA, LastProj)
+            Assert.Equal(1, ReadOldForecasts(GetAPIString(GetColName(hMatrixSales, LastProj))))
+            Dim Spare As Short = CShort(GetMatrixMetrics(hMatrixSales, 2)) - GetNumSpares(GlobModelName) + 1
+            Assert.Equal("from " & MONTHNAMES(10) & " 2026", GetAPIString(GetColName(hMatrixSales, Spare)))
+            Assert.Equal(Projected, Cell(SalesA, Spare))
+        Finally
+            File.Delete(Saved.Replace("\", "/"))
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CopyProjectionsToCurrentYearBudgetAsksAndCopiesTheYearsMonths()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
@@ -353,6 +372,38 @@ Public Class DashboardViewTests
             Assert.Equal("0", ReadINIString("RepPack1", "NumReports", Likes))
             Dashboard.LikesOnlyToolStripMenuItem.PerformClick()
         Finally
+            CloseDashboard()
+            File.Delete(Likes)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GraphLevelNoteEnteredAfterALikeIsWrittenOnTheChart()
+        ' The program draws text through GDI (the application framework's default), as set here before its windows are made.
+        Application.SetCompatibleTextRenderingDefault(False)
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim Likes As String = GlobLikesRPKFile.Replace("\", "/")
+        Try
+            Dashboard.BoomerModeToolStripMenuItem.PerformClick()
+            WhenShown(Of frmEnterEditNote)(Sub(f)
+                                               f.txtGraphNote.Text = "Sales look good"
+                                               f.cmdOK.PerformClick()
+                                           End Sub)
+            ClickOn(Dashboard.pictLike)
+            Dim Note As Label = Dashboard.lblGraphLevelNote
+            Assert.True(Note.Visible)
+            Dim Drawn As New Drawing.Bitmap(Note.Width, Note.Height)
+            Note.DrawToBitmap(Drawn, New Drawing.Rectangle(0, 0, Note.Width, Note.Height))
+            Dim Ink As Integer = 0
+            For x As Integer = 0 To Drawn.Width - 1
+                For y As Integer = 0 To Drawn.Height - 1
+                    If Drawn.GetPixel(x, y).GetBrightness() < 0.5 Then Ink += 1
+                Next
+            Next
+            Assert.True(Ink > 200, Ink.ToString())
+        Finally
+            If GlobDoingBoomerMode Then Dashboard.BoomerModeToolStripMenuItem.PerformClick()
+            Application.SetCompatibleTextRenderingDefault(True)
             CloseDashboard()
             File.Delete(Likes)
         End Try

@@ -129,6 +129,32 @@ Public Class ReportsTests
     End Sub
 
     <Fact>
+    Public Sub TitlePageOnALandscapePagePrintsBothTitlesCentredAndWhole()
+        ' An A4 landscape page as Mono's printer hands it over: drawn in points (841 by 595 at 72 dpi), its PageBounds
+        ' left in portrait and its MarginBounds turned.
+        Dim Page As New Bitmap(841, 595)
+        Page.SetResolution(72, 72)
+        Using G As Graphics = Graphics.FromImage(Page)
+            G.Clear(Color.White)
+            ResetReportParams(-1)
+            PrintTitlePage(New PrintPageEventArgs(G, New Rectangle(100, 100, 969, 627), New Rectangle(0, 0, 827, 1169), Nothing), "Sample Company Annual Financial Report", "Prepared for the Board", "", 10)
+        End Using
+        ' Each band of rows with ink is one title: both are there, each with as much page left as right of it.
+        Dim Inked = Function(x As Integer, y As Integer) Page.GetPixel(x, y).GetBrightness() < 0.5
+        Dim Rows As List(Of Integer) = Enumerable.Range(0, Page.Height).Where(Function(y) Enumerable.Range(0, Page.Width).Any(Function(x) Inked(x, y))).ToList()
+        Dim Bands As New List(Of List(Of Integer))
+        For Each y As Integer In Rows
+            If Bands.Count = 0 OrElse y > Bands.Last().Last() + 5 Then Bands.Add(New List(Of Integer))
+            Bands.Last().Add(y)
+        Next
+        Assert.Equal(2, Bands.Count)
+        For Each Band As List(Of Integer) In Bands
+            Dim Cols As List(Of Integer) = Enumerable.Range(0, Page.Width).Where(Function(x) Band.Any(Function(y) Inked(x, y))).ToList()
+            Assert.True(Cols.First() > 0 AndAlso Cols.Last() < Page.Width - 1 AndAlso Math.Abs(Cols.First() - (Page.Width - 1 - Cols.Last())) < 20, Cols.First() & "-" & Cols.Last())
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ResetBetweenReportsPutsFontBackToTheBaseOneForPageAndExcel()
         ResetReportParams(-1)
         PrintFontSize(Nothing, "28")
