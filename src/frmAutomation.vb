@@ -1901,14 +1901,14 @@ Public Class frmAutomation
                     ' Keeps the text up to the caret and replaces every match from there on. For
                     ' "A A A" with the caret at 2 and "A" to "B", "A " & "B B" gives "A B B".
                     rtxtCodeWindow.Text = Mid(OldStr, 1, rtxtCodeWindow.SelectionStart) & Replace(OldStr, FindStr, NewStr, rtxtCodeWindow.SelectionStart + TestIndex, -1, CompareMethod.Text)
-                    I = rtxtCodeWindow.Find(NewStr, 1, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
+                    If NewStr <> "" Then I = rtxtCodeWindow.Find(NewStr, 1, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
                 Else
 
                     ' Replaces every match in the whole text.
                     rtxtCodeWindow.Text = Replace(OldStr, FindStr, NewStr, 1, -1, CompareMethod.Text)
                     ' Then finds the first occurrence of the new text so the highlight shows where
                     ' a change landed.
-                    I = rtxtCodeWindow.Find(NewStr, 1, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
+                    If NewStr <> "" Then I = rtxtCodeWindow.Find(NewStr, 1, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
                 End If
             End If
 

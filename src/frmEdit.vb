@@ -153,9 +153,9 @@ Public Class frmEdit
         End If
     End Sub
     Private Sub SaveRepFile(FileName As String)
-        ' Writes the box as plain text, dropping the bold and colour used to mark inserts and
-        ' matches.
-        rtxtCodeWindow.SaveFile(FileName, RichTextBoxStreamType.PlainText)
+        ' Writes the box's lines as plain text ended by CR LF, where the spec reader splits them,
+        ' dropping the bold and colour used to mark inserts and matches.
+        IO.File.WriteAllText(FileName, Join(rtxtCodeWindow.Lines, vbCrLf))
         RepChangedForSave = False
     End Sub
     Private Sub frmEdit_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -465,10 +465,10 @@ Public Class frmEdit
                     rtxtCodeWindow.Text = Mid(TempStr, 1, rtxtCodeWindow.SelectionStart - 1) + Replace(TempStr, FindStr, FindinRepStr, rtxtCodeWindow.SelectionStart + LenFind, -1, CompareMethod.Text)
                 End If
                 'Replace all occurances in doc
-                TempPos = rtxtCodeWindow.Find(FindinRepStr, 1, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
+                If FindinRepStr <> "" Then TempPos = rtxtCodeWindow.Find(FindinRepStr, 1, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
             Else 'ALL
                 rtxtCodeWindow.Text = Replace(TempStr, FindStr, FindinRepStr, 1, -1, CompareMethod.Text) 'replaces all occurences with
-                TempPos = rtxtCodeWindow.Find(FindinRepStr, 1, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
+                If FindinRepStr <> "" Then TempPos = rtxtCodeWindow.Find(FindinRepStr, 1, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
             End If
             If TempPos < 0 Then
                 PriortoReplaceStr = "" 'if nothing was replaced, no need to try an undo

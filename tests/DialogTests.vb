@@ -39,6 +39,28 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub ReplaceWithAnEmptyTextRemovesItInBothEditors()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dim RepFile As String = Path.Combine(NewTempFolder(), "Test.Rep")
+            File.WriteAllText(RepFile, "Print 'Sales'" & vbLf & "Print 'Sales total'" & vbLf)
+            GlobInsertStr = RepFile
+            Dim Editor As New frmEdit
+            Editor.Show()
+            FindReplace(Editor.ReplaceToolStripMenuItem, "Sales", "")
+            Assert.Equal(vbLf & "Print ''" & vbLf & "Print ' total'", Editor.rtxtCodeWindow.Text.Replace(vbCr, ""))
+            GlobInsertStr = ""
+            Dim Automator As New frmAutomation
+            Automator.Show()
+            Automator.rtxtCodeWindow.Text = "Display 'Sales'" & vbLf & "Display 'Sales total'"
+            FindReplace(Automator.ReplaceToolStripMenuItem, "Sales", "")
+            Assert.Equal("Display ''" & vbLf & "Display ' total'", Automator.rtxtCodeWindow.Text.Replace(vbCr, ""))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PriorForecastsWithNoneSavedShowsTheMessageWindow()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try

@@ -64,6 +64,26 @@ Public Class ReportsTests
     End Sub
 
     <Fact>
+    Public Sub SpecEditedAndSavedInTheReportFileEditorPrintsItsRows()
+        Dim Spec As String = Path.Combine(ProgramPath, "Sample", "Sample-PL.Rep")
+        Dim Saved As String = File.ReadAllText(Spec)
+        Try
+            WithReports(Sub(Reports)
+                            ' A right click on the row set opens its spec in the editor and the Run icon saves it; the report is
+                            ' printed from the spec as read back, one row a line.
+                            WhenShown(Of frmEdit)(Sub(f)
+                                                      f.rtxtCodeWindow.AppendText(vbLf & """Rent""")
+                                                      ClickOn(f.pictRun)
+                                                  End Sub)
+                            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Reports.listReports, {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+                            Assert.EndsWith(vbCrLf & """Net Income""" & vbCrLf & """Rent""" & vbCrLf, DoRepSpecsFile(Spec, 0))
+                        End Sub)
+        Finally
+            File.WriteAllText(Spec, Saved)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PrintingAReportAfterItsPreviewSendsItToThePrinter()
         WithReports(Sub(Reports)
                         Dim Action As PrintAction = PrintAction.PrintToPreview
