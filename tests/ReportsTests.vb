@@ -90,6 +90,26 @@ Public Class ReportsTests
     End Sub
 
     <Fact>
+    Public Sub SpecEditedAndSavedInTheReportFileEditorPrintsItsRows()
+        Dim Spec As String = Path.Combine(ProgramPath, "Sample", "Sample-PL.Rep")
+        Dim Saved As String = File.ReadAllText(Spec)
+        Try
+            WithReports(Sub(Reports)
+                            ' A right click on the row set opens its spec in the editor and the Run icon saves it; the report is
+                            ' printed from the spec as read back, one row a line.
+                            WhenShown(Of frmEdit)(Sub(f)
+                                                      f.rtxtCodeWindow.AppendText(vbLf & """Rent""")
+                                                      ClickOn(f.pictRun)
+                                                  End Sub)
+                            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Reports.listReports, {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+                            Assert.EndsWith(vbCrLf & """Net Income""" & vbCrLf & """Rent""" & vbCrLf, DoRepSpecsFile(Spec, 0))
+                        End Sub)
+        Finally
+            File.WriteAllText(Spec, Saved)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PrintingAReportAfterItsPreviewSendsItToThePrinter()
         WithReports(Sub(Reports)
                         Dim Action As PrintAction = PrintAction.PrintToPreview
@@ -307,5 +327,31 @@ Public Class ReportsTests
         Assert.Equal("Net Income", ReadINIString("RepPack1", "RowName2", Rpk))
         Assert.Equal("Total Sales", ReadINIString("RepPack1", "AnchorRowName2", Rpk))
         Assert.Equal("Quarters", ReadINIString("RepPack1", "PeriodType2", Rpk))
+    End Sub
+
+    <Fact>
+    Public Sub TitlePageOnALandscapePagePrintsBothTitlesCentredAndWhole()
+        ' An A4 landscape page as Mono's printer hands it over: drawn in points (841 by 595 at 72 dpi), its PageBounds
+        ' left in portrait and its MarginBounds turned.
+        Dim Page As New Bitmap(841, 595)
+        Page.SetResolution(72, 72)
+        Using G As Graphics = Graphics.FromImage(Page)
+            G.Clear(Color.White)
+            ResetReportParams(-1)
+            PrintTitlePage(New PrintPageEventArgs(G, New Rectangle(100, 100, 969, 627), New Rectangle(0, 0, 827, 1169), Nothing), "Sample Company Annual Financial Report", "Prepared for the Board", "", 10)
+        End Using
+        ' Each band of rows with ink is one title: both are there, each with as much page left as right of it.
+        Dim Inked = Function(x As Integer, y As Integer) Page.GetPixel(x, y).GetBrightness() < 0.5
+        Dim Rows As List(Of Integer) = Enumerable.Range(0, Page.Height).Where(Function(y) Enumerable.Range(0, Page.Width).Any(Function(x) Inked(x, y))).ToList()
+        Dim Bands As New List(Of List(Of Integer))
+        For Each y As Integer In Rows
+            If Bands.Count = 0 OrElse y > Bands.Last().Last() + 5 Then Bands.Add(New List(Of Integer))
+            Bands.Last().Add(y)
+        Next
+        Assert.Equal(2, Bands.Count)
+        For Each Band As List(Of Integer) In Bands
+            Dim Cols As List(Of Integer) = Enumerable.Range(0, Page.Width).Where(Function(x) Band.Any(Function(y) Inked(x, y))).ToList()
+            Assert.True(Cols.First() > 0 AndAlso Cols.Last() < Page.Width - 1 AndAlso Math.Abs(Cols.First() - (Page.Width - 1 - Cols.Last())) < 20, Cols.First() & "-" & Cols.Last())
+        Next
     End Sub
 End Class
