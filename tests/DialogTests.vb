@@ -1,8 +1,8 @@
 Imports System.IO
 
 ''' <summary>
-''' The small dialogs and the windows of the Modules menu: Set Last Actual Month, Find and Replace in the
-''' report editor, Prior Forecasts with none saved, the Consolidation List Creator and its pak, the Mediator,
+''' The small dialogs and the windows of the Modules menu: Set Last Actual Month, Find and Replace in both
+''' editors, Prior Forecasts with none saved, the Consolidation List Creator and its pak, the Mediator,
 ''' and My Applets.
 ''' </summary>
 Public Class DialogTests
@@ -23,7 +23,7 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub FindAndReplaceInReportEditorReplacesText()
+    Public Sub FindAndReplaceInBothEditorsReplacesTextAndAnEmptyReplacementRemovesIt()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             Dim RepFile As String = Path.Combine(NewTempFolder(), "Test.Rep")
@@ -33,21 +33,7 @@ Public Class DialogTests
             Editor.Show()
             FindReplace(Editor.ReplaceToolStripMenuItem, "Sales", "Revenue")
             Assert.Equal(vbLf & "Print 'Revenue'" & vbLf & "Print 'Revenue total'", Editor.rtxtCodeWindow.Text.Replace(vbCr, ""))
-        Finally
-            CloseDashboard()
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub ReplaceWithAnEmptyTextRemovesItInBothEditors()
-        Dim Dashboard As frmDashboard = OpenDashboard()
-        Try
-            Dim RepFile As String = Path.Combine(NewTempFolder(), "Test.Rep")
-            File.WriteAllText(RepFile, "Print 'Sales'" & vbLf & "Print 'Sales total'" & vbLf)
-            GlobInsertStr = RepFile
-            Dim Editor As New frmEdit
-            Editor.Show()
-            FindReplace(Editor.ReplaceToolStripMenuItem, "Sales", "")
+            FindReplace(Editor.ReplaceToolStripMenuItem, "Revenue", "")
             Assert.Equal(vbLf & "Print ''" & vbLf & "Print ' total'", Editor.rtxtCodeWindow.Text.Replace(vbCr, ""))
             GlobInsertStr = ""
             Dim Automator As New frmAutomation

@@ -47,6 +47,15 @@ Public Class ToolTests
             CloseDashboard()
         End Try
     End Sub
+    ''' <summary>Puts the model list back and removes a model made by a test: its folder and its blank matrix with its notes.</summary>
+    Private Sub RemoveNewModel(NewModel As String, ModelsIni As String, Blank As String)
+        File.WriteAllText(Path.Combine(ProgramPath, "models.ini"), ModelsIni)
+        If Directory.Exists(Path.Combine(ProgramPath, NewModel)) Then Directory.Delete(Path.Combine(ProgramPath, NewModel), True)
+        For Each Saved As String In {Blank, Path.ChangeExtension(Blank, ".DMF")}
+            If File.Exists(Saved) Then File.Delete(Saved)
+        Next
+    End Sub
+
     <Fact>
     Public Sub CloneMakesANewModelWithTheSameRowsAndItsOwnHistory()
         Dim Dashboard As frmDashboard = OpenDashboard()
@@ -79,11 +88,7 @@ Public Class ToolTests
             Timer.Stop()
             WindowsApplication1.My.MyProject.Forms.frmCloneModel = Nothing
             CloseDashboard()
-            File.WriteAllText(Path.Combine(ProgramPath, "models.ini"), ModelsIni)
-            If Directory.Exists(Path.Combine(ProgramPath, NewModel)) Then Directory.Delete(Path.Combine(ProgramPath, NewModel), True)
-            For Each Saved As String In {Blank, Path.ChangeExtension(Blank, ".DMF")}
-                If File.Exists(Saved) Then File.Delete(Saved)
-            Next
+            RemoveNewModel(NewModel, ModelsIni, Blank)
         End Try
     End Sub
     <Fact>
@@ -124,11 +129,7 @@ Public Class ToolTests
             Timer.Stop()
             WindowsApplication1.My.MyProject.Forms.frmCleaveModel = Nothing
             CloseDashboard()
-            File.WriteAllText(Path.Combine(ProgramPath, "models.ini"), ModelsIni)
-            If Directory.Exists(Path.Combine(ProgramPath, NewModel)) Then Directory.Delete(Path.Combine(ProgramPath, NewModel), True)
-            For Each Saved As String In {Blank, Path.ChangeExtension(Blank, ".DMF")}
-                If File.Exists(Saved) Then File.Delete(Saved)
-            Next
+            RemoveNewModel(NewModel, ModelsIni, Blank)
         End Try
     End Sub
     <Fact>
