@@ -116,11 +116,10 @@ Public Class ToolTests
                 Rows.Add(GetAPIString(GetRowName(h, r, 0)))
             Next
             DestroyMatrix(h)
-            ' The shipped tab list names both tabs: the new model has their rows and its layout their tabs; the work rows stay behind.
-            Assert.Contains("Cost of Goods Sold", Rows)
-            Assert.Contains("Gross Margin", Rows)
-            Assert.Contains("Sales - Services", Rows)
-            Assert.DoesNotContain("~WorkRow", Rows)
+            ' The shipped tab list names both tabs: the new model has each of their rows once (Net Income only a formula's target
+            ' in the new logic) and its layout their tabs; the work rows stay behind.
+            Assert.Equal({"Sales - Product A", "Sales - Product B", "Sales - Services", "Total Sales", "Cost of Goods Sold", "Gross Margin",
+                          "Salaries and Wages", "Rent", "Marketing", "Utilities", "Total Operating Expenses", "Net Income"}, Rows)
             Dim Layout As String = File.ReadAllText(Path.Combine(ProgramPath, NewModel, NewModel & "-Dataviewer.INP"))
             Assert.Contains("Tab ""Profit and Loss""", Layout)
             Assert.Contains("Tab ""Summary""", Layout)

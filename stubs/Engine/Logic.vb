@@ -1,8 +1,9 @@
 ' Stand-in for the logic compiler E32LC.DLL (CompileLogic) and the logic calls of e32KRNL.DLL
 ' (AssociateLogicWithMatrix, SetLogicOverrideDir). Only the row list of a logic is understood: a row is
-' a line holding just a quoted name, optionally followed by a class triple [dim1,dim2,dim3] and a
-' // comment; a line !Names 'file' takes the rows of that logic file. Every other line is calculation
-' text, which this stand-in keeps in the .LOG and does not evaluate. The compiled .XL is the row list
+' the quoted name that starts a line, optionally followed by a class triple [dim1,dim2,dim3], with or
+' without a formula or // comment after it; a name is one row, kept in the order it first appears, with
+' the class of the line that names it with one; a line !Names 'file' takes the rows of that logic file.
+' The calculation text is kept in the .LOG and not evaluated. The compiled .XL is the row list
 ' in the same syntax.
 Imports System.IO
 
@@ -30,8 +31,8 @@ Partial Module EncoreFunctions
     ' number of malformed row lines.
     Private Function ReadLogicRows(ByVal FileName As String, ByVal Names As List(Of String), ByVal Classes As List(Of String)) As Short
         Dim Errs As Short = 0
-        Dim t, Rest, Cls As String
-        Dim q, e As Integer
+        Dim t, Rest, Cls, Name As String
+        Dim q, e, i As Integer
         For Each Line As String In File.ReadAllLines(FileName)
             t = Line.Trim
             If t.StartsWith("!Names", StringComparison.OrdinalIgnoreCase) Then
@@ -57,11 +58,15 @@ Partial Module EncoreFunctions
                     Continue For
                 End If
                 Cls = Rest.Substring(1, e - 1)
-                Rest = Rest.Substring(e + 1).Trim
             End If
-            If Rest <> "" And Not Rest.StartsWith("//") Then Continue For
-            Names.Add(t.Substring(1, q - 1).Trim)
-            Classes.Add(Cls)
+            Name = t.Substring(1, q - 1).Trim
+            i = Names.FindIndex(Function(x) SameText(x, Name))
+            If i < 0 Then
+                Names.Add(Name)
+                Classes.Add(Cls)
+            ElseIf Classes(i) = "" Then
+                Classes(i) = Cls
+            End If
         Next
         Return Errs
     End Function
