@@ -132,9 +132,11 @@ Public Class ToolTests
             RemoveNewModel(NewModel, ModelsIni, Blank)
         End Try
     End Sub
-    <Fact>
-    Public Sub RowMapperLoadsTheMappedLedgerLinesIntoTheModel()
-        Dim Dashboard As frmDashboard = OpenDashboard()
+    ''' <summary>
+    ''' Maps the lines "Product A Sales" (100, 200 in Jan and Feb 2026) and "Consulting" (50, 60) of a ledger P&L made in a
+    ''' temp folder to Sales - Product A and Sales - Services in the Row Mapper, saves the map and loads the data; returns the map.
+    ''' </summary>
+    Private Shared Function ImportLedger(Dashboard As frmDashboard) As String
         Dim Folder As String = NewTempFolder()
         Dim Csv As String = Path.Combine(Folder, "PL.csv")
         File.WriteAllLines(Csv, {"~~,~Jan '26~,~Feb '26~,~TOTAL~", "~Ordinary Income/Expense~", "~Income~", "~Product A Sales~,~100.00~,~200.00~,~300.00~",
@@ -157,7 +159,20 @@ Public Class ToolTests
                                             f.Close()
                                         End Sub)
             Dashboard.RowMapperToolStripMenuItem.PerformClick()
-            Assert.Equal("Sales - Services", ReadINIString("GLRowMapping", "MappedTo4", GlobRowMapFileName))
+            Return GlobRowMapFileName
+        Finally
+            Timer.Stop()
+            GlobPLImportFile = ""
+            GlobRowMapFileName = ""
+            WindowsApplication1.My.MyProject.Forms.frmRowMapTool = Nothing
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub RowMapperLoadsTheMappedLedgerLinesIntoTheModel()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Assert.Equal("Sales - Services", ReadINIString("GLRowMapping", "MappedTo4", ImportLedger(Dashboard)))
             Dim Jan As Short = LookupColName(hMatrixSales, "Jan 2026")
             Dim v As Double
             GetCell(hMatrixSales, v, GetRowNum(hMatrixSales, "Sales - Product A"), Jan)
@@ -167,10 +182,36 @@ Public Class ToolTests
             GetCell(hMatrixSales, v, GetRowNum(hMatrixSales, "Sales - Services"), Jan)
             Assert.Equal(50.0, v)
         Finally
-            Timer.Stop()
-            GlobPLImportFile = ""
-            GlobRowMapFileName = ""
-            WindowsApplication1.My.MyProject.Forms.frmRowMapTool = Nothing
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DrillDownOnAnImportedLineListsItsLedgerLinesAndBackReturns()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            ImportLedger(Dashboard)
+            Dim SalesA As Short = GetRowNum(hMatrixSales, "Sales - Product A")
+            Dim Jan As Short = LookupColName(hMatrixSales, "Jan 2026")
+            IFMSetFocusCell(hInput, hMatrixSales, SalesA, Jan)
+            ClickOn(Dashboard.cmdDrillDown)
+            ' The ledger line in the import's detail block, then the line it was mapped to (section rows have no cells).
+            Dim Grid As DataGridView = Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().Single()
+            Dim Col As Integer = Grid.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.HeaderText = "Jan 2026").Index
+            Assert.Equal({"Product A Sales 100.00 200.00", "Sales - Product A 100.00 200.00"},
+                         Grid.Rows.Cast(Of DataGridViewRow)().Where(Function(r) CStr(r.Cells(Col).Value) <> "").Select(Function(r) r.HeaderCell.Value & " " & r.Cells(Col).Value & " " & r.Cells(Col + 1).Value))
+            ClickOn(Dashboard.cmdDrillBack)
+            Dim Row, ColNum As Short
+            IFMGetFocusCell(hInput, Row, ColNum)
+            Assert.Equal({SalesA, Jan}, {Row, ColNum})
+            Assert.False(Dashboard.cmdDrillBack.Visible)
+            ' Rent is a line of the import that no ledger line feeds.
+            Dim Seen As New List(Of String)
+            AnswerDialog("OK", "", "MessageBoxForm", Seen)
+            IFMSetFocusCell(hInput, hMatrixSales, GetRowNum(hMatrixSales, "Rent"), Jan)
+            ClickOn(Dashboard.cmdDrillDown)
+            Assert.Equal({"No further detail available."}, Seen)
+        Finally
             CloseDashboard()
         End Try
     End Sub
