@@ -86,6 +86,7 @@ Module Module2
     ''' writes to them.
     ''' </summary>
     Public GlobWorkRow() As Double = New Double(500) {}
+    Public GlobWorkRowNum As Short = 0
     Public MatrixCreated As Short
     Public negposbetter As String = "Pos" ' column banks
     ''' <summary>

@@ -689,6 +689,15 @@ Partial Public Class frmDashboard
         RecordsInSelectedBlock = 0
         RecordsCanForecast = 0
         If GlobUndo = False Then
+            ' A focus row other than the one whose projections GlobWorkRow holds (one picked in the
+            ' grid rather than stepped onto) keeps its own projections for Undo before it changes.
+            If FocusRow <> GlobWorkRowNum Then
+                If GlobViewState = "ByRowView" Then
+                    Call SaveProjections(hMatrixByRow, FocusRow)
+                ElseIf GlobViewState = "CompanyView" Then
+                    Call SaveProjections(hMatrixSales, FocusRow)
+                End If
+            End If
             ' A SelStartRow of 0 means nothing is selected, so only the focus row is forecast.
             If SelStartRow = 0 Then
                 RowName = GetAPIString(GetRowName(hMatrixSales, FocusRow, 0))

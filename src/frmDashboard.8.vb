@@ -273,7 +273,7 @@ Partial Public Class frmDashboard
     ''' Copies one row of the given matrix into GlobWorkRow at the same column indexes. It covers
     ''' the columns from the FirstProjMon matrix variable through the count GetMatrixMetrics returns
     ''' for code 2. GlobWorkRow must reach at least that last column. GetProjections writes the same
-    ''' range back.
+    ''' range back. The row copied is kept in GlobWorkRowNum.
     ''' </summary>
     Private Sub SaveProjections(hMatrixSales As Integer, RowNum As Short)
 
@@ -288,6 +288,7 @@ Partial Public Class frmDashboard
                 GetCell(hMatrixSales, w, RowNum, col)
                 GlobWorkRow(col) = w
             Next
+            GlobWorkRowNum = RowNum
         End With
     End Sub
 

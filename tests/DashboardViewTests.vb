@@ -226,6 +226,26 @@ Public Class DashboardViewTests
     End Sub
 
     <Fact>
+    Public Sub UndoAfterForecastsOnARowPickedInTheGridPutsBackThatRowsProjections()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dim Before As Double() = Enumerable.Range(FirstProj, LastProj - FirstProj + 1).Select(Function(c) Cell(Rent, CShort(c))).ToArray()
+            ' The arrow steps from Rent onto Marketing, then Rent is picked in the grid and forecast twice.
+            Dashboard.cmdProjections.PerformClick()
+            IFMSetFocusCell(hInput, hMatrixSales, Rent, FirstProj)
+            ClickOn(Dashboard.pictRight)
+            IFMSetFocusCell(hInput, hMatrixSales, Rent, FirstProj)
+            Dashboard.optSimpleTrend.Checked = True
+            Dashboard.optSeasonalForecast.Checked = True
+            Assert.NotEqual(Before, Enumerable.Range(FirstProj, LastProj - FirstProj + 1).Select(Function(c) Cell(Rent, CShort(c))).ToArray())
+            Dashboard.UndoToolStripMenuItem.PerformClick()
+            Assert.Equal(Before, Enumerable.Range(FirstProj, LastProj - FirstProj + 1).Select(Function(c) Cell(Rent, CShort(c))).ToArray())
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PercentGrowthAndMovingAverageFollowTheirNumbers()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
