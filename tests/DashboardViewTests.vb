@@ -393,6 +393,24 @@ Public Class DashboardViewTests
     End Sub
 
     <Fact>
+    Public Sub HelpFindWalksPastTheGapsInTheShippedArticleNumbers()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dashboard.HelpToolStripMenuItem2.PerformClick()
+            Dim Help As frmDisplayWebPage = Application.OpenForms.OfType(Of frmDisplayWebPage)().First()
+            Help.comboRecentSearch.Text = "Forecast"
+            ClickOn(Help.pictFindRow)
+            Assert.Equal("Forecast Settings", Help.lblArticleTitle.Text)
+            Help.comboRecentSearch.Text = "Power BI"
+            ClickOn(Help.pictFindRow)
+            Assert.Equal(97, GlobArticleNum)
+            Assert.Equal("Export Transposed for Power BI", Help.lblArticleTitle.Text)
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ByRowAndByColumnViewsShowTheShippedListsCompaniesInTheirGrids()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Dim Saved As String = GlobConsolListFileName

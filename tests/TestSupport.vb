@@ -122,6 +122,8 @@ Friend Module TestSupport
                 Field.SetValue(DefaultForms, Nothing)
             End If
         Next
+        ' Help searches last as long as the program: the next start empties their list (InitGLobalVariables), so the count goes too.
+        GlobNumHelpSearches = 0
         GC.Collect()
         GC.WaitForPendingFinalizers()
     End Sub
