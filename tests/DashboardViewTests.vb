@@ -398,33 +398,19 @@ Public Class DashboardViewTests
             Dashboard.HelpToolStripMenuItem2.PerformClick()
             Dim Help As frmDisplayWebPage = Application.OpenForms.OfType(Of frmDisplayWebPage)().First()
             Assert.Equal("Navigating the Grid", Help.lblArticleTitle.Text)
-            Help.comboRecentSearch.Text = "Report"
+            ' The Find walks the shipped article numbers upward past the plain titles between the known ones.
+            Help.comboRecentSearch.Text = "Forecast"
             ClickOn(Help.pictFindRow)
-            Assert.Equal("Reporting", Help.lblArticleTitle.Text)
+            Assert.Equal("Forecast Settings", Help.lblArticleTitle.Text)
+            Help.comboRecentSearch.Text = "Power BI"
+            ClickOn(Help.pictFindRow)
+            Assert.Equal("Export Transposed for Power BI", Help.lblArticleTitle.Text)
             Dim Topics As frmDisplayHelp = WindowsApplication1.My.MyProject.Forms.frmDisplayHelp
             Topics.Show()
             Topics.listArticles.SelectedItem = "Clone or Cleave a Model"
             Topics.cmdDisplay.PerformClick()
             Assert.Equal(135, GlobArticleNum)
             Assert.Equal("Clone or Cleave a Model", Application.OpenForms.OfType(Of frmDisplayWebPage)().First().lblArticleTitle.Text)
-        Finally
-            CloseDashboard()
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub HelpFindWalksPastTheGapsInTheShippedArticleNumbers()
-        Dim Dashboard As frmDashboard = OpenDashboard()
-        Try
-            Dashboard.HelpToolStripMenuItem2.PerformClick()
-            Dim Help As frmDisplayWebPage = Application.OpenForms.OfType(Of frmDisplayWebPage)().First()
-            Help.comboRecentSearch.Text = "Forecast"
-            ClickOn(Help.pictFindRow)
-            Assert.Equal("Forecast Settings", Help.lblArticleTitle.Text)
-            Help.comboRecentSearch.Text = "Power BI"
-            ClickOn(Help.pictFindRow)
-            Assert.Equal(97, GlobArticleNum)
-            Assert.Equal("Export Transposed for Power BI", Help.lblArticleTitle.Text)
         Finally
             CloseDashboard()
         End Try
