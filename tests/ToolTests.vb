@@ -171,9 +171,16 @@ Public Class ToolTests
     Public Sub RowMapperLoadsTheMappedLedgerLinesIntoTheModel()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
+            ' The TOTAL column of the ledger is no month: the actuals stay through Oct 2026 and the spare column keeps its cell.
+            Dim Spare1 As Short = GetIntMatrixVar(hMatrixSales, "Spare1")
+            Dim SpareBefore, v As Double
+            GetCell(hMatrixSales, SpareBefore, GetRowNum(hMatrixSales, "Sales - Product A"), Spare1)
             Assert.Equal("Sales - Services", ReadINIString("GLRowMapping", "MappedTo4", ImportLedger(Dashboard)))
+            Assert.Contains("Actuals through: Oct 2026", Dashboard.Text)
+            Assert.Equal(10, GetIntMatrixVar(hMatrixSales, "LastActMonth"))
+            GetCell(hMatrixSales, v, GetRowNum(hMatrixSales, "Sales - Product A"), Spare1)
+            Assert.Equal(SpareBefore, v)
             Dim Jan As Short = LookupColName(hMatrixSales, "Jan 2026")
-            Dim v As Double
             GetCell(hMatrixSales, v, GetRowNum(hMatrixSales, "Sales - Product A"), Jan)
             Assert.Equal(100.0, v)
             GetCell(hMatrixSales, v, GetRowNum(hMatrixSales, "Sales - Product A"), Jan + 1)

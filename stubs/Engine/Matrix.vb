@@ -253,7 +253,7 @@ Partial Module EncoreFunctions
 
     Public Function LookupColName(ByVal hMatrix As Integer, ByVal ColName As String) As Short
         Dim m As EngMatrix = Mtx(hMatrix)
-        If m Is Nothing Then Return 0
+        If m Is Nothing OrElse ColName = "" Then Return 0
         Dim c As Integer
         For c = 1 To m.NumCols
             If SameText(m.ColNames(c - 1), ColName) Then Return c
