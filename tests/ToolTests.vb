@@ -84,6 +84,15 @@ Public Class ToolTests
             Assert.Equal(GetMatrixMetrics(hMatrixSales, 1), GetMatrixMetrics(h, 1))
             Assert.Equal("Net Income", GetAPIString(GetRowName(h, 12, 0)))
             DestroyMatrix(h)
+            ' The consol and bench logics name the model logic bare ("!Names 'X.XL'"); both compile and list its rows.
+            For Each Logic As String In {"main", "consol", "benchmark"}
+                Assert.Contains(Logic & " logic: 0", Output)
+            Next
+            Dim Rows() As String = File.ReadAllLines(Path.Combine(ProgramPath, NewModel, NewModel & ".XL"))
+            Assert.Contains("""Net Income""", Rows)
+            For Each Logic As String In {"-Bench.XL", "-Consol.XL"}
+                Assert.Equal(Rows, File.ReadAllLines(Path.Combine(ProgramPath, NewModel, NewModel & Logic)).Take(Rows.Length))
+            Next
         Finally
             Timer.Stop()
             WindowsApplication1.My.MyProject.Forms.frmCloneModel = Nothing

@@ -2,7 +2,8 @@
 ' (AssociateLogicWithMatrix, SetLogicOverrideDir). Only the row list of a logic is understood: a row is
 ' the quoted name that starts a line, optionally followed by a class triple [dim1,dim2,dim3], with or
 ' without a formula or // comment after it; a name is one row, kept in the order it first appears, with
-' the class of the line that names it with one; a line !Names 'file' takes the rows of that logic file.
+' the class of the line that names it with one; a line !Names 'file' takes the rows of that logic file
+' (when not found as given, the one in the folder of the logic that names it).
 ' The calculation text is kept in the .LOG and not evaluated. The compiled .XL is the row list
 ' in the same syntax.
 Imports System.IO
@@ -37,6 +38,7 @@ Partial Module EncoreFunctions
             t = Line.Trim
             If t.StartsWith("!Names", StringComparison.OrdinalIgnoreCase) Then
                 Dim Inc As String = t.Substring(6).Trim.Trim("'"c, """"c)
+                If Not EngFileExists(Inc) Then Inc = FileName.Substring(0, FileName.LastIndexOfAny({"\"c, "/"c}) + 1) & Inc
                 If EngFileExists(Inc) And Not SameText(Inc, FileName) Then
                     Errs += ReadLogicRows(Inc, Names, Classes)
                 Else
