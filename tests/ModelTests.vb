@@ -1,7 +1,7 @@
 Imports System.Globalization
 
 ''' <summary>
-''' The main window's model jobs (paste and save, add a matrix file, export to CSV, forecasts, settings read back
+''' The main window's model jobs (paste and save, add or divide by a matrix file, export to CSV, forecasts, settings read back
 ''' after a restart, a new company, migrate data from another model) on a copy of the sample model.
 ''' </summary>
 Public Class ModelTests
@@ -71,6 +71,31 @@ Public Class ModelTests
                     Assert.Equal(2 * Before(r, c), After(r, c))
                 Next
             Next
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DivideByMatrixFileDividesCellByCellAndTheGridShowsNAForAZero()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            Dim Divisor As String = Path.Combine(NewTempFolder(), "Divisor.MTX")
+            Dim Before As Double(,) = AllCells()
+            PutCell(hMatrixSales, 0, Rent, LastHist)
+            SaveMatrix(hMatrixSales, Divisor, 0)
+            PutCell(hMatrixSales, Before(Rent, LastHist), Rent, LastHist)
+            AnswerDialog("Open", Divisor)
+            Dashboard.DivideByMatrixFileToolStripMenuItem.PerformClick()
+            Dim After As Double(,) = AllCells()
+            For r As Integer = 1 To NetIncome
+                For c As Integer = 1 To After.GetUpperBound(1)
+                    Assert.Equal(If(Before(r, c) = 0 Or (r = Rent And c = LastHist), NAConst(), 1), After(r, c))
+                Next
+            Next
+            IFMSetFocusCell(hInput, hMatrixSales, Rent, LastHist)
+            Dim Grid As DataGridView = Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First()
+            Assert.Equal("NA", CStr(Grid.CurrentCell.Value))
         Finally
             CloseDashboard()
         End Try

@@ -371,6 +371,7 @@ Partial Module EncoreFunctions
         Dim Name As String
         Dim Widest As Integer = 100
         Dim i, j As Integer
+        Dim v As Double
 
         For j = 0 To f.Grid.Columns.Count - 1
             f.Grid.Columns(j).HeaderText = GetAPIString(GetColName(f.hMatrix, t.Cols(j)))
@@ -387,7 +388,8 @@ Partial Module EncoreFunctions
                 Name = GetAPIString(GetRowName(f.hMatrix, t.Rows(i).MtxRow, 1))
                 Row.DefaultCellStyle.BackColor = Color.Empty
                 For j = 0 To t.Cols.Count - 1
-                    Row.Cells(j).Value = IFMCellValue(f.hMatrix, t.Rows(i).MtxRow, t.Cols(j)).ToString("N" & t.Rows(i).Decimals)
+                    v = IFMCellValue(f.hMatrix, t.Rows(i).MtxRow, t.Cols(j))
+                    Row.Cells(j).Value = If(v = NAConst(), "NA", If(v = ErrConst(), "ERR", v.ToString("N" & t.Rows(i).Decimals)))
                 Next
             End If
             Row.HeaderCell.Value = Name
