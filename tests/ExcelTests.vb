@@ -65,23 +65,36 @@ Public Class ExcelTests
         Try
             ' The template lists the rows whose class begins "ImportPL": the sample's sales and cost lines.
             Dim Template As String = Path.Combine(Folder, "Template.xlsx")
-            DoCreateExcelTemplate(Template, "No", "Yes", "No", "Jan 2027", "Mar 2027", "Yes")
+            DoCreateExcelTemplate(Template, "No", "Yes", "No", "Nov 2026", "Dec 2026", "Yes")
 
             Using Book As New XLWorkbook(Template)
                 Dim Sheet = Book.Worksheet(1)
-                Assert.Equal({"Jan 2027", "Feb 2027", "Mar 2027"}, {Sheet.Cell(1, 2).GetString(), Sheet.Cell(1, 3).GetString(), Sheet.Cell(1, 4).GetString()})
-                Assert.Equal({"Income Statement Items:", "", "Sales - Product A", "Sales - Product B", "Sales - Services", "Cost of Goods Sold", "Salaries and Wages", "Rent"},
-                             Enumerable.Range(2, 8).Select(Function(r) Sheet.Cell(r, 1).GetString()))
-                Assert.Equal(CellAt("Rent", "Mar 2027"), Sheet.Cell(9, 4).GetDouble())
-                Sheet.Cell(5, 3).Value = 12345.5
+                Assert.Equal({"Nov 2026", "Dec 2026"}, {Sheet.Cell(1, 2).GetString(), Sheet.Cell(1, 3).GetString()})
+                Assert.Equal({"Income Statement Items:", "", "Sales - Product A", "Sales - Product B", "Sales - Services", "Cost of Goods Sold", "Salaries and Wages", "Rent", "Marketing", "Utilities"},
+                             Enumerable.Range(2, 10).Select(Function(r) Sheet.Cell(r, 1).GetString()))
+                Assert.Equal(CellAt("Rent", "Dec 2026"), Sheet.Cell(9, 3).GetDouble())
+                ' Edited as Excel keeps it: a month typed as a heading is a date shown mmm-yy (built-in format 17),
+                ' a cell set with the % button has the built-in 0% (9), and 0.0% is a format of its own.
+                Sheet.Cell(1, 2).Value = New DateTime(2026, 11, 1)
+                Sheet.Cell(1, 3).Value = New DateTime(2026, 12, 1)
+                Sheet.Range("B1:C1").Style.NumberFormat.NumberFormatId = 17
+                Sheet.Cell(9, 2).Value = 1111
+                Sheet.Cell(9, 3).Value = 2222
+                Sheet.Cell(10, 2).Value = 0.25
+                Sheet.Cell(10, 2).Style.NumberFormat.NumberFormatId = 9
+                Sheet.Cell(10, 3).Value = 0.5
+                Sheet.Cell(10, 3).Style.NumberFormat.Format = "0.0%"
+                Sheet.Cell(11, 2).Value = 333
+                Sheet.Cell(11, 3).Value = 444
                 Book.Save()
             End Using
-            Dim Untouched As Double = CellAt("Sales - Product A", "Jan 2027")
+            Dim Untouched As Double = CellAt("Sales - Product A", "Nov 2026")
 
-            ImportThroughMenu(Dashboard, Template, "Projections", False)
+            ImportThroughMenu(Dashboard, Template, "Any Time Period", False)
 
-            Assert.Equal(12345.5, CellAt("Sales - Product B", "Feb 2027"))
-            Assert.Equal(Untouched, CellAt("Sales - Product A", "Jan 2027"))
+            Assert.Equal({1111.0, 2222.0, 333.0, 444.0, 25.0, 50.0}, {CellAt("Rent", "Nov 2026"), CellAt("Rent", "Dec 2026"), CellAt("Utilities", "Nov 2026"),
+                         CellAt("Utilities", "Dec 2026"), CellAt("Marketing", "Nov 2026"), CellAt("Marketing", "Dec 2026")})
+            Assert.Equal(Untouched, CellAt("Sales - Product A", "Nov 2026"))
         Finally
             CloseDashboard()
         End Try

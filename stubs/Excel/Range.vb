@@ -44,19 +44,22 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        ' Reads give the first cell's value (Nothing when empty, Double, String, Boolean or Date);
-        ' a write fills every cell, and a string that reads as a number or TRUE/FALSE is stored as
-        ' one, as when it is keyed in.
+        ' Reads give the first cell's value (Nothing when empty, Double, String, Boolean, or Date for
+        ' a number in a date or time format); a write fills every cell, and a string that reads as a
+        ' number or TRUE/FALSE is stored as one, as when it is keyed in.
         Public Property Value(Optional RangeValueDataType As Object = Nothing) As Object
             Get
                 Dim v As XLCellValue = Cell.Value
                 Select Case v.Type
                     Case XLDataType.Blank : Return Nothing
                     Case XLDataType.Boolean : Return v.GetBoolean()
-                    Case XLDataType.Number : Return v.GetNumber()
+                    Case XLDataType.Number
+                        Dim Fmt As New ExcelNumberFormat.NumberFormat(NumberFormat)
+                        If Fmt.IsDateTimeFormat OrElse Fmt.IsTimeSpanFormat Then Return DateTime.FromOADate(v.GetNumber())
+                        Return v.GetNumber()
                     Case XLDataType.Text : Return v.GetText()
                     Case XLDataType.DateTime : Return v.GetDateTime()
-                    Case XLDataType.TimeSpan : Return v.GetTimeSpan().TotalDays
+                    Case XLDataType.TimeSpan : Return DateTime.FromOADate(v.GetTimeSpan().TotalDays)
                     Case Else : Return v.ToString()
                 End Select
             End Get
@@ -91,10 +94,18 @@ Namespace Microsoft.Office.Interop.Excel
             End Set
         End Property
 
+        ' Excel's built-in number formats, which ClosedXML keeps as their id with no code.
+        Private Shared ReadOnly BuiltInFormats As New Dictionary(Of Integer, String) From {
+            {0, "General"}, {1, "0"}, {2, "0.00"}, {3, "#,##0"}, {4, "#,##0.00"}, {9, "0%"}, {10, "0.00%"}, {11, "0.00E+00"},
+            {12, "# ?/?"}, {13, "# ??/??"}, {14, "m/d/yyyy"}, {15, "d-mmm-yy"}, {16, "d-mmm"}, {17, "mmm-yy"},
+            {18, "h:mm AM/PM"}, {19, "h:mm:ss AM/PM"}, {20, "h:mm"}, {21, "h:mm:ss"}, {22, "m/d/yyyy h:mm"},
+            {37, "#,##0_);(#,##0)"}, {38, "#,##0_);[Red](#,##0)"}, {39, "#,##0.00_);(#,##0.00)"}, {40, "#,##0.00_);[Red](#,##0.00)"},
+            {45, "mm:ss"}, {46, "[h]:mm:ss"}, {47, "mm:ss.0"}, {48, "##0.0E+0"}, {49, "@"}}
+
         Public Property NumberFormat As Object
             Get
                 Dim Fmt As String = Cell.Style.NumberFormat.Format
-                If Fmt = "" AndAlso Cell.Style.NumberFormat.NumberFormatId = 0 Then Fmt = "General"
+                If Fmt = "" AndAlso BuiltInFormats.ContainsKey(Cell.Style.NumberFormat.NumberFormatId) Then Fmt = BuiltInFormats(Cell.Style.NumberFormat.NumberFormatId)
                 Return Fmt
             End Get
             Set(value As Object)
