@@ -435,7 +435,7 @@ Public Class DashboardViewTests
             ClickOn(Dashboard.cmdByRow)
             For Each Mode As Button In {Dashboard.cmdActuals, Dashboard.cmdProjections, Dashboard.cmdBudget}
                 Mode.PerformClick()
-                Assert.Equal({"Sample.CON.MTX", "Sample.MTX", "West.MTX"}, RowNames())
+                Assert.Equal({"Sample.CON.MTX", "   Sample.MTX", "   West.MTX"}, RowNames())
             Next
             Dashboard.cmdActuals.PerformClick()
             ' The focus is on the consolidated node, whose file no consolidation has made yet: the copy stays open.
@@ -493,7 +493,7 @@ Public Class DashboardViewTests
                                                        GetCell(hMatrixByRow, Value, GetRowNum(hMatrixByRow, Name), LastHist)
                                                        Return Value
                                                    End Function
-            Assert.Equal({4 * A, A, 3 * A}, {ByRow("Two.CON.MTX"), ByRow("Comp1.MTX"), ByRow("Comp3.MTX")})
+            Assert.Equal({4 * A, A, 3 * A}, {ByRow("Two.CON.MTX"), ByRow("   Comp1.MTX"), ByRow("   Comp3.MTX")})
             ClickOn(Dashboard.cmdByColumn)
             Assert.Equal("ByColView", GlobViewState)
             Dim Comp1, Comp3 As Double

@@ -76,10 +76,17 @@ Public Class ReportsTests
                         ClickOn(Reports.cmdByRow)
                         AnswerDialog("Open", List)
                         Reports.cmdBrowseSCLFileNameByRow.PerformClick()
+                        Assert.Equal({0D, 1D}, {Reports.spinFirstLevelByRow.Value, Reports.spinLastLevelByRow.Value})
                         Reports.listReports.SelectedItem = "Net Income"
                         Reports.cmdRunByRow.PerformClick()
                         GlobQueueRepNum = 1
                         Assert.True(InkOnFirstPage(Reports.PrintDocument1, True) > 25)
+                        ' Level 1 of the list holds its two companies, under the consolidated node.
+                        Reports.spinFirstLevelByRow.Value = 1
+                        Reports.cmdRunByRow.PerformClick()
+                        GlobQueueRepNum = 1
+                        InkOnFirstPage(Reports.PrintDocument1)
+                        Assert.Equal({"Sample.MTX", "West.MTX"}, GlobPrintRowNames.Where(Function(n) n <> "").Select(Function(n) Trim(n)).ToArray())
                         ClickOn(Reports.cmdByCol)
                         AnswerDialog("Open", List)
                         Reports.cmdBrowseSCLFileNameByCol.PerformClick()

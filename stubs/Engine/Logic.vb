@@ -59,7 +59,7 @@ Partial Module EncoreFunctions
                 End If
                 Cls = Rest.Substring(1, e - 1)
             End If
-            Name = t.Substring(1, q - 1).Trim
+            Name = t.Substring(1, q - 1)
             i = Names.FindIndex(Function(x) SameText(x, Name))
             If i < 0 Then
                 Names.Add(Name)
