@@ -395,10 +395,10 @@ Partial Module GlobalFunctionsAndSubs
                     GLRowIndexPos = FindRowNameIndex(GLLineStr, InputRowsArray, FoundNameInd, NumRowNames, GLLineCategoryNum, UseGLLineCategory)
                 ElseIf GLDescCol <> 0 Then
                     GLLineStr = GLLineDesc
-                    GLRowIndexPos = FindRowNameIndex(GLLineStr, GLLineDescArray, FoundNameInd, NumRowNames, GLLineCategoryNum, UseGLLineCategory)
+                    GLRowIndexPos = FindRowNameIndex(GLLineStr, InputRowsArray, FoundNameInd, NumRowNames, GLLineCategoryNum, UseGLLineCategory)
                 Else
                     GLLineStr = ValueTemp
-                    GLRowIndexPos = FindRowNameIndex(GLLineStr, GLRowNames, FoundNameInd, NumRowNames, GLLineCategoryNum, UseGLLineCategory)
+                    GLRowIndexPos = FindRowNameIndex(GLLineStr, InputRowsArray, FoundNameInd, NumRowNames, GLLineCategoryNum, UseGLLineCategory)
                 End If
 
                 ' An index of 0 means the key isn't in the mapping file, and the line is reported
@@ -435,6 +435,7 @@ Partial Module GlobalFunctionsAndSubs
                                 End If
                             End If
                         Else    'Found mapped GL Line.
+                            FoundFlexNum = 0
                             ClassNum = RCGetRowClass(hMatrixSales, RowNum, 1)
                             If ClassNum > 0 Then
 
