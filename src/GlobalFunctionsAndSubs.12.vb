@@ -87,6 +87,7 @@ Partial Module GlobalFunctionsAndSubs
         XLS.Sort.SetRange(XLS.Range(TopLeft, BottomRight))
         ' With no header, the first row of the range is sorted along with the rest.
         XLS.Sort.Header = XlYesNoGuess.xlNo
+        XLS.Sort.SortFields.Clear()
 
         ' Only the exact word "Descending" (compared case-insensitively under Option Compare Text)
         ' sorts descending. Any other value, including an empty one, sorts ascending.
@@ -175,8 +176,8 @@ Partial Module GlobalFunctionsAndSubs
 
         AppendToLogFile(LogFile, "Run Import")
 
-        ' From here on, any runtime error jumps to EndImport. That skips the recalculation, the
-        ' month restore and the log text, and returns RetStr, which has not yet been assigned.
+        ' From here on, any runtime error jumps to EndImport, which recalculates, restores the
+        ' month, adds the error to the log text and returns the error description.
         On Error GoTo EndImport
         ImportErrCnt = 0
         ' ProjRowMapFileName is shared module state. It is cleared first and ends up holding the
@@ -283,7 +284,14 @@ Partial Module GlobalFunctionsAndSubs
         ' The new log text goes in front of the control's existing text, so the most recent run
         ' appears first. The LogFile itself only ever gets the "Run Import" line.
         ImportErrorTextBox.Text = ImpFileStr & BlankLineStr & ImportErrorTextBox.Text
+        Return RetStr
 EndImport:
+        RetStr = "Import stopped: " & Err.Description
+        CalcMatrix(hMatrixSales)
+        If ExistingDataButGreaterDate Then
+            GlobLastActMonth = SaveGlobLastActMonth
+        End If
+        ImportErrorTextBox.Text = ImpFileStr & BlankLineStr & RetStr & BlankLineStr & ImportErrorTextBox.Text
         Return RetStr
     End Function
     Public Function BatchRunIDF(IDFFileName As String, LogFile As String, OptionalMon As String, OptionalYear As String, OverrideDataFile As String, OverrideWorkSheet As String, txtListDisplay As Control, FirstRow As Int16, LastRow As Int16) As String

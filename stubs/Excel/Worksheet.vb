@@ -114,6 +114,10 @@ Namespace Microsoft.Office.Interop.Excel
             Fields.Add(Field)
             Return Field
         End Function
+
+        Public Sub Clear()
+            Fields.Clear()
+        End Sub
     End Class
 
     Public Class SortField
