@@ -249,14 +249,19 @@ Partial Module GlobalFunctionsAndSubs
                         ' arguments returns the next match of that same search, and "" ends the
                         ' loop, so no other Dir call may run inside the loop.
                         TextStr = Dir(Arg(0), vbDirectory)
+                        Dim dirBase As String = Arg(0)
+                        If Arg(0) <> "" Then dirBase = System.IO.Path.GetDirectoryName(Arg(0))
+                        If dirBase Is Nothing Then dirBase = Arg(0)
                         If TextStr <> "" Then
                             Do While TextStr <> ""
-                                v1 = v1 + 1
-                                ' The array grows by one per name, keeping UBound equal to the
-                                ' count; three names fill slots 1 to 3. When nothing matches, the
-                                ' two-slot array from the ReDim above stays as it is.
-                                ReDim Preserve GlobDirectoryList(v1)
-                                GlobDirectoryList(v1) = TextStr
+                                If TextStr <> "." And TextStr <> ".." AndAlso System.IO.Directory.Exists(System.IO.Path.Combine(dirBase, TextStr)) Then
+                                    v1 = v1 + 1
+                                    ' The array grows by one per folder name, keeping UBound equal to the
+                                    ' count; three names fill slots 1 to 3. When nothing matches, the
+                                    ' two-slot array from the ReDim above stays as it is.
+                                    ReDim Preserve GlobDirectoryList(v1)
+                                    GlobDirectoryList(v1) = TextStr
+                                End If
                                 TextStr = Dir()
                             Loop
                         End If
@@ -650,7 +655,7 @@ Partial Module GlobalFunctionsAndSubs
                             val1 = CDbl(Arg(0))
                         End If
                         If Arg(1) <> "" And IsNumeric(Arg(1)) Then
-                            val2 = CInt(Arg(1))
+                            val2 = CDbl(Arg(1))
                         End If
                         If Arg(2) <> "" And IsNumeric(Arg(2)) Then
                             val3 = CDbl(Arg(2))
@@ -842,6 +847,7 @@ Partial Module GlobalFunctionsAndSubs
 
                         DoFileMenu(Arg(0), Arg(1), Arg(2), Arg(3), Arg(4))
                         BatchTxtVal(VarNum) = GlobFileMenu
+                        BatchDominantType(VarNum) = "T"
 
                     Case "FileMenuMultiSelect"
                         ''FileMenu <Directory> <PromptFile> PromptFile (text) filename
@@ -1676,6 +1682,7 @@ nextloop:
                         ''date<varname> = GetLastActDate
                         TextStr = Format(CDate(GlobLastActDate), "M/d/yyyy")
                         BatchTxtVal(VarNum) = TextStr
+                        BatchDateVal(VarNum) = CDate(GlobLastActDate)
                         BatchDominantType(VarNum) = "N"
                         BatchDominantType(VarNum) = "D"
 
@@ -1833,7 +1840,7 @@ nextloop:
 
                     Case "GetVersionNumber"
                         BatchTxtVal(VarNum) = "2023.1.21"
-                        BatchCellVal(VarNum) = CDbl(TextStr)
+                        BatchCellVal(VarNum) = Val(BatchTxtVal(VarNum))
                         BatchDominantType(VarNum) = "T"
 
                     Case "Mid"
@@ -1973,6 +1980,7 @@ nextloop:
                             TextStr = ""
                         End If
                         BatchTxtVal(VarNum) = TextStr
+                        BatchDominantType(VarNum) = "T"
 
                     Case "Now"
                         ' The same moment is kept as display text and as a date, so ElapsedTime
@@ -2353,7 +2361,10 @@ nextloop:
                                 End If
                                 ' The cell is typed by testing numeric first, then date, then
                                 ' text; a number's text copy follows the batch decimal setting.
-                                If IsNumeric(tmpRange.Value) Then   ''fix to define we are trying to read a number
+                                If tmpRange Is Nothing Then
+                                    TextStr = ""
+                                    BatchDominantType(VarNum) = "T"
+                                ElseIf IsNumeric(tmpRange.Value) Then   ''fix to define we are trying to read a number
 
                                     val1 = tmpRange.Value
 
@@ -2411,7 +2422,11 @@ nextloop:
                                 End If
                                 ' The cell value is stored as text with no type detection, so a
                                 ' cell holding 12 gives text "12" of type "T".
-                                TextStr = tmpRange.Value  ''will have replaced CRLFs aleady.
+                                If tmpRange Is Nothing Then
+                                    TextStr = ""
+                                Else
+                                    TextStr = tmpRange.Value  ''will have replaced CRLFs aleady.
+                                End If
 
                                 BatchDominantType(VarNum) = "T"
                                 BatchTxtVal(VarNum) = TextStr
@@ -2695,6 +2710,7 @@ nextloop:
 
                         Dim tmpfrm As New frmAskRowName
                         tmpfrm.ShowDialog()
+                        tmpfrm.Dispose()
                         BatchTxtVal(VarNum) = GlobInsertStr
                         BatchDominantType(VarNum) = "T"
 
@@ -2707,6 +2723,7 @@ nextloop:
                         GlobAddNewStr = Arg(1)
                         Dim temp8FORM As New frmShowPrompts
                         temp8FORM.ShowDialog()
+                        temp8FORM.Dispose()
                         If GlobDidOK <> 0 Then
                             TextStr = "OK"
                         Else
@@ -2744,7 +2761,7 @@ nextloop:
                     Case "UpdateDrillDownTable"
                         ''v1 = UpdateDrillDownTable(TableName,LastDataRow,DetailedFile,FilterRow,Threshold,order)
 
-                        If Arg(2) <> 0 And IsNumeric(Arg(2)) Then
+                        If IsNumeric(Arg(2)) AndAlso Arg(2) <> 0 Then
                             ' The last data row comes from Arg(2); the threshold in Arg(3) is read
                             ' only when numeric, and an empty file name in Arg(4) uses FMFileName.
                             v1 = CShort(Arg(2))
