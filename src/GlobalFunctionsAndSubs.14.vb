@@ -161,11 +161,13 @@ Partial Module GlobalFunctionsAndSubs
                     '
                     ' Check for Else
                     '
+                    ElseStartCtr(GlobIfLevel) = 0
+                    ElseEndCtr(GlobIfLevel) = 0
                     If subctr < NumBatchLines Then
                         ' After an Exit For, subctr still points at the END line, so the line
                         ' after it is tested for ELSE. When END is the last line, or no END was
-                        ' found, this check is skipped and the ELSE slots for this level keep
-                        ' their earlier values.
+                        ' found, this check is skipped and the ELSE slots for this level stay
+                        ' at zero.
                         EndCtr = subctr + 1
                         LookAheadKeyword = Trim(BatchLineStr(EndCtr))
                         ' The ELSE line must be exactly ELSE after trimming, in any case. "ELSE IF
@@ -324,15 +326,23 @@ Partial Module GlobalFunctionsAndSubs
                 Next
             Else
                 ' A given flex row is used directly. If it lies past the used range, the count is
-                ' extended to cover it, and that count is written to NumImportOthRows for every
-                ' class.
+                ' extended to cover it, and that count is written to the variable of the row's
+                ' own group.
                 CurrField = FlexRowNum
                 '
                 'First check to see if we need to adjust ImportPL Num
                 '
                 If CurrField > ImportPLRowNum Then
                     ImportPLRowNum = CurrField
-                    SetMatrixVar(hMatrixSales, "NumImportOthRows", Format(ImportPLRowNum - FirstImportPLRow + 1))
+                    If Mid(ClassName, 1, 8) = "ImportPL" Then
+                        SetMatrixVar(hMatrixSales, "NumImportPLRows", Format(ImportPLRowNum - FirstImportPLRow + 1))
+                    ElseIf Mid(ClassName, 1, 8) = "ImportBS" Then
+                        SetMatrixVar(hMatrixSales, "NumImportBSRows", Format(ImportPLRowNum - FirstImportPLRow + 1))
+                    ElseIf Mid(ClassName, 1, 8) = "ImportOt" Then
+                        SetMatrixVar(hMatrixSales, "NumImportOthRows", Format(ImportPLRowNum - FirstImportPLRow + 1))
+                    ElseIf Mid(ClassName, 1, 8) = "ImportSa" Then
+                        SetMatrixVar(hMatrixSales, "NumImportSalesRows", Format(ImportPLRowNum - FirstImportPLRow + 1))
+                    End If
                 End If
             End If
 
