@@ -136,7 +136,7 @@ Partial Module GlobalFunctionsAndSubs
                 MonthPartPeriodStr = Mid(ColName, 1, 3)
                 YearPartPeriodStr = Mid(ColName, 5, 4)
                 FirstDate = CDate("Jan 1," & YearPartPeriodStr)
-                LastDate = DateAdd("M", 1, FirstDate)
+                LastDate = DateAdd("M", 1, CDate(MonthPartPeriodStr & " " & "1," & YearPartPeriodStr))
                 LastDate = DateAdd("d", -1, LastDate)
             Case "Years"
                 ' The first three characters are dropped and the rest is used as the year.
