@@ -130,15 +130,23 @@ Partial Module GlobalFunctionsAndSubs
             ' FirstDataCol is at least 2.
             StartColNdx = 2 'Starting Col Check Index.
             iApp = CreateObject("Excel.Application")
-            iApp.Workbooks.Open(ImportFile)
+            Try
+                iApp.Workbooks.Open(ImportFile)
 
-            ' iSheet 0 means the workbook's active sheet is read; otherwise the named sheet is
-            ' used through its index.
-            If DataWorkSheet <> "" Then
-                iSheet = iApp.Worksheets(DataWorkSheet).Index
-            Else
-                iSheet = 0
-            End If
+                ' iSheet 0 means the workbook's active sheet is read; otherwise the named sheet is
+                ' used through its index.
+                If DataWorkSheet <> "" Then
+                    iSheet = iApp.Worksheets(DataWorkSheet).Index
+                Else
+                    iSheet = 0
+                End If
+            Catch
+                iApp.DisplayAlerts = False
+                iApp.Workbooks.Close()
+                iApp.Application.Quit()
+                iApp = Nothing
+                Throw
+            End Try
 
             Row_Ct = 1 : FirstDataCol = 0 : FoundHeaderLine = 0 : EmptyRowCt = 0
             RngX = Nothing
@@ -227,22 +235,22 @@ Partial Module GlobalFunctionsAndSubs
         NumLines = 0
 
         ' Counts the non-empty lines after the heading line, and these counts size the arrays
-        ' below. A line made only of delimiters is still counted here.
+        ' below. A line made only of delimiters is not counted.
         If ExtensionStr = ".txt" Then
             Do Until iBook.AtEndOfStream
                 TextLine = iBook.ReadLine()
-                If TextLine <> "" Then NumLines = NumLines + 1
+                If Replace(TextLine, DelimStr, "") <> "" Then NumLines = NumLines + 1
             Loop
             iBook.Close()
         ElseIf ExtensionStr = ".CSV" Then
             Do Until iBook.AtEndOfStream
                 TextLine = iBook.ReadLine()
-                If TextLine <> "" Then NumLines = NumLines + 1
+                If Replace(TextLine, DelimStr, "") <> "" Then NumLines = NumLines + 1
             Loop
             iBook.Close()
         ElseIf ExtensionStr = ".XLS" Or ExtensionStr = ".XLSX" Then
             ' A row under the heading row counts when any cell left of FirstDataCol is filled,
-            ' that is, when it has a row label. Counting stops after 20 unlabelled rows in total.
+            ' that is, when it has a row label. Counting stops after 20 unlabelled rows in a row.
             EmptyRowCt = 0 : Row_Ct = LastRowWithText + 1
             Do While EmptyRowCt < 20
                 ColNdx = 1
@@ -263,7 +271,7 @@ Partial Module GlobalFunctionsAndSubs
                 If RngX Is Nothing OrElse RngX.Value = Nothing Then
                     EmptyRowCt = EmptyRowCt + 1
                 Else
-                    NumLines = NumLines + 1
+                    NumLines = NumLines + 1 : EmptyRowCt = 0
                 End If
                 Row_Ct = Row_Ct + 1
             Loop
@@ -290,6 +298,9 @@ Partial Module GlobalFunctionsAndSubs
                 TextLine = iBook.ReadLine()
                 NotAtEndOfStream = CheckForHeaderLine(TextLine, DelimStr)
             Loop
+            If GlobImportingQBBudget <> 0 Then
+                TextLine = iBook.ReadLine() 'Skip first Subsidiary line.
+            End If
             ' If the heading line was the file's last line, no data rows are read.
             IsAtEndOfStream = iBook.AtEndOfStream
         ElseIf ExtensionStr = ".CSV" Then
@@ -299,6 +310,9 @@ Partial Module GlobalFunctionsAndSubs
                 TextLine = iBook.ReadLine()
                 NotAtEndOfStream = CheckForHeaderLine(TextLine, DelimStr)
             Loop
+            If GlobImportingQBBudget <> 0 Then
+                TextLine = iBook.ReadLine() 'Skip first Subsidiary line.
+            End If
             IsAtEndOfStream = iBook.AtEndOfStream
         End If
 
