@@ -391,6 +391,16 @@ Partial Module GlobalFunctionsAndSubs
                 ImportPLEndRow = ImportPLStartRow + NumImportPLRows - 1
             End If
 
+            ' The BS bounds are computed again for the same reason, since ZeroBS may be off.
+            ImportBSStartRow = EncoreFunctions.GetRowNum(hMatrixSales, "ImportBS 001")
+            FMImportBSEndRow = EncoreFunctions.GetRowNum(hMatrixSales, "ImportBS 999")
+            TempStr = EncoreFunctions.GetAPIString(EncoreFunctions.GetMatrixVar(hMatrixSales, "NumImportBSRows", ""))
+            ImportBSEndRow = 0
+            If TempStr <> "" Then
+                NumImportBSRows = CShort(TempStr)
+                ImportBSEndRow = ImportBSStartRow + NumImportBSRows - 1
+            End If
+
             ' For each imported row, the code matches its name against the map, gives it a detail
             ' row if requested, resolves the target matrix row, and then adds its amounts column
             ' by column.
@@ -920,7 +930,7 @@ Partial Module GlobalFunctionsAndSubs
 
                     ' A cell holding an error value is blanked first, so the string comparisons
                     ' that follow work on an empty value.
-                    If IsError(RowCell) Then RowCell.Value = ""
+                    If ExcelAppHndl.WorksheetFunction.IsError(RowCell) Then RowCell.Value = ""
                     If RowCell.Value = "" Then
 
                         'No row name in A.  Look for one in the columns before the first data column.
@@ -932,7 +942,7 @@ Partial Module GlobalFunctionsAndSubs
                             Else
                                 RowCell = ExcelAppHndl.Worksheets(SheetNum).Cells(GetName, Ctr)
                             End If
-                            If IsError(RowCell) Then RowCell.Value = ""
+                            If ExcelAppHndl.WorksheetFunction.IsError(RowCell) Then RowCell.Value = ""
                             If RowCell.Value <> "" Then
                                 BlankLineCount = 0
                                 ImportedRowName = Trim(RowCell.Value)
@@ -957,18 +967,15 @@ Partial Module GlobalFunctionsAndSubs
                             Else
                                 RowCell = ExcelAppHndl.Worksheets(SheetNum).Cells(GetName, Ctr)
                             End If
-                            If IsError(RowCell) Then RowCell.Value = ""
+                            If ExcelAppHndl.WorksheetFunction.IsError(RowCell) Then RowCell.Value = ""
                             If RowCell.Value <> "" Then
                                 ColFound = -1
                             End If
                             Ctr = Ctr + 1
                         End While
-                        ' The row name is written into that data cell so that the check and the
-                        ' CStr read below take the name from RowCell. When the scan finds no data,
+                        ' RowCell is left on the first non-empty data cell, so the check below
+                        ' passes and the name found above is kept. When the scan finds no data,
                         ' RowCell is left on the last, empty data cell and the row is not posted.
-                        If ColFound <> 0 Then
-                            RowCell.Value = ImportedRowName
-                        End If
                     Else
                         ' No name anywhere before the data columns counts as one more blank row
                         ' toward the 200 limit.
@@ -981,7 +988,6 @@ Partial Module GlobalFunctionsAndSubs
                         If GetName > FirstRowCount Then
                             FMRowNum = 0
                             QBRowName = ""
-                            ImportedRowName = CStr(RowCell.Value)
 
                             ' This is the map lookup for a worksheet row: P&L entries when ZeroPL
                             ' is set, otherwise BS entries. Here LookForHeader is reset on each
@@ -1004,7 +1010,7 @@ Partial Module GlobalFunctionsAndSubs
 
                                 ' The detail-row lookup and append use the P&L block bounds
                                 ' computed during clearing, with the same capacity rule as above.
-                                If SaveDetailRows = -1 And QBRowName <> "" Then
+                                If SaveDetailRows = -1 And QBRowName <> "" And SaveOmitRow <> 0 Then
                                     FMDetRowNum = 0
                                     For MapCtr = ImportPLStartRow To ImportPLEndRow
                                         TempStr = EncoreFunctions.GetAPIString(EncoreFunctions.GetFlexName(hMatrixSales, MapCtr))
@@ -1043,7 +1049,7 @@ Partial Module GlobalFunctionsAndSubs
 
                                 ' The balance-sheet detail rows come from the "ImportBS 001" block
                                 ' and its stored NumImportBSRows count.
-                                If SaveDetailRows = -1 And QBRowName <> "" Then
+                                If SaveDetailRows = -1 And QBRowName <> "" And SaveOmitRow <> 0 Then
                                     FMDetRowNum = 0
                                     For MapCtr = ImportBSStartRow To ImportBSEndRow
                                         TempStr = EncoreFunctions.GetAPIString(EncoreFunctions.GetFlexName(hMatrixSales, MapCtr))
@@ -1120,12 +1126,12 @@ Partial Module GlobalFunctionsAndSubs
                                     RowCell = ExcelAppHndl.Worksheets(SheetNum).Cells(GetName, ColCount)
                                 End If
 
-                                If IsError(RowCell) Then RowCell.Value = ""
+                                If ExcelAppHndl.WorksheetFunction.IsError(RowCell) Then RowCell.Value = ""
                                 ' For a "PT" balance-sheet import, an empty column 2 falls back to
                                 ' column 3 of the active sheet.
                                 If GlobDefineImport = "PT" And ZeroBS AndAlso RowCell.Value = "" Then
                                     RowCell = ExcelAppHndl.ActiveSheet.Cells(GetName, 3)
-                                    If IsError(RowCell) Then RowCell.Value = ""
+                                    If ExcelAppHndl.WorksheetFunction.IsError(RowCell) Then RowCell.Value = ""
                                 End If
 
                                 ' The amount is posted only when the cell is numeric and both the
@@ -1228,6 +1234,7 @@ Partial Module GlobalFunctionsAndSubs
                 ImportDDTableName = GetDDTableFile(FMFileName)
 
                 If FileExists(ImportDDTableName) Then Kill(ImportDDTableName)
+            End If
 
                 ' SortPosition receives the entry indexes in order of mapped-to row name. The loop
                 ' reads QBHeaderName through it, so entries with the same target come out next to
@@ -1260,7 +1267,6 @@ Partial Module GlobalFunctionsAndSubs
                 ' The last group has no later change of target to close it, so its NumItems is
                 ' written after the loop.
                 WriteINIString(ImportDDTableName, QBRowName, "NumItems", Format(NumHeaders, ""))
-            End If
         End If
 
         ' The result is the number of unmapped rows plus missing target rows, so 0 means no row

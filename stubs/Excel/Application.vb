@@ -1,4 +1,4 @@
-' Stand-in for Microsoft Excel's automation objects (COM "Excel.Application"): Application, Workbooks,
+' Stand-in for Microsoft Excel's automation objects (COM "Excel.Application"): Application, WorksheetFunction, Workbooks,
 ' Workbook and Sheets, with the members the program calls. There is no Excel here: the workbooks are
 ' held in memory and their files are read and written through ClosedXML (.xlsx), ExcelDataReader
 ' (binary .xls, read only) and plain text (.csv).
