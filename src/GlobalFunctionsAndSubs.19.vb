@@ -165,9 +165,9 @@ Partial Module GlobalFunctionsAndSubs
         ' Without a column name, JobClassCol stays 0.
         If JobClassColName <> "" Then JobClassCol = LookupColName(hMatrixSales, JobClassColName)
         ' Implicit string-to-Short conversion, so non-numeric text raises a conversion error.
-        If JobClassHeaderLinesStr <> "" Then JobClassHeaderLines = JobClassHeaderLinesStr
+        If JobClassHeaderLinesStr <> "" Then JobClassHeaderLines = JobClassHeaderLinesStr Else JobClassHeaderLines = GlobClassHeaderLines
         DoBatchRunQBImport = ImportGLData(hMatrixSales, FileName, WorkSheetName, RowMapFileName, "", DoingPL, DoingBS,
-                                  FormatNoRowHeadings, DependOnRowHeading, ImportStatus, "", 0, 0, 0, DoingJobClass, JobClassCol, GlobClassHeaderLines)
+                                  FormatNoRowHeadings, DependOnRowHeading, ImportStatus, "", 0, 0, 0, DoingJobClass, JobClassCol, JobClassHeaderLines)
     End Function
 
     Public Function DoBatchInLineMenu(ByVal MenuTitleStr As String, ByVal BackColorStr As String,
@@ -236,7 +236,7 @@ Partial Module GlobalFunctionsAndSubs
                     Else
                         i = CInt(num1str)
                     End If
-                    ReDim Preserve GlobMenuItemShortText(i)
+                    If GlobMenuItemShortText Is Nothing OrElse i > UBound(GlobMenuItemShortText) Then ReDim Preserve GlobMenuItemShortText(i)
                     GlobMenuItemShortText(i) = Name
                 Case "SetLongText"
                     If num1str = "" Then
@@ -244,7 +244,7 @@ Partial Module GlobalFunctionsAndSubs
                     Else
                         i = CInt(num1str)
                     End If
-                    ReDim Preserve GlobMenuItemLongText(i)
+                    If GlobMenuItemLongText Is Nothing OrElse i > UBound(GlobMenuItemLongText) Then ReDim Preserve GlobMenuItemLongText(i)
                     GlobMenuItemLongText(i) = Name
                 Case "MenuPicture"
                 Case "MenuIconUpperRight"
