@@ -318,14 +318,14 @@ Partial Module GlobalFunctionsAndSubs
         If FirstRowStr = "" Then
             FirstRowNum = 1
         Else
-            Temp = EncoreFunctions.GetRowName(hMatrixSales, FirstRowStr, 0)
-            FirstRowNum = GetAPIString(Temp)
+            Temp = GetRowNum(hMatrixSales, FirstRowStr)
+            FirstRowNum = Temp
         End If
         If LastRowStr = "" Then
             LastRowNum = VLastRow
         Else
-            Temp = EncoreFunctions.GetRowName(hMatrixSales, LastRowStr, 0)
-            LastRowNum = GetAPIString(Temp)
+            Temp = GetRowNum(hMatrixSales, LastRowStr)
+            LastRowNum = Temp
         End If
 
         'get notes for that column and range and delete them
@@ -502,12 +502,12 @@ Partial Module GlobalFunctionsAndSubs
 
         Dim UserProfileFile, Dialect As String
 
-        ' Writes the "DefaultEventFile" key in the "Overall" section of the given user's profile
+        ' Writes the "LastEventFile" key in the "Overall" section of the given user's profile
         ' for that model.
         UserProfileFile = GetUserProfileFile(ModelName, UserName)
 
         Dialect = "Overall"
-        WriteINIString(UserProfileFile, Dialect, "DefaultEventFile", EventFileName)
+        WriteINIString(UserProfileFile, Dialect, "LastEventFile", EventFileName)
 
     End Sub
     ''' <summary>
@@ -723,6 +723,7 @@ Partial Module GlobalFunctionsAndSubs
         For i = 1 To ufind
 
             'process file
+            VPass = 0
             VPass = RecalcDetailFile(hMatrixTemp, FilesToDo(i), 0, 0, 0)
             TotalVPass = TotalVPass + VPass
 
