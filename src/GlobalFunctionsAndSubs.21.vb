@@ -406,6 +406,7 @@ Partial Module GlobalFunctionsAndSubs
         'by the time that we are here, LastCSVCol must be one more than the number of columns in the CSV file
         LastColNum = LastCSVCol - 1
 
+        Try
         Do While Not txt.AtEndOfStream
             theLine = txt.ReadLine
             RowName = GetCSVItem(theLine, 1)
@@ -414,7 +415,7 @@ Partial Module GlobalFunctionsAndSubs
             If RowNum > 0 Then
                 ' In a straight import every mapped column is written. An empty cell or "-"
                 ' becomes 0, and any other text that is not numeric makes CDbl throw and stops the
-                ' import with the file still open.
+                ' import after the file is closed.
                 If FromColName = "" Then
                     'FromColName not specfied, assume it is a straight import 
                     For LastCSVCol = 2 To LastColNum
@@ -441,8 +442,10 @@ Partial Module GlobalFunctionsAndSubs
                 End If
             End If
         Loop
+        Finally
         'Close CSV file
         txt.close()
+        End Try
 
     End Sub
 #End Region
