@@ -37,6 +37,7 @@ Partial Module GlobalFunctionsAndSubs
             ' Excel is late-bound through CreateObject, so a missing Excel install only fails here
             ' at run time.
             XLApp = CreateObject("Excel.Application")
+            Try
             XLApp.Workbooks.Open(XLSFileName)
             XLRows = 2
             If XLSWorkSheet = "" Then
@@ -165,12 +166,14 @@ ReadingDone:
                     Next iCol
                 End If
             Next iX
+            Finally
             ' Alerts are turned off so that closing the workbook does not stop at a save prompt,
             ' and edits are not kept.
             XLApp.DisplayAlerts = False
             XLApp.Workbooks.Close()
             XLApp.Application.Quit()
             XLApp = Nothing
+            End Try
         End If
     End Sub
     ''' <summary>
