@@ -260,7 +260,7 @@ Partial Module GlobalFunctionsAndSubs
             ' date.
             GlobLastActDate = GlobEndDateWeek1
             If NewLastActMonth <> "" Then GlobLastActDate = NewLastActMonth
-            SetFMColNames(hMatrixSales, GlobCurrFiscalYear, GlobModelName, GlobFYEnd)
+            SetFMColNames(hMatrixSales, GlobCurrFiscalYear, If(NewModelName <> "", NewModelName, GlobModelName), GlobFYEnd)
             UpdateColumnDate()
         Else
             ' For other model types, NewFYEnd is a numeric fiscal-year-end value and is ignored if
