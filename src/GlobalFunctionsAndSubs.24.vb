@@ -428,8 +428,8 @@ Partial Module GlobalFunctionsAndSubs
         ' converted before the lookup.
         SetExecVariable("Mon", MONTHNAMES(GetCalMonthFromFiscalMonth(GlobLastActMonth)))
         SetExecVariable("MonthName", LongMONTHNAMES(GetCalMonthFromFiscalMonth(GlobLastActMonth)))
-        SetExecVariable("PriorMon", MONTHNAMES(GetCalMonthFromFiscalMonth(PriorMonthNum)))
-        SetExecVariable("PriorMonthName", LongMONTHNAMES(GetCalMonthFromFiscalMonth(PriorMonthNum)))
+        SetExecVariable("PriorMon", MONTHNAMES(PriorMonthNum))
+        SetExecVariable("PriorMonthName", LongMONTHNAMES(PriorMonthNum))
         SetExecVariable("CurrColName", ColName)
 
         SetExecVariable("FYEnd", Format(GlobFYEnd))
