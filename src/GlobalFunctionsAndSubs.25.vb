@@ -162,7 +162,8 @@ Partial Module GlobalFunctionsAndSubs
 
         GlobRPKTitle = ""
 
-        For RowNum = 1 To TotalItems
+        RowNum = 1
+        Do While RowNum <= TotalItems
             ' Option Compare Text makes every string test in this routine case-insensitive, so
             ' "include", "Yes"/"yes" and "ByRow"/"byrow" match alike.
             RPKType = ReadINIString(RefRPKFile2, "ReportType" & Format(RowNum), RepPackFile, xRtn)
@@ -553,13 +554,14 @@ Partial Module GlobalFunctionsAndSubs
 
             ColLevel = False
 
-            ' When the loop reaches the last entry of an included package and something has been
-            ' pushed, PopUpRPK is handed the current file, position and count.
-            If RowNum = TotalItems AndAlso GlobPushNumRPKs > 0 Then
+            RowNum += 1
+            ' When the loop passes the last entry of an included package and something has been
+            ' pushed, PopUpRPK hands back the including file, the entry after the Include and its
+            ' count.
+            Do While RowNum > TotalItems AndAlso GlobPushNumRPKs > 0
                 PopUpRPK(RepPackFile, RowNum, TotalItems)
-            End If
-
-        Next RowNum
+            Loop
+        Loop
 
         ' The four-quadrant flag is cleared so that later graphs drawn outside a package run do
         ' not inherit it.
