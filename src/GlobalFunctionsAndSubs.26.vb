@@ -383,6 +383,7 @@ Partial Module GlobalFunctionsAndSubs
         ' or empty, and True passed to the Short FirstTime parameter becomes -1, which is how it
         ' is written to the queue.
         AddReportToQueue(RepSpecFile, GlobComparisonGroup, 0, "", 0, "", 0, 0, "", "", "", "", 0, "", True, "", 1, "", 0, 0, 0, "", "")
+        hMatrix = CInt(OldMatrix)
         GlobJustDoingReport = 0
 
     End Sub
