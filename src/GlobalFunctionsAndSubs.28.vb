@@ -61,7 +61,7 @@ Partial Module GlobalFunctionsAndSubs
     ''' <summary>
     ''' Searches the focus row's import block for the row whose trimmed flex name equals FlexName.
     ''' The block runs from the "... 001" row of its class through as many rows as the stored count
-    ''' says; ImportOther instead ends at the "ImportOther 999" row. Returns the matching row, or
+    ''' says. Returns the matching row, or
     ''' the negated row just after the block when nothing matches. A row with no class, or a class
     ''' outside these four, gives -1.
     ''' </summary>
@@ -108,9 +108,14 @@ Partial Module GlobalFunctionsAndSubs
                 End If
             ElseIf (Mid(TempRowName, 1, 8) = "ImportOt") Then
                 FirstRowNum = GetRowNum(hMatrixSales, "ImportOther 001")
-                ' ImportOther keeps no count here; every row between its 001 and 999 rows is
-                ' searched.
-                LastRowNum = GetRowNum(hMatrixSales, "ImportOther 999")
+                RetVal = GetMatrixVar(hMatrixSales, "NumImportOthRows", "")
+                NVStr = GetAPIString(RetVal)
+                If (NVStr <> "") Then
+                    TempLen = NVStr
+                    LastRowNum = FirstRowNum + TempLen - 1
+                Else
+                    LastRowNum = FirstRowNum - 1
+                End If
             ElseIf (Mid(TempRowName, 1, 8) = "ImportSa") Then
                 FirstRowNum = GetRowNum(hMatrixSales, "ImportSales 001")
                 RetVal = GetMatrixVar(hMatrixSales, "NumImportSalesRows", "")
@@ -142,7 +147,8 @@ Partial Module GlobalFunctionsAndSubs
     End Function
 
     ''' <summary>
-    ''' Builds CSV drill-down text for one matrix row in TempString. Options picks the parts:
+    ''' Builds CSV drill-down text for one matrix row in TempString and writes each row line to
+    ''' FileNumWrite(FileNum). Options picks the parts:
     ''' "Header" builds only the column header text, "Main Row Only" the row's own values, "Detail
     ''' Row Only" the detail rows listed for it in the drill-down table file, and "Both" or an empty
     ''' string both parts. FirstCol to LastCol bound the exported columns.
@@ -190,6 +196,7 @@ Partial Module GlobalFunctionsAndSubs
                     ' The "#.######" format shows at most six decimals.
                     TempString = TempString & CSVSeparator & Format(TempCellVal, "#.######")
                 Next
+                PrintLine(FileNumWrite(FileNum), TempString)
             End If
             If Options = "Both" Or Options = "" Or Options = "Detail Row Only" Then
                 If NewRowNum = -1 Then
@@ -217,6 +224,7 @@ Partial Module GlobalFunctionsAndSubs
                                         GetCell(hmatrixDD, TempCellVal, NewRowNum, Col)
                                         TempString = TempString & CSVSeparator & Format(TempCellVal, "#.######")
                                     Next
+                                    PrintLine(FileNumWrite(FileNum), TempString)
                                 End If
                             Next
                         End If
