@@ -454,10 +454,9 @@ Partial Module GlobalFunctionsAndSubs
             NumHistMonths = 0
             HistOpenBalStr = ReadINIString("ColumnSpecs", "NumHistMonths", ControlFilename, ErrorFound)
             If HistOpenBalStr <> "" Then NumHistMonths = HistOpenBalStr
-            ' The "/" operator is floating division, and storing the result in a Short rounds
-            ' halves to the even integer. So 24 months give 2 years, 18 give 2, 30 give 2 and 6
-            ' give 0.
-            NumHistYears = NumHistMonths / 12
+            ' Adding eleven before the integer division counts a partial year as a whole one. So
+            ' 24 months give 2 years, 18 give 2, 30 give 3 and 6 or 5 give 1.
+            NumHistYears = (NumHistMonths + 11) \ 12
 
             HistOpenBalCols = 0
             HistOpenBalStr = ReadINIString("ColumnSpecs", "HistOpenBalCols", ControlFilename, ErrorFound)
