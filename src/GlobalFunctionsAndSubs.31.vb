@@ -577,7 +577,7 @@ Error_Label:
             Pos1 = InStr(Pos, ReturnStr, "<", CompareMethod.Text)
             If Pos1 > 0 Then
                 'Get end delimiter;
-                Pos2 = InStr(Pos + 1, ReturnStr, ">", CompareMethod.Text)
+                Pos2 = InStr(Pos1 + 1, ReturnStr, ">", CompareMethod.Text)
                 If Pos2 > Pos1 Then
                     If Pos1 > 1 Then
                         StrPart1 = Mid(ReturnStr, 1, Pos1 - 1)
