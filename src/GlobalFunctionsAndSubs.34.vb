@@ -248,6 +248,7 @@ Partial Module GlobalFunctionsAndSubs
                         End If
                     End If
                     GetNumComparisonGroupFiles = idx1
+                    DestroyMatrix(hMatrixTemp)
                     Exit Function
                 End If
             End If
@@ -411,6 +412,8 @@ Partial Module GlobalFunctionsAndSubs
                                     End If
                                 ElseIf AppFlag Then
                                     PassStatus = PassesAllFilters
+                                ElseIf ColNumCalc Then
+                                    PassStatus = iRowCompPass
                                 End If
                                 'If this file meets criteria, process it
                                 If (PassStatus And (ColNumCrit3 And And2Flag)) Or ((And2Flag = 0) And ColNumCrit3) Then
