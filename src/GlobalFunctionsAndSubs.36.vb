@@ -92,7 +92,11 @@ Partial Module GlobalFunctionsAndSubs
             Next R
         Else
             'get xls column number of variable being put into quintiles
-            VFCol = GetXLSCol(XLSFile, 1, StartDateField)
+            If WorkSheetName = "" Then
+                VFCol = GetXLSCol(XLSFile, 1, StartDateField)
+            Else
+                VFCol = GetSheetXLSCol(XLSFile.Worksheets(WorkSheetName), StartDateField)
+            End If
             ' GetXLSCol gives 0 when no header matches and -1 for names starting with "VF1:", so
             ' either case stops here with a return of 0.
             If VFCol <= 0 Then
@@ -155,8 +159,8 @@ Partial Module GlobalFunctionsAndSubs
             ' Each boundary is the value at 20, 40, 60 and 80 percent of the count, reached
             ' through VFRowNum; CShort rounds the position, so with 7 values the positions are 1,
             ' 3, 4 and 6, and with 10 values they are 2, 4, 6 and 8.
-            Quintile(1) = TempArray(VFRowNum(CShort(VFCount2 * 0.2)))
-            Quintile(2) = TempArray(VFRowNum(CShort(VFCount2 * 0.4)))
+            Quintile(1) = TempArray(VFRowNum(Math.Max(1S, CShort(VFCount2 * 0.2))))
+            Quintile(2) = TempArray(VFRowNum(Math.Max(1S, CShort(VFCount2 * 0.4))))
             Quintile(3) = TempArray(VFRowNum(CShort(VFCount2 * 0.6)))
             Quintile(4) = TempArray(VFRowNum(CShort(VFCount2 * 0.8)))
             For VFNum = 1 To 5
@@ -269,6 +273,26 @@ Partial Module GlobalFunctionsAndSubs
             ' returned.
             If CType(XlsFile.ActiveSheet.Cells(1, ColNum), Excel.Range).Value = FieldName Then
                 GetXLSCol = ColNum
+                Exit Function
+            End If
+        Next ColNum
+    End Function
+
+    ' Same search as GetXLSCol, but on row 1 of the given sheet rather than the active sheet.
+    Private Function GetSheetXLSCol(Sheet As Object, ByVal FieldName As String) As Short
+        Dim ColNum, NumCols As Short
+
+        GetSheetXLSCol = 0
+
+        If InStr(FieldName, "VF1:", CompareMethod.Text) = 1 Then
+            GetSheetXLSCol = -1
+            Exit Function
+        End If
+
+        NumCols = Sheet.Cells(1, 256).End(Excel.XlDirection.xlToLeft).Column
+        For ColNum = 1 To NumCols
+            If CType(Sheet.Cells(1, ColNum), Excel.Range).Value = FieldName Then
+                GetSheetXLSCol = ColNum
                 Exit Function
             End If
         Next ColNum
