@@ -10,7 +10,7 @@ Partial Module GlobalFunctionsAndSubs
     ''' from the given section of CreateListSpecFile, and each enabled rule resolves its field name
     ''' to a source through GetXLSCol. Rows 2 through LastRowXLS are then walked, applying the rules
     ''' in the order 1, 2, 3, with each later rule consulted only while the row still stands at
-    ''' Pass. A rule's value comes from the row's cell when its source is positive, or from VFArray
+    ''' Pass or no earlier rule has run. A rule's value comes from the row's cell when its source is positive, or from VFArray
     ''' at the row's index when its source is negative. Results go to the FilterResults section of
     ''' FilterFileName keyed by file name, and the return is 0 when no rule is enabled (nothing
     ''' written) and -1 otherwise.
@@ -232,10 +232,10 @@ Partial Module GlobalFunctionsAndSubs
                     End Select
                 End If
 
-                ' Rule 2 runs only while the row is still at Pass, and resets it to Fail first so
-                ' the row passes only if this rule also matches; the rules therefore combine as
-                ' AND.
-                If FoundIt1 = "Pass" And Col2XLSSource <> 0 Then
+                ' Rule 2 runs only while the row is still at Pass or rule 1 has no source, and
+                ' resets it to Fail first so the row passes only if this rule also matches; the
+                ' rules therefore combine as AND.
+                If (FoundIt1 = "Pass" Or Col1XLSSource = 0) And Col2XLSSource <> 0 Then
                     FoundIt1 = "Fail"
                     If Col2XLSSource > 0 Then
                         If WorkSheetName = "" Then
@@ -327,8 +327,8 @@ Partial Module GlobalFunctionsAndSubs
                 End If
 
                 ' Rule 3 follows the same pattern and is reached only when the rules before it
-                ' left the row at Pass.
-                If FoundIt1 = "Pass" And Col3XLSSource <> 0 Then
+                ' left the row at Pass or neither of them has a source.
+                If (FoundIt1 = "Pass" Or (Col1XLSSource = 0 And Col2XLSSource = 0)) And Col3XLSSource <> 0 Then
                     FoundIt1 = "Fail"
                     If Col3XLSSource > 0 Then
                         If WorkSheetName = "" Then
