@@ -26,13 +26,13 @@ Partial Module GlobalFunctionsAndSubs
         Dim field1col As Int16
         Dim field2col As Int16
         Dim CopyFromWS As Object
-        Dim NumRows As Int16
+        Dim NumRows As Integer
         Dim NumCols As Int16
         Dim ThisColumn As Int16
         Dim XlApp As Object
         Dim XlRange As Excel.Range
         Dim FoundField As Int16
-        Dim r As Int16
+        Dim r As Integer
         Dim datafname As String
         Dim SortedDatafname As String
         Dim c As Int16
@@ -342,10 +342,10 @@ Partial Module GlobalFunctionsAndSubs
             ' reading (mode 1).
             Datafilestream = objFSO.GetFile(SortedDatafname).openastextstream(1)
             ItemCount = 1
-            EOF = 0
+            EOF = Datafilestream.AtEndOfStream
             ' EOF takes AtEndOfStream after each ReadLine, so the last line is still processed
-            ' before the loop ends. The first ReadLine runs before any end check, so the sorted
-            ' file must hold at least one line.
+            ' before the loop ends. EOF starts from AtEndOfStream, so an empty sorted file skips
+            ' the loop.
             Do While EOF = 0
                 strDataFromFile = Datafilestream.ReadLine
                 EOF = Datafilestream.AtEndOfStream
@@ -405,7 +405,7 @@ Partial Module GlobalFunctionsAndSubs
                     WriteINIString(SCLFileName, "Level3", "NumParents", Format(NumParentsLevel3, ""))
                     NumChildren = 1
                     WriteINIString(SCLFileName, strItemForLevel3, "ChildName" + Format(NumChildren, ""), ItemL3)
-                    WriteINIString(SCLFileName, strItemForLevel3, "NumChildren", "0")
+                    WriteINIString(SCLFileName, strItemForLevel3, "NumChildren" + Format(NumChildren, ""), "0")
                     ' NumChildren restarts at 2 because the new pair section already holds one
                     ' file. NumChildrenL2 counts the pair sections under the current first value.
                     NumChildren = 2
@@ -618,17 +618,24 @@ Partial Module GlobalFunctionsAndSubs
             WriteINIString(SCLFileName, "Level2", "Parent" + Format(NumParentsLevel2, ""), strItemForRoot)
             WriteINIString(SCLFileName, "Level2", "NumParents", Format(NumParentsLevel2, ""))
             WriteINIString(SCLFileName, "Root", "NumChildren", Format(NumParentsL2, ""))
+            NumItems = (ItemCount - 1) + NumParentsL2 + 1
+            WriteINIString(SCLFileName, "Root", "NumItems", Format(NumItems, ""))
         End If
 
         ' With no grouping, the sheet rows are written directly, without the temporary CSV or
         ' sorting, so files keep their sheet order under a single root section.
         If Numlevels = 0 Then
+            If FileExists(SCLFileName) Then
+                Kill(SCLFileName)
+            End If
             '
             '   Format FileRoot
             '
             CRow = InStrRev(Replace(SCLFileName, "/", "\"), "\")
             If CRow > 0 And CRow < Len(SCLFileName) Then
                 FileRoot = Mid(SCLFileName, CRow + 1)
+            Else
+                FileRoot = SCLFileName
             End If
             CRow = InStrRev(FileRoot, ".SCL")
             If CRow > 1 Then
@@ -671,7 +678,7 @@ Partial Module GlobalFunctionsAndSubs
             NumItems = NumChildren + 1
             WriteINIString(SCLFileName, strItemForLevel2, "NumChildren", Format(NumChildren, ""))
             WriteINIString(SCLFileName, "Root", "NumChildren", Format(NumChildren, ""))
-            WriteINIString(SCLFileName, "Root", "NumItems", Format(NumChildren, ""))
+            WriteINIString(SCLFileName, "Root", "NumItems", Format(NumItems, ""))
         End If
         ' Excel is closed once all sheet reads are done; everything after this works only on the
         ' written structure file.
@@ -686,7 +693,7 @@ Partial Module GlobalFunctionsAndSubs
         Section = "Overall"
         WriteINIString(SCLFileName, Section, "DateCreated", Format(Now))
         strval = SubVariableForPathName(FilterFileIni, GlobDataPath, "<DataPath>")
-        WriteINIString(SCLFileName, Section, "FilterFileName", FilterFileIni)
+        WriteINIString(SCLFileName, Section, "FilterFileName", strval)
 
         strval = SubVariableForPathName(XLSFileName, GlobUserPath, "<UserPath>")
         ' The workbook path is stored in the form SubVariableForPathName returns for GlobUserPath
