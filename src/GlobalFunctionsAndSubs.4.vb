@@ -50,6 +50,7 @@ Partial Module GlobalFunctionsAndSubs
             ' A late-bound Excel instance holds the workbook open until the save and quit at the
             ' end.
             AppXL = CreateObject("Excel.Application")
+            Try
             AppXL.Workbooks.Open(XLSFileName)
             txtDisplay.Text = txtDisplay.Text & vbLf & "Opened. Keywiordcol: " & KeyWordCol & " using worksheet: " & iTempCtr
             'first get all the Commands to search for in the tutorials...!
@@ -165,11 +166,9 @@ Partial Module GlobalFunctionsAndSubs
                             Else
                                 RngCommand = AppXL.Worksheets(XLSWorkSheet).Cells(j, NumFilesCol)
                                 dTemp = RngCommand.Value
-                                ' This branch increments before testing. With MaxFiles 50, a
-                                ' stored 48 becomes 49 and is recorded, but 49 becomes 50, fails
-                                ' the test and records nothing.
-                                dTemp = dTemp + 1
+                                ' The cap is tested before incrementing, as in the branch above.
                                 If dTemp < MaxFiles Then
+                                    dTemp = dTemp + 1
                                     AppXL.Worksheets(XLSWorkSheet).Cells(j, NumFilesCol).Value = Format(dTemp)
                                     RngCommand = AppXL.Worksheets(XLSWorkSheet).Cells(j, NumFilesCol + 1)
                                     iTemp = CInt(RngCommand.Value)
@@ -194,10 +193,12 @@ Partial Module GlobalFunctionsAndSubs
             ' The workbook is saved before alerts are turned off, so Close raises no prompt, and
             ' Quit ends the Excel instance.
             AppXL.ActiveWorkbook.Save()
+            Finally
             AppXL.DisplayAlerts = False
             AppXL.Workbooks.Close()
             AppXL.Application.Quit()
             AppXL = Nothing
+            End Try
 
         Else
             ' When the workbook is missing, nothing else is done.
