@@ -72,8 +72,8 @@ Partial Module GlobalFunctionsAndSubs
 
         'Create a matrix that we'll count in if not counting ALL nodes
         If CountPref <> "All" Then
-            ' The count matrix exists only when CountPref is not "All", and it is destroyed at the
-            ' end under the same test.
+            ' The count matrix exists only when CountPref is not "All", and it is destroyed on every
+            ' exit under the same test.
             hMatrixConsol = CreateMatrix(1, 0, 0)
 
             LoopCount = CLng(VLastRow) * CLng(VLastCol)
@@ -95,6 +95,9 @@ Partial Module GlobalFunctionsAndSubs
         ' A missing consolidation file returns 0 children before any parent is written.
         If Not FileExists(FileName) Then
             DoConsolidateSCLFile = 0
+            If CountPref <> "All" Then
+                DestroyMatrix(hMatrixConsol)
+            End If
             Exit Function
         End If
 
@@ -149,8 +152,12 @@ Partial Module GlobalFunctionsAndSubs
                     ' Zeroing happens before the NumChildren check, so a parent without children
                     ' still starts from an empty matrix.
                     ZeroMatrix(hMatrixSales)
+                    If CountPref <> "All" Then
+                        ZeroMatrix(hMatrixConsol)
+                    End If
                     If TempString <> "" Then
                         NumChildren = CShort(TempString)
+                        ConsolCount = 0
                         ChildDataFilePath = GetPathOnly(GlobIniFileName_AllModels)
                         For j = 1 To NumChildren
 
@@ -170,6 +177,7 @@ Partial Module GlobalFunctionsAndSubs
                                     ' The count covers every child file found, across all levels,
                                     ' and is the function's result.
                                     ComponentCount = ComponentCount + 1
+                                    ConsolCount = ConsolCount + 1
 
                                     If CountPref = "All" Then
                                         ExtractMatrixFile(hMatrixSales, 2, ChildDataFileName, lpExtract, 0)
@@ -311,7 +319,9 @@ Partial Module GlobalFunctionsAndSubs
                                             PutCell(hMatrixSales, 0, ParentRow, ParentCol)
                                         End If
                                     Else
-                                        PutCell(hMatrixSales, ConsolDemand / NumChildren, ParentRow, ParentCol)
+                                        If ConsolCount > 0 Then
+                                            PutCell(hMatrixSales, ConsolDemand / ConsolCount, ParentRow, ParentCol)
+                                        End If
                                     End If
 
                                 Next
@@ -476,7 +486,7 @@ Partial Module GlobalFunctionsAndSubs
 
             ' Lines are trimmed and skipped up to the [RowsToRank] header. Under Option Compare
             ' Text this match ignores case.
-            While TempString2 <> "[RowsToRank]"
+            While TempString2 <> "[RowsToRank]" And Not .AtEndOfStream
 
                 TempString2 = Trim(.ReadLine())
             End While
