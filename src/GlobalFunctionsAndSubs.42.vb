@@ -127,8 +127,8 @@ Partial Module GlobalFunctionsAndSubs
 			' Walks the sorted positions from the last one backward, placing them into slots 1, 2,
 			' ... TopRows. Example with values 5, -20, 8 and TopRows 2: with magnitudes ordered 5,
 			' 8, 20, cntr 3 gives slot 1 the row worth -20 and cntr 2 gives slot 2 the row worth
-			' 8. FocusCount must be at least TopRows for every index to stay at 1 or above.
-			For cntr = FocusCount To FocusCount - TopRows + 1 Step -1
+			' 8. With fewer than TopRows rows found, only slots 1 to FocusCount are filled.
+			For cntr = FocusCount To System.Math.Max(1, FocusCount - TopRows + 1) Step -1
 
 				GlobCFFocusRowname(FocusCount - cntr + 1) = FocusName(FocusSortIndex(cntr))
 				GlobCFFocusCellVal(FocusCount - cntr + 1) = FocusVals(FocusSortIndex(cntr))
@@ -183,12 +183,12 @@ Partial Module GlobalFunctionsAndSubs
 				Dim TopRownum2 As Short
 				Dim TopRownum3 As Short
 
-				' Only the first three ranked rows are subtracted per month, whatever TopRows is.
+				' Only the first three ranked rows, and no more than TopRows, are subtracted per month.
 				' A slot whose name is not found (row 0) contributes 0, because its value is reset
 				' on each pass.
 				TopRownum1 = GetRowNum(hMatrixSales, GlobCFFocusRowname(1))
-				TopRownum2 = GetRowNum(hMatrixSales, GlobCFFocusRowname(2))
-				TopRownum3 = GetRowNum(hMatrixSales, GlobCFFocusRowname(3))
+				If TopRows >= 2 Then TopRownum2 = GetRowNum(hMatrixSales, GlobCFFocusRowname(2))
+				If TopRows >= 3 Then TopRownum3 = GetRowNum(hMatrixSales, GlobCFFocusRowname(3))
 
 				Dim T1cellval As Double
 				Dim T2cellval As Double
@@ -214,7 +214,10 @@ Partial Module GlobalFunctionsAndSubs
 						cellstr = GetCell(hMatrixSales, T3cellval, TopRownum3, cntr)
 					End If
 
-					cellstr = GetCell(hMatrixSales, TotSales, FirstLineRownum, cntr)
+					TotSales = 0
+					If FirstLineRownum > 0 Then
+						cellstr = GetCell(hMatrixSales, TotSales, FirstLineRownum, cntr)
+					End If
 					TopDiff = TotSales - T1cellval - T2cellval - T3cellval
 					cellstr = PutCell(hMatrixSales, TopDiff, GlobCFFocusOtherRownum, cntr)
 
