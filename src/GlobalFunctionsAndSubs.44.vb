@@ -216,14 +216,19 @@ Partial Module GlobalFunctionsAndSubs
         WriteInfo.WriteLine("'Beginning Date of Column'")
         WriteInfo.WriteLine("'Beginning Date of Column' = ('Beginning Date of Column' Lag 1) PlusMonths 1.0 for_Months")
         WriteInfo.WriteLine("'End Date of Column' = 'Beginning Date of Column' PlusDays (DaysInMonth('Beginning Date of Column')-1.0) For_Months")
-        ' Budget months copy end dates from 24 columns earlier. In the example column 50 reads
+        ' Budget months copy end dates from 12 plus NumProjMonths columns earlier (24 in the
+        ' example). In the example column 50 reads
         ' column 26, the first current-year month, so the two budget years line up with the
         ' current and projected years.
-        WriteInfo.WriteLine("'End Date of Column' = 'End Date of Column' Lag 24 For_Budget_Months")
+        WriteInfo.WriteLine("'End Date of Column' = 'End Date of Column' Lag " & Format(12 + NumProjMonths, "") & " For_Budget_Months")
         ' The first additional year takes the last projected month's end date plus 12 months, and
         ' each later additional year adds 12 months to the column before it.
-        WriteInfo.WriteLine("'End Date of Column' = ('End Date of Column' Col " & Format(LastProjMonthCol, "") & ") PlusMonths 12.0 For c" & Format(AddlYrsCol, ""))
-        WriteInfo.WriteLine("'End Date of Column' = ('End Date of Column' Lag 1) PlusMonths 12.0 For c" & Format(NextAddlYrCol, "") & " - c" & Format(EndProjYrsCol, ""))
+        If NumAddlYears > 0 Then
+            WriteInfo.WriteLine("'End Date of Column' = ('End Date of Column' Col " & Format(LastProjMonthCol, "") & ") PlusMonths 12.0 For c" & Format(AddlYrsCol, ""))
+        End If
+        If NumAddlYears > 1 Then
+            WriteInfo.WriteLine("'End Date of Column' = ('End Date of Column' Lag 1) PlusMonths 12.0 For c" & Format(NextAddlYrCol, "") & " - c" & Format(EndProjYrsCol, ""))
+        End If
         WriteInfo.WriteLine("'Day of Week - Month End' = DayOfWeek ('End Date of Column') For_Months_and_Budget")
         WriteInfo.WriteLine("'Number of Mondays' = 1.0 NumDays 'End Date of Column' For_Months_and_Budget")
         WriteInfo.WriteLine("'Number of Tuesdays' = 2.0 NumDays 'End Date of Column' For_Months_and_Budget")
@@ -319,6 +324,7 @@ Partial Module GlobalFunctionsAndSubs
         BigStr = ""
         FileObject = CreateObject("Scripting.FileSystemObject")
         ReadFile = FileObject.GetFile(InpFileName).openastextstream(1) 'ForReading
+        Try
         LineNum = 1
         Do While ReadFile.AtEndOfStream <> True
             MyString = ReadFile.ReadLine
@@ -350,17 +356,20 @@ Partial Module GlobalFunctionsAndSubs
                         ' after it; with no "}" later on the line, every following line counts as
                         ' comment until one is found.
                         If CommentPosn > 0 Then
+                            TempStr = ""
                             If CommentPosn > 1 Then
                                 TempStr = Mid(MyString, 1, CommentPosn - 1) 'everything before first open brace
                             End If
                             FirstCommentFound = InStr(CommentPosn + 1, MyString, "}", CompareMethod.Text)
                             If FirstCommentFound > 0 Then 'if there is a closing brace, then see if there is more stuff AFTER it in this line
                                 If FirstCommentFound < Len(MyString) Then
-                                    TempStr = Mid(MyString, FirstCommentFound + 1)
+                                    TempStr = TempStr & Mid(MyString, FirstCommentFound + 1)
                                 End If
                             Else
                                 NestedComment = True 'no close brace in this line, keep searching for closing brace in future lines
                             End If
+                            MyString = TempStr
+                            If MyString = "" Then MyString = " "
                         End If
                     End If
                     'Do not blow off real multi-line matrix commands until the next line is added
@@ -374,7 +383,11 @@ Partial Module GlobalFunctionsAndSubs
                         ' the blank-line and brace-comment handling above.
                         If Mid(MyString, Len(MyString), 1) = ContinuationChar Then 'line continues on the next line
                             'Get next line and add it to current line (with no space, like Excel does)
-                            TempStr = ReadFile.ReadLine
+                            If ReadFile.AtEndOfStream Then
+                                TempStr = ""
+                            Else
+                                TempStr = ReadFile.ReadLine
+                            End If
                             ' A line that is only "&" is replaced outright by the next line.
                             If Len(MyString) > 1 Then
                                 MyString = Mid(MyString, 1, Len(MyString) - 1) & Trim(TempStr) ' cutting off last char (ampersand)
@@ -397,7 +410,9 @@ Partial Module GlobalFunctionsAndSubs
                 End If
             End If
         Loop
-        ReadFile.close()
+        Finally
+            ReadFile.close()
+        End Try
     End Sub
 
     ''' <summary>
