@@ -89,6 +89,13 @@ Partial Module GlobalFunctionsAndSubs
             End If
 
             Call IFMDestroyForm(hInputMtx, 0)
+
+            ' put back the matrix settings that were in place before the export
+            SetMatrixVar(hMatrixSales, "BudColSelection", kl)
+            SetMatrixVar(hMatrixSales, "HistMonths", kl2)
+            SetMatrixVar(hMatrixSales, "ProtectedCols", kl3)
+            SetMatrixVar(hMatrixSales, "ProjectedCols", kl4)
+
             DoBatchExporttoCSVTransposed = RtnValue
 
         End If
