@@ -237,7 +237,7 @@ Partial Module GlobalFunctionsAndSubs
 						EncoreFunctions.GetCell(hMatrixSales, CellValue, BearRow, BearCol)
 						' "###0.####" keeps at most four decimals and uses no thousands separator,
 						' so 1234.56789 is written as 1234.5679 and 5 is written as 5.
-						ColStr2 = ColStr2 + "," + Format(CellValue, "###0.####")
+						ColStr2 = ColStr2 + "," + CellValue.ToString("###0.####", Globalization.CultureInfo.InvariantCulture)
 					Next
 					TheCSVFile.WriteLine(ColStr2)
 				Else
@@ -298,6 +298,7 @@ Partial Module GlobalFunctionsAndSubs
 		' Excel is driven late-bound through CreateObject. An empty WSName means the sheet that is
 		' active when the workbook opens.
 		xlApp = CreateObject("Excel.Application")
+		Try
 		xlApp.Workbooks.Open(XLSXFileName)
 		If WSName = "" Then
 			' Jumps up from the sheet's last row in the old-name column, so LastRow is the last
@@ -344,12 +345,14 @@ Partial Module GlobalFunctionsAndSubs
 		Next
 		TheXLSStr = TheXLSStr + vbCrLf
 
+		Finally
 		' Turning off alerts lets the workbook close without a save prompt, and Excel is quit
 		' before the CSV is written.
 		xlApp.DisplayAlerts = False
 		xlApp.Workbooks.Close()
 		xlApp.Application.Quit()
 		xlApp = Nothing
+		End Try
 
 		' Passing False overwrites any existing file. The text ends with a CRLF after the last
 		' row.
