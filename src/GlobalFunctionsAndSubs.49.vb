@@ -46,7 +46,7 @@ Partial Module GlobalFunctionsAndSubs
         ' gives 5 and '.CSV', which matches '.csv' because Option Compare Text makes the test
         ' case-insensitive.
         iOldNameLength = InStrRev(XLSFileName, ".")
-        If Mid(XLSFileName, iOldNameLength) = ".csv" Then
+        If iOldNameLength > 0 AndAlso Mid(XLSFileName, iOldNameLength) = ".csv" Then
             iDoCSV = 0
         Else
             ' -1 is True in VB, so the If iDoCSV blocks below run for every workbook that reaches
@@ -57,6 +57,7 @@ Partial Module GlobalFunctionsAndSubs
         'OK, this is silly. I could do this without an excel app. But eventually I'm going to do more than a single scrape.....
 
         newApp = CreateObject("Excel.Application")
+        Try
 
         newApp.Workbooks.Add
 
@@ -227,11 +228,13 @@ Partial Module GlobalFunctionsAndSubs
         ' Saved in Excel's default format for the name given; alerts are turned off afterwards so
         ' closing the workbook and quitting do not wait on prompts.
         newApp.ActiveWorkbook.SaveAs(XLSFileName)
+        Finally
         newApp.DisplayAlerts = False
         newApp.Workbooks.Close()
         'now quit the application
         newApp.Application.Quit()
         newApp = Nothing
+        End Try
 
     End Sub
 
