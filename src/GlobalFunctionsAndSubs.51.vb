@@ -655,7 +655,7 @@ Partial Module GlobalFunctionsAndSubs
             If ClassNum > 0 Then
                 ClassRowNum = RCGetRowClass(hMatrixSales, CShort(RowNum), CShort(ClassNum))
                 If ClassRowNum > 0 Then
-                    RCGetClassName(hMatrix, ClassNum, ClassRowNum, ClassName, 8)
+                    RCGetClassName(hMatrixSales, ClassNum, ClassRowNum, ClassName, 8)
                     If Mid(ClassName, 1, 3) = "Neg" Then
                         NegPercentile = 100 - PercentileInt
                     End If
