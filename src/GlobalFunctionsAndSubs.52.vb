@@ -434,7 +434,7 @@ Partial Module GlobalFunctionsAndSubs
             ReturnVar = SetMatrixVar(CInt(hMatrixSales), "OverrideDataViewerInpFile", OverrideDataViewerInpFileID)
             ReturnVar = SetMatrixVar(CInt(hMatrixSales), "OverrideBudgetInpFile", OverrideBudgetInpFileID)
             ReturnVar = SetMatrixVar(CInt(hMatrixSales), "OverrideProjectionsInpFile", OverrideProjectionsInpFileID)
-            ReturnVar = SetMatrixVar(CInt(hMatrixSales), "OverrideBenchMarkInpFileInpFile", OverrideBenchMarkInpFileID)
+            ReturnVar = SetMatrixVar(CInt(hMatrixSales), "OverrideBenchMarkInpFile", OverrideBenchMarkInpFileID)
         End If
         'Get the zoom level calculated for this instance.
         DoTheZoomCalc(100)
