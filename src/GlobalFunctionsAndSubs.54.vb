@@ -66,6 +66,7 @@ Partial Module GlobalFunctionsAndSubs
             GetGlobSCFileName = FileNameFromINI
         Else
             FileNameFromINI = ReadINIString("Overall", "ShoppingCartFile", FileName, n)
+            If FileNameFromINI = "" Then Return ""
             Dim ModelPath As String = GetPathOnly(GlobIniFileName_AllModels)
             If iniModelSubDir = "" Then
                 GetGlobSCFileName = ModelPath & ModelName & "\" & FileNameFromINI
@@ -196,6 +197,8 @@ Partial Module GlobalFunctionsAndSubs
         If GlobHistView = 0 Then
             FirstHistColNum = LookupColName(hMatrixSales, FirstColName)
             LastHistColNum = LookupColName(hMatrixSales, LastColName)
+            FirstSelectColNum = FirstHistColNum
+            LastSelectColNum = LastHistColNum
             SetMatrixVar(hMatrixSales, "HistMonths", Format(FirstHistColNum, "") & "-" & Format(LastHistColNum, ""))
         ElseIf GlobHistView = 1 Then
             FirstHistColNum = 1
