@@ -152,7 +152,7 @@ Partial Module GlobalFunctionsAndSubs
                 ElseIf GlobHistView = 3 Then
                     ' View 3 covers the month block up to LastHistDayCol. The stored text begins
                     ' at FirstHistMonthCol.
-                    FirstProjCol = FirstHistMonthCol + 1
+                    FirstProjCol = FirstHistMonthCol
                     LastProjCol = LastHistDayCol
                     ColSelection = Format(FirstHistMonthCol) & "-" & Format(LastHistDayCol)
                     SetMatrixVar(hMatrixSales, "HistDays", Format(FirstHistMonthCol) & "-" & Format(LastHistDayCol))
