@@ -13,7 +13,7 @@ Partial Module GlobalFunctionsAndSubs
 
         Dim TotMatrixCols, NumCols As Short
 
-        TotMatrixCols = GetTotMatrixCols(GlobModelName)
+        TotMatrixCols = GetTotMatrixCols(ModelName)
         NumCols = GetMatrixMetrics(hMatrixTemp, 2)
         If TotMatrixCols <> NumCols Then
             NumColChange = True
