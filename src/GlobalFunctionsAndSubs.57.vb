@@ -102,6 +102,7 @@ Partial Module GlobalFunctionsAndSubs
                 ' Late-bound Excel automation, so Excel must be installed. The instance created
                 ' here is quit at the end of this block whether or not a match was found.
                 xlApp = CreateObject("Excel.Application")
+                Try
                 xlApp.Workbooks.Open(StoreTableFileName)
                 'FOR NOW:
                 SheetNum = 1    'Worksheet Num
@@ -167,12 +168,14 @@ Partial Module GlobalFunctionsAndSubs
                         fd = fd + 1
                     End While
                 End If
+                Finally
                 ' Turning off alerts lets Close run without a save prompt, and Quit ends the Excel
                 ' instance created above.
                 xlApp.DisplayAlerts = False
                 xlApp.Workbooks.Close
                 xlApp.Application.Quit
                 xlApp = Nothing
+                End Try
             End If
         End If
     End Function
@@ -192,10 +195,10 @@ Partial Module GlobalFunctionsAndSubs
         ' When the fiscal year does not end in December, the result is shifted by GlobFYEnd. An
         ' unrecognized month prefix enters this arithmetic as month 0.
         If GlobFYEnd <> 12 Then
-            If CalMo >= GlobFYEnd Then
-                GetFiscalMonthFromColName = 12 - (GlobFYEnd - CalMo)
-            Else
+            If CalMo > GlobFYEnd Then
                 GetFiscalMonthFromColName = CalMo - GlobFYEnd
+            Else
+                GetFiscalMonthFromColName = 12 - (GlobFYEnd - CalMo)
             End If
         Else
             GetFiscalMonthFromColName = CalMo
