@@ -419,9 +419,9 @@ NextStep1:
         Dim RowNum As Short
         Dim TempStr As String
         Dim ReturnCode As Integer
-        ' GetAvgMonths runs before GlobModelName is reloaded from the matrix below, so it sees the
-        ' name that was set before this call.
-        If GetAvgMonths(GlobModelName) > 0 Then
+        ' GetAvgMonths reads the model name stored in the matrix, so it sees the model being
+        ' loaded rather than the one set before this call.
+        If GetAvgMonths(GetAPIString(GetMatrixVar(hMatrixSales, "ModelName", ""))) > 0 Then
             GlobDoingMovAvg = True
         Else
             GlobDoingMovAvg = False
@@ -645,10 +645,9 @@ NextStep1:
             ModelIniFile = AppPath & "\models.ini"
             Section = ModelName
             SubDir = ReadINIString(Section, "SubDir", ModelIniFile, 0)
-            ' A model without a SubDir entry takes the global GlobModelName as its folder, not the
-            ' ModelName argument. Only when that global is also empty does the path fall back to
+            ' A model without a SubDir entry takes the ModelName argument as its folder, giving
             ' AppPath\ModelName\.
-            If SubDir = "" Then SubDir = GlobModelName
+            If SubDir = "" Then SubDir = ModelName
             If SubDir = "" Then
                 GetModelPath = AppPath + "\" + ModelName + "\"
             ElseIf InStr(SubDir, ":", CompareMethod.Text) > 0 Or InStr(SubDir, "\\", CompareMethod.Text) > 0 Then
