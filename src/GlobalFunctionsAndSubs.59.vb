@@ -478,6 +478,7 @@ Partial Module GlobalFunctionsAndSubs
             ' The temporary matrix exists only inside this branch. The DestroyMatrix call at the
             ' end releases it, and Exit For still reaches that call.
             hMatrixTemp = EncoreFunctions.CreateMatrix(1, 0, 0)
+            Try
             EncoreFunctions.GetMatrix(hMatrixTemp, BaseFileName)
 
             SelectorSectionName = "Overall"
@@ -586,7 +587,9 @@ Partial Module GlobalFunctionsAndSubs
                 End If
             Next
 
-            EncoreFunctions.DestroyMatrix(hMatrixTemp)
+            Finally
+                EncoreFunctions.DestroyMatrix(hMatrixTemp)
+            End Try
         End If
 
     End Function
