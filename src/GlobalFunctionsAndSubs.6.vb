@@ -397,13 +397,13 @@ Partial Module GlobalFunctionsAndSubs
                 Case "Format"
                     DoLogic = -1
                     ' VarNum2's text is the format pattern. A text VarNum1 is not formatted at
-                    ' all, and the pattern text itself becomes the result.
+                    ' all, and its own text becomes the result.
                     If BatchDominantType(VarNum1) = "N" Then
                         AnswerLogic = Format(BatchCellVal(VarNum1), BatchTxtVal(VarNum2))
                     ElseIf BatchDominantType(VarNum1) = "D" Then
                         AnswerLogic = Format(BatchDateVal(VarNum1), BatchTxtVal(VarNum2))
                     Else
-                        AnswerLogic = BatchTxtVal(VarNum2)
+                        AnswerLogic = BatchTxtVal(VarNum1)
                     End If
                 Case "<=", "LE"
                     'compare using the text values anytime there is merit to it
