@@ -195,10 +195,10 @@ Partial Module GlobalFunctionsAndSubs
         FilterValue1 = ReadINIString(Section, "FieldValue1", BRFileName, 0)
         FilterValue2 = ReadINIString(Section, "FieldValue2", BRFileName, 0)
 
-        ' And binds tighter than Or here. Filtering is off when FieldSelector is blank, or
-        ' FieldOperator is blank, or FieldOperator is "[Not Used]" with no FilterFileName given.
+        ' Filtering is off when no FilterFileName is given and FieldSelector is blank, or
+        ' FieldOperator is blank, or FieldOperator is "[Not Used]".
         ' DoFiltering uses -1 as True and 0 as False.
-        If FilterFieldSelector = "" Or FilterFieldOperator = "" Or FilterFieldOperator = "[Not Used]" And FilterCritFileName = "" Then
+        If FilterCritFileName = "" And (FilterFieldSelector = "" Or FilterFieldOperator = "" Or FilterFieldOperator = "[Not Used]") Then
             DoFiltering = 0
         Else
             DoFiltering = -1
@@ -236,6 +236,7 @@ Partial Module GlobalFunctionsAndSubs
                 ' workbook is opened inside it, and all cell access below goes through that
                 ' application's Worksheets.
                 xlBook = CreateObject("Excel.Application")
+                Try
                 xlBook.Workbooks.Open(LoadFileName)
                 FileNameCol = GetFileNameCol(xlBook)
                 StoreNameCol = GetStoreNameCol(xlBook)
@@ -446,16 +447,23 @@ Partial Module GlobalFunctionsAndSubs
 
                 ' Alerts are turned off so that closing the unsaved workbook doesn't prompt. Quit
                 ' then ends the Excel process started above.
+                Finally
                 xlBook.DisplayAlerts = False
                 xlBook.Workbooks.Close()
                 xlBook.Application.Quit()
                 xlBook = Nothing
+                End Try
             ElseIf SpreadSheetST = ".CSV" Then
                 ' No rows are read from a CSV store table.
             ElseIf SpreadSheetST = ".MTX" Then
                 ' For a matrix pattern, every file that Dir matches becomes a row. The first loop
                 ' only counts matches so that the arrays can be sized, and the second loop walks
                 ' the same pattern again to fill them.
+                For NomColCounter = 1 To TempNumFixedCols
+                    If ReadINIString(Section, "HideColumn" & Format(NomColCounter, ""), BRFileName, 0) <> "Yes" Then
+                        ColType(NomColCounter) = ReadINIString(Section, "ColType" & Format(NomColCounter, ""), BRFileName, 0)
+                    End If
+                Next NomColCounter
                 TempConstFilename = Dir(LoadFileName)
 
                 GoodRowCounter = 0
@@ -488,6 +496,7 @@ Partial Module GlobalFunctionsAndSubs
                 ' Any other extension, or no extension, ends the function with 0 rows before
                 ' hMatrixBR is resized or named.
                 ByRowComparison = 0
+                EncoreFunctions.DestroyMatrix(hWorkADRSMatrix)
                 Exit Function
             End If
             ' The row count is set here, but the columns are still built and filled below for
@@ -756,7 +765,7 @@ Partial Module GlobalFunctionsAndSubs
                             'Do Sort
                             If QualiChar1 > 1 Then
                                 Value = Mid(RowStatString, 1, QualiChar1 - 1)
-                                If IsNumeric(Value) Then
+                                If IsNumeric(Value) And TempNumRows > 0 Then
                                     QuartileValue = Val(Value)
                                     For RowStatRowCount = 1 To TempNumRows
                                         EncoreFunctions.GetCell(hMatrixBR, TempValue, RowStatRowCount, SortCol)
