@@ -58,8 +58,7 @@ RowOperator As String, FirstCritvalue As String, LastCritvalue As String, RowTes
             Case "Year to Date"
                 FirstModelCol = GetIntMatrixVar(Module2.hMatrixSales, "CYActYTD")
                 LastModelCol = FirstModelCol
-            Case "Trailing 12 Months"
-            Case "Each of Last 12 Months"
+            Case "Trailing 12 Months", "Each of Last 12 Months"
                 LastModelCol = GetIntMatrixVar(Module2.hMatrixSales, "CYActMon")
                 ' With CYActMon = 30 this scans columns 19 through 30, twelve columns ending at
                 ' the current actual month.
@@ -290,6 +289,13 @@ RowOperator As String, FirstCritvalue As String, LastCritvalue As String, RowTes
             ColStartNum = 0
             For I = 1 To TotCols
                 If ColumnsPerFile = 1 Then
+                    ' When consolidating, a blank name on the last column selects append mode
+                    ' before that column's source is loaded.
+                    If Module2.GlobDoingConsol <> 0 Then
+                        If I = TotCols Then
+                            If ReadINIString(IniPath, "ColName" & Format(I, ""), CSFileName, 0) = "" Then AppendColVal = -1
+                        End If
+                    End If
                     IniKeyName = "File" & Format(I, "")
                     IniString = ReadINIString(IniPath, IniKeyName, CSFileName, 0)
                     ' And binds tighter than Or, so this is true when the file entry is non-blank
@@ -525,7 +531,7 @@ RowOperator As String, FirstCritvalue As String, LastCritvalue As String, RowTes
                 Next
             End If
         End If
-        If AppendColVal = 0 Then DestroyMatrix(TmphMatrixFile)
+        If TmphMatrixFile <> Module2.GlobSavehMatrixSales Then DestroyMatrix(TmphMatrixFile)
         ' Returns the count of columns filled or computed, which can be less than the width set on
         ' the matrix.
         CSFByColComparison = CurrNumCols
