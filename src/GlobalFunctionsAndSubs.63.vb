@@ -97,7 +97,7 @@ Partial Module GlobalFunctionsAndSubs
                             ' end is not below its start; a reversed range such as "5-2" is
                             ' dropped.
                             If (RangeStart > 0) And (RangeStart <= TotCols) And (HighNum >= RangeStart) Then
-                                For ColNum = RangeStart To HighNum
+                                For ColNum = RangeStart To Min(HighNum, TotCols)
                                     ColDecimals(ColNum) = L2
                                 Next
                             End If
