@@ -525,7 +525,7 @@ Partial Module GlobalFunctionsAndSubs
         Dum = SetMatrixVar(hMatrixSales, "CYBudMon", Format(ProjLastMonBudLine))
         Dum = SetMatrixVar(hMatrixSales, "CY", Yr)
         Dum = SetMatrixVar(hMatrixSales, "LY", LY)
-        Dum = SetMatrixVar(hMatrixSales, "NY", Format(CInt(Yr) + 1))
+        Dum = SetMatrixVar(hMatrixSales, "NY", If(Yr <> "", Format(CInt(Yr) + 1), ""))
         Dum = SetMatrixVar(hMatrixSales, "Mon", MonName)
         ' The fiscal month is turned into a calendar month before the long name is looked up, so
         ' the name can differ from month GlobLastActMonth of the calendar when the fiscal year
