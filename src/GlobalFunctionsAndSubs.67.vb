@@ -211,6 +211,7 @@ Partial Module GlobalFunctionsAndSubs
         SetMatrixVar(hMatrixSales, "LastHistMon", Format(LastHistMon, ""))
         SetMatrixVar(hMatrixSales, "LastHistMon2", Format(LastHistMon2, ""))
         LastProjMon = NumMonths
+        FirstProjMon = LastHistMon + 1
         SetMatrixVar(hMatrixSales, "FirstProjMon", Format(FirstProjMon, ""))
         SetMatrixVar(hMatrixSales, "LastProjMon", Format(LastProjMon, ""))
         ' `CurrMonth` is set only when budget months exist. Otherwise it stays 0 and is written as
@@ -514,7 +515,7 @@ Partial Module GlobalFunctionsAndSubs
         SetMatrixVar(hMatrixSales, "CYBudMon", Format(CurrMonth, ""))
         SetMatrixVar(hMatrixSales, "CY", SaveResultStr2)
         SetMatrixVar(hMatrixSales, "LY", SaveResultStr1)
-        SetMatrixVar(hMatrixSales, "NY", Format(CInt(SaveResultStr2) + 1, ""))
+        SetMatrixVar(hMatrixSales, "NY", If(SaveResultStr2 <> "", Format(CInt(SaveResultStr2) + 1, ""), ""))
         SetMatrixVar(hMatrixSales, "Mon", LastColStr)
         ' `GlobLastActMonth` is a fiscal month, so it is converted to a calendar month before
         ' looking up the long month name.
