@@ -83,7 +83,7 @@ Partial Module GlobalFunctionsAndSubs
             d1 = GlobEndDateWeek1
             ' Month-to-date columns repeat the same month sequence with " MTD" appended and sit
             ' after the plain month columns.
-            For y2 = 1 To CInt(NumMonths)
+            For y2 = 1 To NumMTD
                 EncoreFunctions.SetColName(hMatrixSales, NumDays + NumWeeks + NumMonths + y2, Format(d1, "MMM yyyy") & " MTD")
                 d1 = DateAdd("m", 1, d1)
             Next y2
