@@ -157,7 +157,7 @@ Partial Module GlobalFunctionsAndSubs
 
             '''CHANGE numbers if month one is is a year boundary ssps-update1
             If ProjMonth > 1 Then     ''SSPS-50
-                If TempMo > ProjMonth Then
+                If TempMo >= ProjMonth Then
                     TempMo = TempMo - ProjMonth + 1
                 Else
                     TempMo = 12 + TempMo - ProjMonth + 1
@@ -677,7 +677,7 @@ Partial Module GlobalFunctionsAndSubs
             LinefeedFlag = 0
         End If
 
-        If LineEndChar > 1 Then
+        If LineEndChar > 0 Then
             RetLine = Left(TempLine, LineEndChar - 1)
             Dim NextStart As Integer = LineEndChar + LinefeedFlag
             ' When the break ends the text, TempLine becomes empty rather than taking a Mid past
