@@ -570,7 +570,7 @@ Partial Module GlobalFunctionsAndSubs
             GlobSynchHistAlways = 0
         End If
 
-        GlobConsolSpecFile = SavConsolSpecFile
+        Module2.GlobConsolSpecFile = SavConsolSpecFile
         GlobDoingConsol = -1
         DoConsolidate(GlobConsolSpecFile, NewCompName, NewCompID, FirstRowNameStr, LastRowNameStr, FirstCol, LastCol, OverrideConsolLogicFile)
 
