@@ -43,10 +43,13 @@ Partial Module GlobalFunctionsAndSubs
                 MyFile = MyFile.openastextstream(1)
                 Dim LineStr As String
                 Do Until MyFile.AtEndOfStream = True
-                    ' Every line is prefixed with a line break, so the text starts with one;
-                    ' lines "a","b" give vbCrLf & "a" & vbCrLf & "b".
+                    ' Every line is prefixed with a line break, and the leading one is
+                    ' dropped after the loop; lines "a","b" give "a" & vbCrLf & "b".
                     UpdatedTxt = UpdatedTxt & vbCrLf & MyFile.ReadLine
                 Loop
+                If Left(UpdatedTxt, 2) = vbCrLf Then
+                    UpdatedTxt = Mid(UpdatedTxt, 3)
+                End If
                 MyFile.close()
                 ' Snapshot compared at the end to decide whether the target file must be
                 ' rewritten.
@@ -55,6 +58,7 @@ Partial Module GlobalFunctionsAndSubs
                 ' Late-bound Excel automation; the workbook just opened becomes the active
                 ' one, which is what Activesheet relies on when WSName is empty.
                 XLSAppObj = CreateObject("Excel.Application")
+                Try
                 XLSAppObj.Workbooks.Open(XLSFileName)
 
                 Dim LastRowNum As Int64
@@ -89,10 +93,12 @@ Partial Module GlobalFunctionsAndSubs
 
                 ' Turning alerts off lets the workbook close without a save prompt, so the
                 ' workbook is left unchanged; Quit then ends the Excel instance.
+                Finally
                 XLSAppObj.DisplayAlerts = False
                 XLSAppObj.Workbooks.Close
                 XLSAppObj.Application.Quit
                 XLSAppObj = Nothing
+                End Try
 
                 ' The text box both shows the result and is the source written to disk below.
                 rtxtDisplay.Text = UpdatedTxt
