@@ -274,12 +274,15 @@ Partial Module GlobalFunctionsAndSubs
         ReDim GlobDependentRow(DDCounter)
         ReDim GlobInputRows(DDCounter)
 
-        ' The first sorted pair is always kept. Each later pair is kept only if its key differs
+        ' The first sorted pair, if any, is always kept. Each later pair is kept only if its key differs
         ' from the pair just before it.
-        GlobDependentRow(1) = TempCalcRowOrder(RowOrder(1))
-        GlobInputRows(1) = TempInputRows(RowOrder(1))
+        c = 0
+        If DDCounter > 0 Then
+            GlobDependentRow(1) = TempCalcRowOrder(RowOrder(1))
+            GlobInputRows(1) = TempInputRows(RowOrder(1))
 
-        c = 1
+            c = 1
+        End If
 
         For SortIndex = 2 To DDCounter
             ' Because the pairs are sorted, duplicates are adjacent. For example, keys 120305,
@@ -369,7 +372,7 @@ Partial Module GlobalFunctionsAndSubs
             'There's no match. The search did not find the row in the array.
             For i = 1 To UBound(GlobInputRows)
                 If InputRowNum = GlobInputRows(i) Then
-                    i = RetVal
+                    RetVal = i
                     Exit For
                 End If
             Next i
@@ -583,6 +586,7 @@ Partial Module GlobalFunctionsAndSubs
                 End If
 
                 If DataFile = "" Then
+                    DataFileStr = ""
                     ErrMsg = ErrMsg & vbCrLf & "Import File #" &
                         Format(ImportFileNum) & " not defined."
                 Else
