@@ -149,6 +149,14 @@ Partial Module GlobalFunctionsAndSubs
         End If
     End Function
 
+    Private Function GetLineEndPos(ByVal StartPos As Integer) As Integer
+        Dim CrPos As Integer = InStr(StartPos, LogicStr, vbCr, vbTextCompare)
+        Dim LfPos As Integer = InStr(StartPos, LogicStr, vbLf, vbTextCompare)
+        If CrPos = 0 Then CrPos = Math.Max(Len(LogicStr) + 1, StartPos)
+        If LfPos = 0 Then LfPos = Math.Max(Len(LogicStr) + 1, StartPos)
+        Return MinLong(CrPos, LfPos)
+    End Function
+
     Private Function GetLogicPeriodType(ByVal RowStart As Integer) As String
         If RowStart >= FirstHistMonRowStart And RowStart <= LastHistMonRowStart Then
             GetLogicPeriodType = "HIST MONTHS"
@@ -321,7 +329,7 @@ Partial Module GlobalFunctionsAndSubs
                         TotalSearch = -1
                         FunctionStr = ""
                         Do While TotalSearch = -1
-                            CarrRetPos = MinLong(InStr(RowStartPos, LogicStr, vbCr, vbTextCompare), (InStr(RowStartPos, LogicStr, vbLf, vbTextCompare)))
+                            CarrRetPos = GetLineEndPos(RowStartPos)
                             FunctionStr = FunctionStr & Mid(LogicStr, RowStartPos, (CarrRetPos - RowStartPos))
                             TotalSearch = 0 'False
                             If Len(FunctionStr) > 1 Then
@@ -414,7 +422,7 @@ Partial Module GlobalFunctionsAndSubs
             TotalSearch = -1
             FunctionStr = ""
             Do While TotalSearch = -1
-                CarrRetPos = MinLong(InStr(RowStartPos, LogicStr, vbCr, vbTextCompare), (InStr(RowStartPos, LogicStr, vbLf, vbTextCompare)))
+                CarrRetPos = GetLineEndPos(RowStartPos)
                 FunctionStr = FunctionStr & Mid(LogicStr, RowStartPos, (CarrRetPos - RowStartPos))
                 TotalSearch = 0 'False
                 If Len(FunctionStr) > 1 Then
@@ -466,7 +474,7 @@ Partial Module GlobalFunctionsAndSubs
         Dim WbStr As String
         Dim HowFarIn As Short
         Using reader As New System.IO.StreamReader(InpFileName)
-            Dim line As String = reader.ReadLine
+            Dim line As String = ""
             Do Until line Is Nothing
                 line = reader.ReadLine
                 TestStr = Trim(line)
