@@ -282,7 +282,7 @@ Partial Module GlobalFunctionsAndSubs
     ''' Compares the requested logic file with the model's own logic file, case-insensitively under
     ''' Option Compare Text. When they match, the consolidation and override matrix variables are
     ''' cleared. Otherwise the override variable is set to a ModelPath-relative short form of
-    ''' EncoreFunctions.LogicFileName. In both cases NewLogicFileName is then attached to
+    ''' NewLogicFileName. In both cases NewLogicFileName is then attached to
     ''' hMatrixSales, so the override flags and the attached file are changed together.
     ''' </summary>
     Public Sub DoUseLogicBatch(NewLogicFileName As String)
@@ -301,7 +301,7 @@ Partial Module GlobalFunctionsAndSubs
         Else
 
             ' Set matrix Env. string to override for this matrix.
-            NewShortLogicFile = GetShortFileName(EncoreFunctions.LogicFileName, "ModelPath")
+            NewShortLogicFile = GetShortFileName(NewLogicFileName, "ModelPath")
             ' The override is stored as a matrix variable, so it goes with hMatrixSales and not
             ' with the model.
             Call EncoreFunctions.SetMatrixVar(hMatrixSales, "OverRideLogicFile", NewShortLogicFile)
