@@ -313,11 +313,11 @@ Module Module2
     ''' Releases a WinINet handle. Each URL handle from InternetOpenUrl is closed before the session
     ''' handle from InternetOpen that it came from.
     ''' </summary>
-    Declare Function InternetCloseHandle Lib "wininet" (ByRef hInet As Integer) As Integer
+    Declare Function InternetCloseHandle Lib "wininet" (ByVal hInet As Integer) As Integer
 
     ' Reads data from an open internet handle
     Declare Function InternetReadFile Lib "wininet" (ByVal hFile As Integer, _
-    ByVal sbuffer As String, ByVal lNumBytesToRead As Integer, lNumberOfBytesRead As Integer) As Short
+    ByVal sbuffer As String, ByVal lNumBytesToRead As Integer, ByRef lNumberOfBytesRead As Integer) As Short
 
     ' Opens a URL
     Declare Function InternetOpenUrl Lib "wininet" Alias "InternetOpenUrlA" (ByVal hInternetSession As Integer, _
