@@ -98,16 +98,19 @@ Partial Module ReportingFunctions
         GlobNegativeColor = TempColor
         ValueString = 0
         StartRange = 0
-        ' The scan runs from just after FOR to the end of the whole argument. A pending number
-        ' is flushed at a comma, or when the very last character of the argument is reached.
-        For ColIndexCounter = ForLoc + 1 To Len(RepSpecArg)
+        ' The scan runs from just after FOR to the character before the first quote, or to the
+        ' end of the argument when the quote comes before FOR. A pending number is flushed at a
+        ' comma, or when the last scanned character is reached.
+        LastLoop = Len(RepSpecArg)
+        If FirstQuoteLoc > ForLoc Then LastLoop = FirstQuoteLoc - 1
+        For ColIndexCounter = ForLoc + 1 To LastLoop
             TempStr = Mid(RepSpecArg, ColIndexCounter, 1)
             ' Digits build a decimal number. Every character that is not a digit, comma or
             ' dash is skipped, so spaces are ignored, and "1 2" reads as 12.
             If TempStr >= "0" And TempStr <= "9" Then
                 ValueString = ValueString * 10 + Asc(TempStr) - Asc("0")
             End If
-            If TempStr = "," Or ColIndexCounter = Len(RepSpecArg) Then
+            If TempStr = "," Or ColIndexCounter = LastLoop Then
                 ' A zero value flushes nothing and does not reset StartRange. Empty items such
                 ' as ",," and column 0 are therefore dropped without any effect.
                 If ValueString > 0 Then
@@ -198,14 +201,16 @@ Partial Module ReportingFunctions
         GlobPositiveColor = TempColor
         ValueString = 0
         StartRange = 0
-        ' As in the negative version, digits anywhere after FOR feed the current item, and the
-        ' final item is flushed only at the argument's last character.
-        For ColIndexCounter = ForLoc + 1 To Len(RepSpecArg)
+        ' As in the negative version, digits between FOR and the first quote feed the current
+        ' item, and the final item is flushed at the last scanned character.
+        LastLoop = Len(RepSpecArg)
+        If FirstQuoteLoc > ForLoc Then LastLoop = FirstQuoteLoc - 1
+        For ColIndexCounter = ForLoc + 1 To LastLoop
             TempStr = Mid(RepSpecArg, ColIndexCounter, 1)
             If TempStr >= "0" And TempStr <= "9" Then
                 ValueString = ValueString * 10 + Asc(TempStr) - Asc("0")
             End If
-            If TempStr = "," Or ColIndexCounter = Len(RepSpecArg) Then
+            If TempStr = "," Or ColIndexCounter = LastLoop Then
                 If ValueString > 0 Then
                     If StartRange = -1 Then
                         If FirstLoop > 0 And FirstLoop <= TotCols Then
@@ -455,6 +460,7 @@ Partial Module ReportingFunctions
             End If
             '-----------------------------------------
             ' loops, descending or ascending
+            If EndIndex > NumRows Then EndIndex = NumRows
 
             If IsDescendingSort = False Then
                 '--- level one is true cell index, level two is the [topsrowsindex]
@@ -632,6 +638,7 @@ Partial Module ReportingFunctions
 
             '--- because now stored as indices, ascending order
             ShellSortSimple(ListAbsSortValues, ListTopRowsIndex)
+            If TopPercent > AddedTopRows Then TopPercent = AddedTopRows
             ' Walking down from the end picks the TopPercent largest. With 10 listed rows and
             ' a count of 3, indices 10, 9 and 8 print.
             For ListSortedIndex = AddedTopRows To AddedTopRows - TopPercent + 1 Step -1
@@ -652,7 +659,7 @@ Partial Module ReportingFunctions
                 AllTotals(CurrVertLoop) = 0
             Next
             '--- this only for ranked
-            If TopPercent < AddedTopRows Then
+            If TopPercent <= AddedTopRows Then
                 For ListSortedIndex = AddedTopRows To AddedTopRows - TopPercent + 1 Step -1
                     For CurrVertLoop = 1 To TotCols
                         If ColRanked(CurrVertLoop) > 0 Then
