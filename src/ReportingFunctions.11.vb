@@ -466,6 +466,8 @@ doingfields2:
                 For IndTemp = 1 To TotCols
                     SaveColRanked(IndTemp) = ColRanked(IndTemp)
                 Next
+            Else
+                TotCols = SaveTotCols
             End If
         End If
     End Sub
