@@ -317,7 +317,7 @@ Partial Module ReportingFunctions
                 TopBottomStr = ReadINIString(ItemName, "TopBottom", RCFileName, NumArgs)
                 FirstByRowGlob = 1
                 LastByRowGlob = VLastRow - 1
-                TopBottomStr = "All"
+                If TopBottomStr = "" Then TopBottomStr = "All"
 
                 ' In this branch, Top N prints rows 1 to N, and any other value prints the last N
                 ' rows: with 50 rows (VLastRow 51) and N = 10, that is rows 41 to 50.
@@ -383,7 +383,7 @@ Partial Module ReportingFunctions
                 End If
                 ' RepFootNote is reallocated and slots 1 to 8 are blanked on every setup, so
                 ' footnotes from an earlier spec never carry over.
-                ReDim RepFootNote(8)
+                ReDim RepFootNote(Max(8, RepNumFootNotes))
                 For ItemNumber = 1 To 8
                     RepFootNote(ItemNumber) = ""
                 Next ItemNumber
