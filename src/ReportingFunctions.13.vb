@@ -62,7 +62,7 @@ Partial Module ReportingFunctions
         ElseIf InStr(ColorString, "Bright White") = 1 Then
             GetColorFromString = Color.White
         ElseIf InStr(ColorString, "Dark Yellow") = 1 Then
-            GetColorFromString = Color.FromArgb(255, 255, 0)
+            GetColorFromString = Color.FromArgb(128, 128, 0)
         ElseIf InStr(ColorString, "Pastel Yellow") = 1 Then
             GetColorFromString = Color.FromArgb(255, 255, 0)
         ElseIf InStr(ColorString, "Dark Red") = 1 Then
@@ -169,7 +169,7 @@ Partial Module ReportingFunctions
 
         For BoxNumCtr = BoxNum To BoxNumEnd
 
-            ' The Excel branch below does not test BoxActiveFlag, so it shades every box in the
+            ' The Excel branch below also tests BoxActiveFlag, so it shades only open boxes in the
             ' range.
             If DoingPrintToExcel = 0 Then
                 If BoxActiveFlag(BoxNumCtr) = -1 Then
@@ -232,6 +232,7 @@ Partial Module ReportingFunctions
                         shadercolor = Color.FromArgb(CInt(BoxShadeFactor(BoxNumCtr) / 100 * 255), GetColorFromString(BoxColorStr(BoxNumCtr)))
                         Dim solidBrush As New System.Drawing.SolidBrush(shadercolor)
                         ev.Graphics.FillRectangle(solidBrush, CInt(bx), CInt(by), CInt(bx2 - bx), CInt(by2 - by))
+                        solidBrush.Dispose()
                     End If
 
                     If BoxLineWidth(BoxNumCtr) > 0 Then
@@ -244,6 +245,7 @@ Partial Module ReportingFunctions
                     If linewidthsng < 1 Then linewidthsng = 1
                     Dim dotPen As New System.Drawing.Pen(System.Drawing.Color.FromArgb(255, 0, 0, 0), linewidthsng)
                     ev.Graphics.DrawRectangle(dotPen, CInt(bx), CInt(by), CInt(bx2 - bx), CInt(by2 - by))
+                    dotPen.Dispose()
                     If BoxLastColumn(BoxNumCtr) = BoxFirstColumn(BoxNumCtr) Then
                         bx2 = bx2 + linewidthsng
                     End If
@@ -251,7 +253,7 @@ Partial Module ReportingFunctions
                     globprinterpos.X = tmpx : globprinterpos.Y = tmpy
 
                 End If
-            Else
+            ElseIf BoxActiveFlag(BoxNumCtr) = -1 Then
                 shadercolor = Color.White
                 If BoxShadeFactor(BoxNumCtr) > 0 Then
                     shadercolor = Color.FromArgb(CInt(BoxShadeFactor(BoxNumCtr) / 100 * 255), GetColorFromString(BoxColorStr(BoxNumCtr)))
@@ -261,7 +263,7 @@ Partial Module ReportingFunctions
                 ' give GetExcelColLetter(3) & "5:" & GetExcelColLetter(4) & "12". The +1 moves the
                 ' start one sheet column right.
                 Dim filllocstr As String = GetExcelColLetter(BoxFirstColumn(BoxNumCtr) + 1) & Format(BoxStartY(BoxNumCtr), "") & ":" & GetExcelColLetter(BoxLastColumn(BoxNumCtr)) & Format(GlobExcelPrintRow, "")
-                XLSRepFile.ActiveSheet.Range(filllocstr).Interior.Color = shadercolor
+                XLSRepFile.ActiveSheet.Range(filllocstr).Interior.Color = ColorTranslator.ToOle(shadercolor)
 
             End If
             ' Clearing the flag means a box is drawn only once.
@@ -308,6 +310,7 @@ Partial Module ReportingFunctions
         yposition2 = yposition
 
         ev.Graphics.DrawLine(dotPen, linestart, yposition, lineend, yposition2)
+        dotPen.Dispose()
 
     End Sub
 
@@ -432,6 +435,7 @@ Partial Module ReportingFunctions
         linewidth = magicnum
         Dim dotPen As New System.Drawing.Pen(System.Drawing.Color.FromArgb(255, 0, 0, 0), linewidth)
         ev.Graphics.DrawLine(dotPen, xpos, ypos, xpos, yposend)
+        dotPen.Dispose()
 
         globprinterpos.X = tmpx : globprinterpos.Y = tmpy
     End Sub
@@ -470,6 +474,7 @@ Partial Module ReportingFunctions
         yposition2 = yposition
         Dim dotPen As New System.Drawing.Pen(System.Drawing.Color.FromArgb(255, 0, 0, 0), linewidthsng)
         ev.Graphics.DrawLine(dotPen, linestart, yposition, lineend, yposition2)
+        dotPen.Dispose()
         globprinterpos.X = tmpx : globprinterpos.Y = tmpy
 
     End Sub
