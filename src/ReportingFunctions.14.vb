@@ -88,9 +88,9 @@ Partial Module ReportingFunctions
                 NewX = NewX + ColWidth(Col) * TwipsPerChar
             Next Col
             NewX = NewX + TwipsPerChar * 2.2
-            ' This second band's height is PrintRows font heights, with no line-spacing term.
-            ev.Graphics.FillRectangle(myBrush, x, y, NewX - x, PrintRows * globfont(FontActiveIndex, SizeActiveIndex, StyleActiveIndex).Height)
-            ev.Graphics.DrawRectangle(rpPen, x, y, NewX - x, PrintRows * globfont(FontActiveIndex, SizeActiveIndex, StyleActiveIndex).Height)
+            ' This second band has the same height as the first.
+            ev.Graphics.FillRectangle(myBrush, x, y, NewX - x, NewY - y)
+            ev.Graphics.DrawRectangle(rpPen, x, y, NewX - x, NewY - y)
 
             globprinterpos.X = SaveX
             globprinterpos.Y = y
@@ -112,6 +112,8 @@ Partial Module ReportingFunctions
             globprinterpos.X = SaveX
             globprinterpos.Y = y
         End If
+        myBrush.Dispose()
+        rpPen.Dispose()
     End Sub
 
     ''' <summary>
@@ -186,7 +188,7 @@ Partial Module ReportingFunctions
         FileName = Mid(RepSpecArg, RepSpecPos + 1, Len(RepSpecArg) - RepSpecPos - 1)
         ' A file that does not exist is skipped without a message.
         If FileExists(FileName) = True Then
-            MsgBox("File exists: " + FileName)
+            System.Diagnostics.Debug.WriteLine("File exists: " + FileName)
 
             PrintWordDocument(pd, FileName)
 
@@ -489,7 +491,7 @@ Partial Module ReportingFunctions
                             ' Ranges running backwards (start above end) or starting beyond
                             ' TotCols are ignored.
                             If HighFromCol > 0 And HighFromCol <= TotCols And LowFromCol >= HighFromCol Then
-                                For Col = HighFromCol To LowFromCol
+                                For Col = HighFromCol To Math.Min(LowFromCol, TotCols)
                                     ZeroChar(Col) = ZeroCharString
                                 Next Col
                             End If
