@@ -355,7 +355,7 @@ Partial Module ReportingFunctions
                     If RangeFlag = True Then
                         ' need to print all ranked rows from RangeLow to Num1
                         If RangeLow > 0 And RangeLow <= LastRanked And Num1 >= RangeLow Then
-                            For i = RangeLow To Num1
+                            For i = RangeLow To Min(Num1, LastRanked)
                                 PrintTheRow(ev, RowRanked(i), i, -1)
                             Next i
                         End If
@@ -498,7 +498,7 @@ EditChartColors:
                 ' Colours are looked up through ColRanked, and white columns are left unshaded.
                 If ColumnColor(ColRanked(i)) = Color.White Then GoTo NextCol
                 If NewVal = 0 Then
-                    PageLastRow = GlobExcelPageLength - GlobExcelPrintRow
+                    PageLastRow = GlobExcelPageLength
                 Else
                     PageLastRow = GlobExcelPrintRow + NewVal
                 End If
@@ -575,6 +575,7 @@ NextCol:
             tmpcolor = Color.FromArgb(255, ColumnColor(ColRanked(i)))
             b = New SolidBrush(tmpcolor)
             ev.Graphics.FillRectangle(b, PageLastCol, PageLastRow, rX - PageLastCol, LoopLimit - PageLastRow)
+            b.Dispose()
             globprinterpos.X = PrintX
             globprinterpos.Y = PrintY
 NextPageCol:
