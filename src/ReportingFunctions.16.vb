@@ -294,10 +294,11 @@ Partial Module ReportingFunctions
                 If ByrowItem = "," Or i = Len(RepSpecArg) Then
                     If j > 0 Then
                         If DoingUnderline = True Then
-                            ' Only the start of a range is checked against 1..LastRowNum, and the
-                            ' range is used only when its end is not below its start.
+                            ' The start of a range is checked against 1..LastRowNum, its end is
+                            ' limited to LastRowNum, and the range is used only when its end is
+                            ' not below its start.
                             If StartUnderline > 0 And StartUnderline <= LastRowNum And j >= StartUnderline Then
-                                For NdxCurRow = StartUnderline To j
+                                For NdxCurRow = StartUnderline To Math.Min(j, LastRowNum)
                                     NameHandle = GetRowName(hMatrix, RowRanked(NdxCurRow), 0)
                                     RowName = GetAPIString(NameHandle)
 
