@@ -31,11 +31,11 @@ Partial Module ReportingFunctions
         Do
             p = InStr(pos, Linestr, "<", CompareMethod.Text)
             If p > 0 Then
-                ' The closing ">" is searched from pos+1, not from p, so a ">" lying between pos
-                ' and the next "<" makes q smaller than p. The If is then skipped and the exit
-                ' test ends substitution, leaving that placeholder and any later ones as written.
-                ' Example: in "Set x>1 <N>", p is 9 and q is 6, so <N> is not replaced.
-                q = InStr(pos + 1, Linestr, ">", CompareMethod.Text)
+                ' The closing ">" is searched from p+1, so a ">" lying between pos and the next
+                ' "<" is ignored. If no ">" follows, q is 0, the If is skipped and the exit
+                ' test ends substitution, leaving that "<" as written.
+                ' Example: in "Set x>1 <N>", p is 9 and q is 11, so <N> is replaced.
+                q = InStr(p + 1, Linestr, ">", CompareMethod.Text)
                 If q > p Then
                     'get the variable field
                     GetExecVariable(Mid(Linestr, p + 1, q - p - 1), safetyrep)
