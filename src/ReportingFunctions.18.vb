@@ -209,6 +209,7 @@ Partial Module ReportingFunctions
         dvchart.Series("Series2").isVisibleInLegend = Not GlobSuppressGraphLegends
         If SmallMediumLarge <> "Small" Then
             dvchart.Series("Series3").LegendText = GetLegendText("Last Year " + Format(GlobCurrFiscalYear - 1), GlobSuppressGraphLegends)
+            dvchart.Series("Series3").isVisibleInLegend = Not GlobSuppressGraphLegends
         End If
         dvchart.BorderSkin.SkinStyle = BorderSkinStyle.None
 
@@ -300,7 +301,6 @@ Partial Module ReportingFunctions
                 Else
                     GetXAxisInterval = 4
                 End If
-                GetXAxisInterval = 2
                 ' The fifth character of the column name is read as the quarter digit, and CShort
                 ' fails if it is not numeric. The offset lands the first label on an even quarter:
                 ' Q1 and Q3 get offset 2, and Q2 and Q4 get offset 1.
