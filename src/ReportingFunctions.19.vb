@@ -112,7 +112,7 @@ Module ReportingFunctions
 
                 ElseIf GraphNumOnPage = 2 Then
                     Left = margin
-                    Top = CInt(marginbefore + ActualPageHeight / 2 - margin)
+                    Top = CInt(marginbefore + ActualPageHeight / 2 + margin)
 
                 ElseIf GraphNumOnPage = 3 Then
 
@@ -122,7 +122,7 @@ Module ReportingFunctions
                 ElseIf GraphNumOnPage = 4 Then
 
                     Left = CInt(PageWidth / 3 + margin)
-                    Top = CInt(marginbefore + ActualPageHeight / 2 - margin)
+                    Top = CInt(marginbefore + ActualPageHeight / 2 + margin)
 
                 ElseIf GraphNumOnPage = 5 Then
 
@@ -132,7 +132,7 @@ Module ReportingFunctions
                 ElseIf GraphNumOnPage = 6 Then
 
                     Left = CInt(PageWidth * 2 / 3 + margin)
-                    Top = CInt(marginbefore + ActualPageHeight / 2 - margin)
+                    Top = CInt(marginbefore + ActualPageHeight / 2 + margin)
 
                 End If
 
@@ -153,7 +153,7 @@ Module ReportingFunctions
 
                 ElseIf GraphNumOnPage = 2 Then
                     Left = margin
-                    Top = CInt(marginbefore + ActualPageHeight / 2 - margin)
+                    Top = CInt(marginbefore + ActualPageHeight / 2 + margin)
 
                 ElseIf GraphNumOnPage = 3 Then
 
@@ -163,7 +163,7 @@ Module ReportingFunctions
                 ElseIf GraphNumOnPage = 4 Then
 
                     Left = CInt(PageWidth / 4 + margin)
-                    Top = CInt(marginbefore + ActualPageHeight / 2 - margin)
+                    Top = CInt(marginbefore + ActualPageHeight / 2 + margin)
 
                 ElseIf GraphNumOnPage = 5 Then
 
@@ -173,7 +173,7 @@ Module ReportingFunctions
                 ElseIf GraphNumOnPage = 6 Then
 
                     Left = CInt(PageWidth * 2 / 4 + margin)
-                    Top = CInt(marginbefore + ActualPageHeight / 2 - margin)
+                    Top = CInt(marginbefore + ActualPageHeight / 2 + margin)
 
 
                 ElseIf GraphNumOnPage = 7 Then
@@ -186,7 +186,7 @@ Module ReportingFunctions
                 ElseIf GraphNumOnPage = 8 Then
 
                     Left = CInt(PageWidth * 3 / 4 + margin)
-                    Top = CInt(marginbefore + ActualPageHeight / 2 - margin)
+                    Top = CInt(marginbefore + ActualPageHeight / 2 + margin)
 
 
                 End If
