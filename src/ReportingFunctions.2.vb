@@ -111,7 +111,7 @@ Partial Module ReportingFunctions
                                     StartPoint = StartPoint + Len(IncArg)
                                 End If
                             End If
-                        Loop Until StartPoint = 0 Or EndPoint <= StartPoint
+                        Loop Until StartPoint = 0 Or EndPoint = 0
 
                         'Done checking for variables in INCLUDE file name.
 
@@ -247,7 +247,9 @@ err_:
 
         If ImageFileName <> "" AndAlso FileExists(ImageFileName) Then
             globprinterpos.X = 50 + globprinterpos.X
-            ev.Graphics.DrawImage(Drawing.Image.FromFile(ImageFileName), globprinterpos)
+            Using RPKImage As Drawing.Image = Drawing.Image.FromFile(ImageFileName)
+                ev.Graphics.DrawImage(RPKImage, globprinterpos)
+            End Using
         End If
     End Sub
 
@@ -271,7 +273,7 @@ err_:
         Dim RPKGroup As String = "RepPack1"
         StdSkipRowsBeforeHead = "0.8"
         Const FontSizeSpec As String = "14"
-        Dim GraphsPerPage As Short = 1
+        Static GraphsPerPage As Short = 1
 
         Dim ImageFileName As String
 
@@ -300,8 +302,8 @@ err_:
             ImageFileName = GetRPKImageFile(ReportType, GraphType, ActProjBud, ChartingMovAvg)
             If ReportType = "Graph Control" Then
                 Temp = ReadINIString(RPKGroup, "GraphsPerPage" & Format(ReportPosNum, ""), RPKFileName, 0)
-                ' GraphsPerPage is local and starts at 1, so the setting lasts only for entries
-                ' read later in the same call.
+                ' GraphsPerPage keeps its value across calls until the contents are finished, so
+                ' the setting lasts for entries read later, even on a following page.
                 If Temp <> "" Then GraphsPerPage = Temp
                 RPKGraphNum = 1
             End If
@@ -408,6 +410,7 @@ err_:
         PrintFormFeed(ev)
         GlobRpkCtr = 1
         GlobTocPageCtr = 1
+        GraphsPerPage = 1
         StillMoreRowsToPrint = 0
     End Sub
 
@@ -421,7 +424,9 @@ err_:
         globprinterpos.Y = DefMargin
 
         If FileExists(LogoFilename) Then
-            ev.Graphics.DrawImage(Drawing.Image.FromFile(LogoFilename), globprinterpos)
+            Using LogoImage As Drawing.Image = Drawing.Image.FromFile(LogoFilename)
+                ev.Graphics.DrawImage(LogoImage, globprinterpos)
+            End Using
         End If
 
         Title1 = ExpandArgument(Title1, GlobLastActMonth, GlobCurrFiscalYear)
@@ -509,7 +514,9 @@ err_:
 
         If LogoFileName <> "" AndAlso FileExists(LogoFileName) Then
             ' The logo is drawn after the titles, so it appears over any title text it overlaps.
-            ev.Graphics.DrawImage(Drawing.Image.FromFile(LogoFileName), globprinterpos)
+            Using LogoImage As Drawing.Image = Drawing.Image.FromFile(LogoFileName)
+                ev.Graphics.DrawImage(LogoImage, globprinterpos)
+            End Using
         End If
 
         globprinterpos.Y = YPosLimit
