@@ -134,7 +134,7 @@ Partial Module ReportingFunctions
                             Next
                         End If
                     Else
-                        If ColNum > 0 Then
+                        If ColNum > 0 And (ColField <> 0 Or ColPercentile <> 0 Or ColNum <= EndCol) Then
                             TotCols = TotCols + 1
                             If ColField Or ColPercentile Then
                                 ColRanked(TotCols) = -ColNum
@@ -236,14 +236,14 @@ Partial Module ReportingFunctions
         TwipsPerChar = ComputeUnBoldTextWidth("1234567890") / 10
     End Sub
     ''' <summary>
-    ''' Val reads the leading number, so "10.5pt" gives 10.5 and text without a number gives 0.
-    ''' Because of On Error Resume Next, a Font that fails to construct leaves that slot as it was,
-    ''' and the procedure carries on.
+    ''' Val reads the leading number, so "10.5pt" gives 10.5. Text without a number gives 0, and a
+    ''' size of 0 or less leaves the font size as it was.
     ''' </summary>
     Sub PrintFontSize(ByVal ev As Printing.PrintPageEventArgs, ByVal RepSpecArg As String)
         Dim FontSizeTemp As Single
         On Error Resume Next
         FontSizeTemp = Val(RepSpecArg) * 1
+        If FontSizeTemp <= 0 Then Exit Sub
 
         GlobExcelFontSize = FontSizeTemp
 
