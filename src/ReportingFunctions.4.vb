@@ -7,7 +7,7 @@ Imports System.Drawing.Printing
 
 Partial Module ReportingFunctions
 
-    Public Function OutFormat(ByVal ev As System.Drawing.Printing.PrintPageEventArgs, ByVal CellVal As Double, ByVal Col As Short, ByVal OverHangTwips As Short) As String
+    Public Function OutFormat(ByVal ev As System.Drawing.Printing.PrintPageEventArgs, ByVal CellVal As Double, ByVal Col As Short, ByRef OverHangTwips As Short) As String
         'Purpose: Returns the appropriate formatted value based on the column for the printed report.  See the current decimals.
         'Inputs : The cell value and column number.
         'Return : The formatted value with decimals.
@@ -17,7 +17,7 @@ Partial Module ReportingFunctions
 
         ' Scaling happens first, so the zero test and the formatting both see the scaled number;
         ' for example, a ScaleFactor of 1000 turns 2500 into 2.5.
-        If ScaleFactor(Col) <> 1 Then CellVal = CellVal / ScaleFactor(Col)
+        If ScaleFactor(Col) <> 1 AndAlso Not CellVal = NAConst() AndAlso Not CellVal = ErrConst() Then CellVal = CellVal / ScaleFactor(Col)
 
         OverHangTwips = 0
 
@@ -446,6 +446,7 @@ Partial Module ReportingFunctions
                             ' and its overhang is zeroed.
                             DoingOverhang = True
                             OverHangTwips = 0
+                            CellVal = 0
                         End If
                     Else
                         ReturnValue = GetCell(hMatrix, CellVal, ColRanked(j), RowNum)
@@ -544,6 +545,7 @@ Partial Module ReportingFunctions
                         End If
                         DoingOverhang = True
                         OverHangTwips = 0
+                        CellVal = 0
                     End If
                 Else
                     ReturnValue = GetCell(hMatrix, CellVal, ColRanked(j), RowNum)
