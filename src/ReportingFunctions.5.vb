@@ -47,7 +47,7 @@ Partial Module ReportingFunctions
                             ' not below its start.
                             If startrow > 0 And startrow <= last And
                                     rowrangeno >= startrow Then
-                                For row = startrow To rowrangeno 'pick the rows from  the start row to the row no and assign them to the print row global variable
+                                For row = startrow To Math.Min(rowrangeno, last) 'pick the rows from  the start row to the row no and assign them to the print row global variable
                                     unp = unp + 1
                                     ReDim Preserve GlobPrintRows(unp)
                                     GlobPrintRows(unp) = row
@@ -83,9 +83,9 @@ Partial Module ReportingFunctions
             PrintTheRow(ev, GlobPrintRows(unp), 0, 0) ' PrintTheRow(e, row, LeftIndent, columnindent)
             unp = unp + 1
             If NearBottom(pd) Then ' running low, need a new page
-                ' The state is saved only when rows remain after the next one. Otherwise the loop
-                ' goes on and prints on this page.
-                If unp < GlobNumPrintRows Then
+                ' The state is saved only when rows remain to be printed. Otherwise the loop
+                ' ends.
+                If unp <= GlobNumPrintRows Then
                     GlobPrintRowIndex = unp  ' save the next index to be printed in the case "Continue" or "Complete"
                     StillMoreRowsToPrint = True
                     PrintRows = True
