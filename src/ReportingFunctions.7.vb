@@ -191,7 +191,7 @@ done:
                         For j = 1 To TotShadeCols    ' look for a shade on this column
                             If ColShade(j) = ColRanked(i) Then Exit For
                         Next j
-                        If j > 0 Then
+                        If j > 0 And j <= TotShadeCols Then
                             If ColCriteria(j) > 0 Then   ' if there is no criteria for this shade then always shade
                                 If DoingTS = False Then
                                     ' With DoingTS the matrix is read with row and column
@@ -291,7 +291,7 @@ done:
                     For j = 1 To TotShadeCols    ' look for a shade on this column
                         If ColShade(j) = ColRanked(i) Then Exit For
                     Next j
-                    If j > 0 Then
+                    If j > 0 And j <= TotShadeCols Then
                         If ColCriteria(j) > 0 Then   ' if there is no criteria for this shade then always shade
                             If DoingTS = False Then
                                 EncoreFunctions.GetCell(EncoreFunctions.hMatrix, cn, RowNum, ColCriteria(j))
@@ -359,6 +359,7 @@ done:
                 ' The image is drawn at the current pen position. The percentages read below only
                 ' decide how far the pen moves down afterwards.
                 ev.Graphics.DrawImage(ThisPicture, globprinterpos)
+                ThisPicture.Dispose()
 
 
                 horizscale = Val(GetNextToken(RepSpecArg, -1)) / 100 ' is horiz width as % of total page width
