@@ -259,7 +259,7 @@ DoneMultiColPrint:
             ' The text from just after the c up to the quote is passed to Val, which stops at the
             ' quote. For c3'Net|Sales' this gives 3. A missing c or quote, or a column of 0,
             ' prints nothing.
-            ColNum = Val(Mid$(RepSpecArg, StartPos + 1, FirstStartPos - 1))
+            If FirstStartPos > 0 Then ColNum = Val(Mid$(RepSpecArg, StartPos + 1, FirstStartPos - 1))
             If FirstStartPos > 0 And ColNum > 0 Then
                 SaveYPrint = globprinterpos.Y : SaveXPrint = LM
                 ' SaveXPrint ends at the right edge of column ColNum. It adds the widths of
