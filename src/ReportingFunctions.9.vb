@@ -221,7 +221,7 @@ Partial Module ReportingFunctions
 
         Dim TempLinenoVal As Short
 
-        ' Starts from the current on/off state, so a numeric or INCREMENT argument changes the
+        ' Starts from the current on/off state, so a numeric or INC argument changes the
         ' counter but leaves numbering on or off as it was.
         TempLinenoVal = DoingRepLineNum
 
@@ -236,9 +236,9 @@ Partial Module ReportingFunctions
             GlobRepLineNum = CInt(RepSpecArg) - 1
         End If
 
-        ' INCREMENT is checked separately, so it can add one in the same call that switches
+        ' INC is checked separately, so it can add one in the same call that switches
         ' numbering on or off.
-        If InStr(1, RepSpecArg, "INCREMENT", CompareMethod.Text) <> 0 Then
+        If InStr(1, RepSpecArg, "INC", CompareMethod.Text) <> 0 Then
             GlobRepLineNum = GlobRepLineNum + 1
         End If
 
