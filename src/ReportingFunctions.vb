@@ -196,6 +196,7 @@ Partial Module ReportingFunctions
         Dim UseLineWidth As Single
         Dim x1, y1 As Single
         Dim TempPrintPen As New Pen(System.Drawing.Brushes.Black)
+        ' TempPrintPen is released at the end of this sub.
         Dim UsePoint As Point
         Dim usepoint1 As Point
         UseLineWidth = 1
@@ -231,6 +232,7 @@ Partial Module ReportingFunctions
             globprinterpos.Y = globprinterpos.Y + UseLineWidth
             If RafterCol > 0 Then
                 For i = 1 To RafterCol
+                    x1 = globprinterpos.X
                     UsePoint.X = (x1 + 3 * TwipsPerChar)
                     UsePoint.Y = (y1)
                     usepoint1.X = (x1 + ColWidth(i) * TwipsPerChar)
@@ -277,6 +279,7 @@ Partial Module ReportingFunctions
             Next
 
         End If
+        TempPrintPen.Dispose()
     End Sub
     ''' <summary>
     ''' Resets the per-report settings to their defaults before a report spec is interpreted. The
@@ -491,9 +494,10 @@ Partial Module ReportingFunctions
 
         DoingOK = -1
         Do While DoingOK = -1
-            ' A start at or past the end of the text, or a negative start, returns what has been
-            ' gathered so far and leaves GlobStartPoint as it was.
-            If StartPoint >= Len(Stringuse) Or StartPoint < 0 Then
+            ' A start past the end of the text, or a negative start, returns what has been
+            ' gathered so far and records that start in GlobStartPoint.
+            If StartPoint > Len(Stringuse) Or StartPoint < 0 Then
+                GlobStartPoint = StartPoint
                 GetLineFromRepString = Result
 
                 Exit Function
