@@ -129,9 +129,8 @@ Public Class frmAskForecastPeriods
         ' A default of -1 marks the variable as absent, so the check below can fall back to the
         ' maximum.
         NumProjYearsAsMonths = GetMatrixVarInt(hMatrixSales, "NumProjYearsAsMonths", -1)
-        ' Floating division is rounded to Short; 30 months gives 2.5, which rounds to 2, and 42
-        ' months gives 3.5, which rounds to 4.
-        MaxProjYearsAsMonths = GetNumProjMonths(GlobModelName) / 12
+        ' Integer division drops any partial year; 30 months gives 2, and 42 months gives 3.
+        MaxProjYearsAsMonths = GetNumProjMonths(GlobModelName) \ 12
         If NumProjYearsAsMonths < 0 Then
             NumProjYearsAsMonths = MaxProjYearsAsMonths
         End If
