@@ -32,6 +32,7 @@ Public Class frmAskWorkSheet
         ' Wb holds the Excel application, so Worksheets refers to the workbook just opened, the
         ' active one.
         Wb = CreateObject("Excel.Application")
+        Try
         Wb.Workbooks.Open(FilePath)
         Dim xlCount As Integer = Wb.Worksheets.Count
         GlobChoosenWorksheet = 0
@@ -47,9 +48,11 @@ Public Class frmAskWorkSheet
         Next i
         ' With no matching name, index 0 selects the first sheet.
         If comboWorkSheets.Items.Count > 0 Then comboWorkSheets.SelectedIndex = GlobChoosenWorksheet
+        Finally
         Wb.DisplayAlerts = False
         Wb.Workbooks.Close()
         Wb.Application.Quit()
         Wb = Nothing
+        End Try
     End Sub
 End Class
