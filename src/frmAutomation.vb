@@ -577,7 +577,7 @@ Public Class frmAutomation
             TextStream = TextStream.openastextstream(1)
             ' The first line is read before the loop so that separators go only between lines: a
             ' two-line file gives "line1" & vbCrLf & "line2" with no trailing break.
-            CodeLine = TextStream.ReadLine
+            If Not TextStream.AtEndOfStream Then CodeLine = TextStream.ReadLine
             Do While Not TextStream.AtEndOfStream
                 CodeLine = CodeLine & vbCrLf & TextStream.ReadLine ' read each line and add line feed to separate lines
             Loop
@@ -622,9 +622,9 @@ Public Class frmAutomation
     End Sub
 
     Private Sub frmAutomation_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
-        ' Saves the recent list on every close, whether from Exit, the home icon or the automatic
-        ' run in Load.
-        Call WriteRecentRCLFileList()
+        ' Saves the recent list on every close from Exit or the home icon; the automatic run in
+        ' Load never reads the list, so it leaves the saved list alone.
+        If RCLRecentFile IsNot Nothing Then Call WriteRecentRCLFileList()
     End Sub
 
     ''' <summary>
@@ -812,7 +812,7 @@ Public Class frmAutomation
         End If
     End Sub
     ''' <summary>
-    ''' Loads the recent-file list from the profile file GetUserProfileFile returns for "Admin". The
+    ''' Loads the recent-file list from the profile file GetUserProfileFile returns for GlobUserName. The
     ''' count sits under key "RCLRecentFiles" and each path under "RCLRecentFile1", "RCLRecentFile2"
     ''' and so on, all in section "RCLRecentFiles".
     ''' </summary>
@@ -825,7 +825,7 @@ Public Class frmAutomation
         Dim TempStr As String
         Dim I As Integer
 
-        UserFile = GetUserProfileFile(Module2.GlobModelName, "Admin")
+        UserFile = GetUserProfileFile(Module2.GlobModelName, GlobUserName)
         ListName = "RCLRecentFiles"
         ' ReadINIString takes section, key, file, while WriteINIString takes file, section, key,
         ' value; the two argument orders must not be mixed up.
@@ -1307,9 +1307,9 @@ Public Class frmAutomation
     Private Sub LoadRowNameHelper()
         DoneLoad = 0    'since this uses same list box as file help, disable file list display until all done.
         'fill RowName box with list of Rowname from model
-        Call LoadRowNames("Not Sorted")
+        Call LoadRowNames("Sorted")
         ' DoneLoad is still 0 here, so the Alphabetic handler does not run its reload and the list
-        ' keeps the natural order loaded just above.
+        ' keeps the alphabetical order loaded just above.
         optAlphabetic.Checked = True
         ' From here on, the order buttons reload the list when clicked.
         DoneLoad = -1
@@ -1779,17 +1779,17 @@ Public Class frmAutomation
                 ' Starting one character past the selection start skips the match already
                 ' selected, so repeated finds move forward. In "PRINT A PRINT B" with the first
                 ' PRINT selected, the search starts at 1 and finds index 8.
-                findthisindex = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + dostartindex, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
+                findthisindex = rtxtCodeWindow.Find(FindStr, Math.Min(rtxtCodeWindow.SelectionStart + dostartindex, Len(rtxtCodeWindow.Text)), Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
             Else
 
                 dostartindex = 1
-                findthisindex = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + dostartindex, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
-                ' In wrap-around mode, a miss searches again from index 1 up to the old selection
+                findthisindex = rtxtCodeWindow.Find(FindStr, Math.Min(rtxtCodeWindow.SelectionStart + dostartindex, Len(rtxtCodeWindow.Text)), Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
+                ' In wrap-around mode, a miss searches again from index 0 up to the old selection
                 ' start.
-                If findthisindex <= 0 Then
+                If findthisindex < 0 Then
                     'start from beginning of code text
                     dostartindex = 0
-                    findthisindex = rtxtCodeWindow.Find(FindStr, 1, rtxtCodeWindow.SelectionStart, RichTextBoxFinds.None)
+                    findthisindex = rtxtCodeWindow.Find(FindStr, 0, rtxtCodeWindow.SelectionStart, RichTextBoxFinds.None)
                 End If
 
             End If
@@ -1859,7 +1859,7 @@ Public Class frmAutomation
                     Hittest = rtxtCodeWindow.SelectionLength   'the original search string
                     GotIndex = rtxtCodeWindow.SelectionStart  'where the original search string is at
                     'find the next occurrence of Findstr in the highlighted block.
-                    I = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + TestIndex, rtxtCodeWindow.SelectionStart + rtxtCodeWindow.SelectionLength - TestIndex, RichTextBoxFinds.None)
+                    I = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + TestIndex, rtxtCodeWindow.SelectionStart + rtxtCodeWindow.SelectionLength, RichTextBoxFinds.None)
                     ' Find selects the match it returns, so from here SelectionStart is the match
                     ' position used in the splice below.
                     If I > 0 Then
@@ -1973,17 +1973,17 @@ Public Class frmAutomation
         'use globally defined Findstr to continue search pattern using same selection mode
         If FindStyle = "Selected" Then
             'don't restart search when reach end of selected text
-            ItemFoundAt = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + dostartindex, rtxtCodeWindow.SelectionStart + rtxtCodeWindow.SelectionLength, RichTextBoxFinds.None)
+            ItemFoundAt = rtxtCodeWindow.Find(FindStr, Math.Min(rtxtCodeWindow.SelectionStart + dostartindex, Len(rtxtCodeWindow.Text)), rtxtCodeWindow.SelectionStart + rtxtCodeWindow.SelectionLength, RichTextBoxFinds.None)
         ElseIf FindStyle = "Rest" Then
             dostartindex = 1
-            ItemFoundAt = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + dostartindex, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
+            ItemFoundAt = rtxtCodeWindow.Find(FindStr, Math.Min(rtxtCodeWindow.SelectionStart + dostartindex, Len(rtxtCodeWindow.Text)), Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
         Else
             dostartindex = 1
-            ItemFoundAt = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + dostartindex, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
+            ItemFoundAt = rtxtCodeWindow.Find(FindStr, Math.Min(rtxtCodeWindow.SelectionStart + dostartindex, Len(rtxtCodeWindow.Text)), Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
             If ItemFoundAt <= 0 Then
                 'go back to top of routine
                 dostartindex = 0
-                ItemFoundAt = rtxtCodeWindow.Find(FindStr, 1, rtxtCodeWindow.SelectionStart, RichTextBoxFinds.None)
+                ItemFoundAt = rtxtCodeWindow.Find(FindStr, 0, rtxtCodeWindow.SelectionStart, RichTextBoxFinds.None)
             End If
 
         End If
@@ -2080,7 +2080,7 @@ Public Class frmAutomation
     Private Sub listFiles_MouseDown(sender As Object, e As MouseEventArgs) Handles listFiles.MouseDown
         ' Shows quick help for the selected item, then starts a drag of the selected items;
         ' DoDragDrop returns when the drag ends.
-        Call DisplayHelpSample()
+        If listFiles.SelectedItem IsNot Nothing Then Call DisplayHelpSample()
         listFiles.DoDragDrop(listFiles.SelectedItems, DragDropEffects.Move)
     End Sub
 
