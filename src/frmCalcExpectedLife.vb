@@ -97,6 +97,7 @@ Public Class frmCalcExpectedLife
         comboWorkSheet.Items.Clear()
         If FileExists(XLSFileName) = True Then
             ExcelApp = CreateObject("Excel.Application")
+            Try
             ExcelApp.Workbooks.Open(XLSFileName)
             ' ExcelApp.Worksheets refers to the active workbook, which is the one just opened.
             For Each ExcelSheet In ExcelApp.Worksheets
@@ -107,12 +108,14 @@ Public Class frmCalcExpectedLife
                 comboWorkSheet.SelectedIndex = 0
                 WorksheetName = comboWorkSheet.SelectedItem
             End If
+            Finally
             ' Alerts are turned off before closing so Excel can't block on a save prompt, then the
             ' instance is quit.
             ExcelApp.DisplayAlerts = False
             ExcelApp.Workbooks.Close()
             ExcelApp.Application.Quit()
             ExcelApp = Nothing
+            End Try
         End If
     End Sub
 
@@ -160,8 +163,8 @@ Public Class frmCalcExpectedLife
         Dim AgeAtTermOrNow() As Double
         Dim MaxAge As Double = 0
         Dim Bracket As Short
-        Dim Between() As Short
-        Dim EndNumber() As Short
+        Dim Between() As Integer
+        Dim EndNumber() As Integer
         Dim PctAtYear() As Double
         Dim CumProb() As Double
         Dim CumTotal As Double = 0
@@ -178,6 +181,7 @@ Public Class frmCalcExpectedLife
         ' result is 0.
         If FileExists(XLSfileName) = True Then
             ExcelApp = CreateObject("Excel.Application")
+            Try
             ExcelApp.Workbooks.Open(XLSfileName)
             '
             '   Find the last ROW in this file
@@ -242,10 +246,12 @@ Public Class frmCalcExpectedLife
                     MaxAge = AgeAtTermOrNow(RowNum - 1)
                 End If
             Next
+            Finally
             ExcelApp.DisplayAlerts = False
             ExcelApp.Workbooks.Close()
             ExcelApp.Application.Quit()
             ExcelApp = Nothing
+            End Try
             ' CShort rounds to the nearest whole number, with halves going to even. A MaxAge of
             ' 3.6 gives 4 brackets and 2.5 gives 2. Below 0.5 there are no brackets, so the result
             ' is just 0.5.
@@ -277,8 +283,7 @@ Public Class frmCalcExpectedLife
             For Bracket = 1 To MaxBracket
                 If Between(Bracket) > 0 Then
                     ' This is the conditional survival for one year. With Between = 10 and
-                    ' EndNumber = 8 it gives 0.8. Between and EndNumber are Short, so more than
-                    ' 32,767 qualifying rows raises an overflow.
+                    ' EndNumber = 8 it gives 0.8. Between and EndNumber are Integer counts.
                     PctAtYear(Bracket) = EndNumber(Bracket) / Between(Bracket)
                 Else
                     PctAtYear(Bracket) = 0
