@@ -16,11 +16,14 @@ Public Class frmCleaveModel
 
         'Set image location as file name from this model
         FromModelLogoFileName = GetModelLogoFileName(ModelName)
-        ' When the logo file is missing, ImageLocation is left unchanged, so the picture keeps the
-        ' previously loaded model's logo.
+        ' When the logo file is missing, the picture is cleared.
         If FileExists(FromModelLogoFileName) Then
 
             pictOldModelLogo.ImageLocation = FromModelLogoFileName
+
+        Else
+
+            pictOldModelLogo.Image = Nothing
 
         End If
 
@@ -203,6 +206,8 @@ Public Class frmCleaveModel
 
         End If
 
+        dlg.Dispose()
+
     End Sub
 
     Private Sub cmdCreate_Click(sender As Object, e As EventArgs) Handles cmdCreate.Click
@@ -246,8 +251,14 @@ Public Class frmCleaveModel
         NewTabListFile = txtTabList.Text
         NewReportListFile = txtReportList.Text
 
-        ' CShort turns "36" into 36 but throws on empty or non-numeric text, so nothing is created
+        ' CShort turns "36" into 36. Empty or non-numeric text stops here, so nothing is created
         ' if a combo is cleared.
+        Dim ParsedMonths As Short
+        If Not Short.TryParse(comboHistMonths.Text, ParsedMonths) OrElse Not Short.TryParse(comboProjMonths.Text, ParsedMonths) OrElse Not Short.TryParse(comboAddlYears.Text, ParsedMonths) OrElse (checkRollingAverages.Checked AndAlso Not Short.TryParse(comboRollingAvgMonths.Text, ParsedMonths)) Then
+            System.Windows.Forms.Cursor.Current = Cursors.Default
+            MsgBox("Please enter a whole number for the months and years.")
+            Exit Sub
+        End If
         WithHistData = CShort(comboHistMonths.Text)
         WithProjDataMonths = CShort(comboProjMonths.Text)
         WithProjAvgYears = CShort(comboAddlYears.Text)
@@ -258,9 +269,8 @@ Public Class frmCleaveModel
             NumHistAvgMonths = 0
         End If
 
-        ' The input file name is taken from GlobModelName, not from the model chosen in
-        ' comboModelToCopy.
-        NewInpFileName = GetInpFileName(GlobModelName, "DataViewer")
+        ' The input file name is taken from the model chosen in comboModelToCopy.
+        NewInpFileName = GetInpFileName(FromModelNameString, "DataViewer")
 
         'Create this model, the same as the old model
         DoCreateModelCleave(txtCleaveOutput, FromModelNameString, NewModelNameString, NewInpFileName, NewTabListFile, NewReportListFile,
