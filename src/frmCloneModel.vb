@@ -158,7 +158,7 @@ Public Class frmCloneModel
 
     Private Sub comboModelToCopy_SelectedIndexChanged(sender As Object, e As EventArgs) Handles comboModelToCopy.SelectedIndexChanged
         Dim tModelName As String
-        tModelName = comboModelToCopy.SelectedText
+        tModelName = comboModelToCopy.GetItemText(comboModelToCopy.SelectedItem)
         UpdateFromModelLogo(tModelName)
     End Sub
 
@@ -184,7 +184,7 @@ Public Class frmCloneModel
 
     ''' <summary>
     ''' Reads every value from the controls when clicked, so the defaults from LoadUpCombos only
-    ''' matter if the user leaves them. CShort throws on an empty or non-numeric combo text. The
+    ''' matter if the user leaves them. An empty or non-numeric combo text stops it with a message. The
     ''' model type (1), first month (24) and PP count (15) are fixed.
     ''' </summary>
     Private Sub cmdCreate_Click(sender As Object, e As EventArgs) Handles cmdCreate.Click
@@ -211,13 +211,21 @@ Public Class frmCloneModel
         NewModelName = txtNewModelName.Text
         NewModelDesc = txtNewModelDesc.Text
 
-        NewNumHistMonths = CShort(comboHistMonths.Text)
-        NewNumProjMonths = CShort(comboProjMonths.Text)
-        NewNumAddlYears = CShort(comboAddlYears.Text)
+        If Not (Short.TryParse(comboHistMonths.Text, NewNumHistMonths) AndAlso Short.TryParse(comboProjMonths.Text, NewNumProjMonths) AndAlso Short.TryParse(comboAddlYears.Text, NewNumAddlYears)) Then
+            txtCloneOutput.Visible = False
+            Cursor.Current = Cursors.Default
+            MsgBox("Please enter whole numbers for the months and years.")
+            Exit Sub
+        End If
 
         ' With averages unchecked, 0 months is passed whatever the combo shows.
         If checkRollingAverages.Checked Then
-            NewRollingAvgMonths = CShort(comboRollingAvgMonths.Text)
+            If Not Short.TryParse(comboRollingAvgMonths.Text, NewRollingAvgMonths) Then
+                txtCloneOutput.Visible = False
+                Cursor.Current = Cursors.Default
+                MsgBox("Please enter whole numbers for the months and years.")
+                Exit Sub
+            End If
         Else
             NewRollingAvgMonths = 0
         End If
