@@ -46,10 +46,15 @@ Public Class frmConsolidator
             response = MessageBox.Show("SCL file has been changed.  Save changes?", "Need to Save SCL File", MessageBoxButtons.YesNoCancel)
             If response = DialogResult.Yes Then
                 ' Yes saves under the current list name and moves it to the top of the recent list
-                ' before clearing the flag.
-                SaveConsolListFile(GlobConsolListFileName, CheckBoxAutoCalcElims.Checked)
-                UpdateRecentSCLFileList(GlobConsolListFileName)
-                SCLChangedForSave = False
+                ' before clearing the flag; a new list goes through Save As, and cancelling that
+                ' dialog keeps the flag set.
+                If GlobConsolListFileName = "<New File>" Then
+                    DoSaveAs()
+                Else
+                    SaveConsolListFile(GlobConsolListFileName, CheckBoxAutoCalcElims.Checked)
+                    UpdateRecentSCLFileList(GlobConsolListFileName)
+                    SCLChangedForSave = False
+                End If
             ElseIf response = DialogResult.Cancel Then
                 ' Cancel keeps the flag set, so the change is still pending and the caller aborts.
                 SCLChangedForSave = True
@@ -112,7 +117,7 @@ Public Class frmConsolidator
     End Sub
 
     ''' <summary>
-    ''' Loads the recent list from the profile file returned for GlobModelName and "Admin" into
+    ''' Loads the recent list from the profile file returned for GlobModelName and GlobUserName into
     ''' SCLRecentFile and refreshes the menu.
     ''' </summary>
     Private Sub ReadRecentSCLFileList()
@@ -123,7 +128,7 @@ Public Class frmConsolidator
         Dim i As Integer
         Dim SCLFileName As String
 
-        Dim FileName As String = GetUserProfileFile(GlobModelName, "Admin")
+        Dim FileName As String = GetUserProfileFile(GlobModelName, GlobUserName)
         Section = "SCLRecentFiles"
         NumRecentFilesStr = ReadINIString(Section, "SCLRecentFiles", FileName, NumRecentFiles)
         ' Re-creates the array with slots 0..10 so leftover entries from an earlier read cannot
@@ -820,11 +825,14 @@ Public Class frmConsolidator
             Dim pt As Point = CType(sender, TreeView).PointToClient(New Point(e.X, e.Y))
             Dim node As TreeNode = CType(sender, TreeView).GetNodeAt(pt)
 
-            If (IsConsol(node.Text)) Then
+            If node IsNot Nothing AndAlso (IsConsol(node.Text)) Then
 
                 Dim MatrixFiles As ListView.SelectedListViewItemCollection = DirectCast(e.Data.GetData(GetType(ListView.SelectedListViewItemCollection)), ListView.SelectedListViewItemCollection)
                 For Each item As ListViewItem In MatrixFiles
-                    node.Nodes.Add(item.Text)
+                    If (NodeExists(treeConsol, item.Text) = 0) Then
+                        node.Nodes.Add(item.Text)
+                        SCLChangedForSave = True
+                    End If
                 Next item
                 If optUnMappedOnly.Checked Then
                     LoadListViewMTXFile("Un-mapped")
@@ -954,8 +962,8 @@ Public Class frmConsolidator
     End Sub
 
     ''' <summary>
-    ''' Moves the selected node up one place by swapping its text with the previous sibling and then
-    ''' selecting that sibling.
+    ''' Moves the selected node, with its children, up one place before the previous sibling and
+    ''' keeps it selected.
     ''' </summary>
     Private Sub pictUpArrow_Click(sender As Object, e As EventArgs) Handles pictUpArrow.Click
         Dim SelNode As TreeNode = treeConsol.SelectedNode
@@ -966,16 +974,18 @@ Public Class frmConsolidator
         Dim prevNodeName As String = prevNode.Text
         If prevNode.Level = 0 Then Beep() : Exit Sub
 
-        ' Only the Text values are swapped; each position keeps its own child nodes, so a node's
-        ' children do not move with its name.
-        treeConsol.SelectedNode.Text = prevNodeName
-        treeConsol.SelectedNode.PrevNode.Text = currNodeName
-        treeConsol.SelectedNode = treeConsol.SelectedNode.PrevNode
+        ' The node is moved as a whole, so its children move with it.
+        Dim ParentNode As TreeNode = SelNode.Parent
+        Dim SelIndex As Integer = SelNode.Index
+        SelNode.Remove()
+        ParentNode.Nodes.Insert(SelIndex - 1, SelNode)
+        treeConsol.SelectedNode = SelNode
         SCLChangedForSave = True
     End Sub
 
     ''' <summary>
-    ''' Mirror of the up arrow: swaps text with the next sibling and selects it.
+    ''' Mirror of the up arrow: moves the node, with its children, after the next sibling and keeps
+    ''' it selected.
     ''' </summary>
     Private Sub pictDownArrow_Click(sender As Object, e As EventArgs) Handles pictDownArrow.Click
         Dim SelNode As TreeNode = treeConsol.SelectedNode
@@ -986,9 +996,11 @@ Public Class frmConsolidator
         Dim nextNodeName As String = nextNode.Text
         If nextNode.Level = 0 Then Beep() : Exit Sub
 
-        treeConsol.SelectedNode.Text = nextNodeName
-        treeConsol.SelectedNode.NextNode.Text = currNodeName
-        treeConsol.SelectedNode = treeConsol.SelectedNode.NextNode
+        Dim ParentNode As TreeNode = SelNode.Parent
+        Dim SelIndex As Integer = SelNode.Index
+        SelNode.Remove()
+        ParentNode.Nodes.Insert(SelIndex + 1, SelNode)
+        treeConsol.SelectedNode = SelNode
         SCLChangedForSave = True
     End Sub
 
@@ -1112,6 +1124,11 @@ Public Class frmConsolidator
             If .ShowDialog = DialogResult.OK Then
                 GlobDataPath = .SelectedPath + "\"
                 lblDataPath.Text = GlobDataPath
+                If optUnMappedOnly.Checked Then
+                    LoadListViewMTXFile("Un-mapped")
+                Else
+                    LoadListViewMTXFile("All")
+                End If
             End If
         End With
     End Sub
