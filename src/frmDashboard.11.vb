@@ -574,9 +574,9 @@ Partial Public Class frmDashboard
     ''' </summary>
     Private Sub cmdProjections_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdProjections.Click
         Timer2.Enabled = False
+        If GlobActProjBud <> "Proj" Then OrigAutoGraphRefresh = GlobAutoGraphRefresh
         GlobActProjBud = "Proj"
         CycleNumHistBudProj = 2
-        OrigAutoGraphRefresh = GlobAutoGraphRefresh
         GlobAutoGraphRefresh = False
         GlobAutoCalc = "AutoCalc"
         Call SetMatrixVar(hMatrixSales, "AutoCalc", GlobAutoCalc)
