@@ -285,6 +285,7 @@ Partial Public Class frmDashboard
 
             Timer2.Enabled = GlobAutoGraphRefresh
 
+            .Dispose()
         End With
     End Sub
 
@@ -292,6 +293,7 @@ Partial Public Class frmDashboard
         ' Nothing on the dashboard is refreshed after this dialog closes.
         With New frmCompanySetup
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 
