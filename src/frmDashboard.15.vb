@@ -62,7 +62,7 @@ Partial Public Class frmDashboard
 
             SaveProjLoggingFile(FMFileName, GLobLoggingProjections, "")
             Cursor.Current = Cursors.Default
-            FMChangedForSave = False
+            If AnsNum <> 0 Then FMChangedForSave = False
         End If
 
     End Sub
