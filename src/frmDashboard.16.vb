@@ -88,6 +88,7 @@ Partial Public Class frmDashboard
         AssociateLogicWithMatrix(hMatrixByCol, LogicFileName)
         ByRow = GetMatrixMetrics(hMatrixByCol, 1)
         ByCol = GetMatrixMetrics(ThisMatrixHan, 1)
+        DestroyMatrix(ThisMatrixHan)
         ' Columns are capped at 500. With 800 items in the .XL file, only 500 columns are sized
         ' and recorded in metric 2.
         If ByCol > 500 Then ByCol = 500
@@ -216,8 +217,8 @@ Partial Public Class frmDashboard
     End Sub
 
     ''' <summary>
-    ''' Pastes tab-separated clipboard text into hMatrixSales at the current selection, whatever
-    ''' view is shown, then recalculates and refreshes the grid. Each text line is a grid row and
+    ''' Pastes tab-separated clipboard text into the matrix of the current view at the current
+    ''' selection, then recalculates and refreshes the grid. Each text line is a grid row and
     ''' each tab field a column. Empty fields are written as 0 and non-numeric fields are skipped.
     ''' </summary>
     Private Sub PasteToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PasteToolStripMenuItem.Click
@@ -228,14 +229,22 @@ Partial Public Class frmDashboard
         Dim CurRow As Short, CurCol As Short
         Dim LastByColNum As Short, ByRow As Short, ByCol As Short
         Dim DoneRowMoves As Boolean, RowOffset As Short, ColOffset As Short
+        Dim hPasteMatrix As Integer
 
         Cursor.Current = Cursors.WaitCursor
         If Clipboard.GetDataObject IsNot Nothing AndAlso Clipboard.GetDataObject.GetDataPresent(DataFormats.Text) Then
 
             sText = Clipboard.GetText
-            ' Metric 2 of the sales matrix is the highest column written. ColCtr counts from the
+            If GlobViewState = "CompanyView" Then
+                hPasteMatrix = hMatrixSales
+            ElseIf GlobViewState = "ByColView" Then
+                hPasteMatrix = hMatrixByCol
+            Else
+                hPasteMatrix = hMatrixByRow
+            End If
+            ' Metric 2 of the current view's matrix is the highest column written. ColCtr counts from the
             ' focus column, so fields that would run past that limit are dropped.
-            LastByColNum = GetMatrixMetrics(hMatrixSales, 2)
+            LastByColNum = GetMatrixMetrics(hPasteMatrix, 2)
             IFMGetFocusCell(hInput, ByRow, ByCol)
             IFMGetFocusCell(-hInput, CurRow, CurCol)
             IFMGetCurSel(hInput, SelSRow, SelScol, SelERow, SelEcol)
@@ -284,7 +293,7 @@ Partial Public Class frmDashboard
                                 If Fld = "" Then Fld = "0.0"
                                 If IsNumeric(Fld) Then
                                     ret = CDbl(Fld)
-                                    PutCell(hMatrixSales, ret, hardrow, hardcol)
+                                    PutCell(hPasteMatrix, ret, hardrow, hardcol)
                                 End If
                             End If
                         End If
@@ -293,7 +302,7 @@ Partial Public Class frmDashboard
                             If Fld = "" Then Fld = "0.0"
                             If IsNumeric(Fld) Then
                                 ret = CDbl(Fld)
-                                PutCell(hMatrixSales, ret, hardrow, hardcol)
+                                PutCell(hPasteMatrix, ret, hardrow, hardcol)
                             End If
                         End If
                     End If
@@ -314,7 +323,7 @@ Partial Public Class frmDashboard
 
             Loop
             ' A single recalculation runs after all cells are written.
-            CalcMatrix(hMatrixSales)
+            CalcMatrix(hPasteMatrix)
             IFMRefreshDisplay(hInput)
 
         Else
@@ -336,7 +345,7 @@ Partial Public Class frmDashboard
     Private Function DoTheSum(ByVal hmatrixsales As Integer) As String
         Dim ThisByRow As Short, ThisByCol As Short, SRow As Short, SCol As Short, ERow As Short, ECol As Short
         Dim MatrixValue As Double, mRow As Short, mCol As Short, ByRow As Short, FocRow As Short, FocCol As Short
-        Dim RetStr As String, Tot As Double, CountThem As Short, Avg As Double
+        Dim RetStr As String, Tot As Double, CountThem As Integer, Avg As Double
 
         CountThem = 0
         Tot = 0.0
