@@ -6,18 +6,19 @@ Partial Public Class frmDashboard
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Draws a 2-pixel blue frame 2 pixels inside the clip rectangle. Right and bottom are taken as
-    ''' Width-2 and Height-2. For a clip of 0,0,200,100 the lines fall at x=2, x=198, y=2 and y=98.
+    ''' Draws a 2-pixel blue frame 2 pixels inside the box's client rectangle. Right and bottom are taken as
+    ''' Width-2 and Height-2. For a client area of 0,0,200,100 the lines fall at x=2, x=198, y=2 and y=98.
     ''' </summary>
     Private Sub gboxDataType_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles gboxDataType.Paint
         Dim formGraphics As Graphics = e.Graphics
 
-        Dim Rect As Rectangle = e.ClipRectangle
+        Dim Rect As Rectangle = gboxDataType.ClientRectangle
         Dim pen1 As New Pen(Brushes.Blue, 2)
         formGraphics.DrawLine(pen1, Rect.Left + 2, Rect.Top + 2, Rect.Left + 2, Rect.Height - 2)
         formGraphics.DrawLine(pen1, Rect.Left + 2, Rect.Top + 2, Rect.Width - 2, Rect.Top + 2)
         formGraphics.DrawLine(pen1, Rect.Width - 2, Rect.Top + 2, Rect.Width - 2, Rect.Height - 2)
         formGraphics.DrawLine(pen1, Rect.Width - 2, Rect.Height - 2, Rect.Left + 2, Rect.Height - 2)
+        pen1.Dispose()
     End Sub
 
     ''' <summary>
@@ -26,12 +27,13 @@ Partial Public Class frmDashboard
     Private Sub gboxDateRange_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles gboxDateRange.Paint
         Dim formGraphics As Graphics = e.Graphics
 
-        Dim Rect As Rectangle = e.ClipRectangle
+        Dim Rect As Rectangle = gboxDateRange.ClientRectangle
         Dim pen1 As New Pen(Brushes.Blue, 2)
         formGraphics.DrawLine(pen1, Rect.Left + 2, Rect.Top + 2, Rect.Left + 2, Rect.Height - 2)
         formGraphics.DrawLine(pen1, Rect.Left + 2, Rect.Top + 2, Rect.Width - 2, Rect.Top + 2)
         formGraphics.DrawLine(pen1, Rect.Width - 2, Rect.Top + 2, Rect.Width - 2, Rect.Height - 2)
         formGraphics.DrawLine(pen1, Rect.Width - 2, Rect.Height - 2, Rect.Left + 2, Rect.Height - 2)
+        pen1.Dispose()
     End Sub
 
     ''' <summary>
@@ -40,12 +42,13 @@ Partial Public Class frmDashboard
     Private Sub gboxColumns_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles gboxColumns.Paint
         Dim formGraphics As Graphics = e.Graphics
 
-        Dim Rect As Rectangle = e.ClipRectangle
+        Dim Rect As Rectangle = gboxColumns.ClientRectangle
         Dim pen1 As New Pen(Brushes.Blue, 2)
         formGraphics.DrawLine(pen1, Rect.Left + 2, Rect.Top + 2, Rect.Left + 2, Rect.Height - 2)
         formGraphics.DrawLine(pen1, Rect.Left + 2, Rect.Top + 2, Rect.Width - 2, Rect.Top + 2)
         formGraphics.DrawLine(pen1, Rect.Width - 2, Rect.Top + 2, Rect.Width - 2, Rect.Height - 2)
         formGraphics.DrawLine(pen1, Rect.Width - 2, Rect.Height - 2, Rect.Left + 2, Rect.Height - 2)
+        pen1.Dispose()
     End Sub
     Private Sub gboxMTX_Enter(sender As Object, e As System.EventArgs) Handles gboxMTX.Enter
 
