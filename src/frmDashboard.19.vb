@@ -220,8 +220,11 @@ Partial Public Class frmDashboard
         Dim SpeedStr As String = Format(GlobSlideShowDelay, "#.#0")
         Dim NewSlideSpeed As String = InputBox("Enter time delay in seconds", "Time Delay for Slide Show", SpeedStr)
         If NewSlideSpeed <> "" Then
-            GlobSlideShowDelay = CDbl(NewSlideSpeed)
-            Timer1.Interval = GlobSlideShowDelay * 1000
+            Dim NewDelay As Double
+            If Double.TryParse(NewSlideSpeed, NewDelay) AndAlso Math.Round(NewDelay * 1000) >= 1 Then
+                GlobSlideShowDelay = NewDelay
+                Timer1.Interval = GlobSlideShowDelay * 1000
+            End If
         End If
     End Sub
 
