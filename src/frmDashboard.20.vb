@@ -95,6 +95,7 @@ Partial Public Class frmDashboard
         ' The number of entries to gather is the temporary matrix's metric 1 after resizing. Each
         ' gathered entry becomes one row of hMatrixByCol.
         NumRowstoGather = GetMatrixMetrics(hTempConsolList, 1)
+        Call DestroyMatrix(hTempConsolList)
         'If we are being asked to gather more than 500 cols, reduce this to 500
         If NumRowstoGather > 500 Then NumRowstoGather = 500
 
