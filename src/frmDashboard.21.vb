@@ -233,8 +233,8 @@ Partial Public Class frmDashboard
 
         Dim sMsg As String
         sMsg = "Go to Previous group of Rows and Columns: Actuals, Budget, or Projections"
-        ToolTip1.SetToolTip(cmdHistBudProj, sMsg)
-        ToolTip1.Show(sMsg, cmdHistBudProj)
+        ToolTip1.SetToolTip(lblHistBudProj, sMsg)
+        ToolTip1.Show(sMsg, lblHistBudProj)
 
     End Sub
 
