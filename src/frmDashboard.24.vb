@@ -39,6 +39,7 @@ Partial Public Class frmDashboard
             dvchartanchor.Printing.PrintPaint(G, Bounds)
             Clipboard.SetImage(BMP)
         End If
+        G.Dispose()
 
 
     End Sub
