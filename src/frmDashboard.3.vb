@@ -562,7 +562,7 @@ Partial Public Class frmDashboard
 
     ''' <summary>
     ''' Resizes the list to slots 0 to GlobMaxRecentSearches and reloads it from the RecentSearches
-    ''' section of the Admin profile. When the stored count is missing or 0, every entry is blank
+    ''' section of the current user's profile. When the stored count is missing or 0, every entry is blank
     ''' but GlobNumRecentSearches is left as it was; the combos are refreshed either way.
     ''' </summary>
     Private Sub ReadRecentSearchStrings()
@@ -581,7 +581,7 @@ Partial Public Class frmDashboard
             GlobRecentSearchStr(i) = ""
         Next i
 
-        FileString = GetUserProfileFile(GlobModelName, "Admin")
+        FileString = GetUserProfileFile(GlobModelName, GlobUserName)
 
         SectionName = "RecentSearches"
         VarName = "NumRecentSearches"
