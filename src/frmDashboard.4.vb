@@ -491,9 +491,19 @@ Partial Public Class frmDashboard
 
             Dim MTXFileNameSlash As Integer = InStrRev(Str1, "\")
             Dim MTXPathFromFileName As String = Mid(Str1, 1, MTXFileNameSlash)
-            ' The archive is extracted into its own folder, and ExtractToDirectory throws an
-            ' IOException if any extracted file already exists there.
-            System.IO.Compression.ZipFile.ExtractToDirectory(MTXFileName, MTXPathFromFileName)
+            ' The archive is extracted into its own folder, replacing any files that an earlier
+            ' open already extracted there.
+            Using archive As System.IO.Compression.ZipArchive = System.IO.Compression.ZipFile.OpenRead(MTXFileName)
+                For Each entry As System.IO.Compression.ZipArchiveEntry In archive.Entries
+                    Dim EntryDest As String = Path.Combine(MTXPathFromFileName, entry.FullName)
+                    If entry.Name = "" Then
+                        Directory.CreateDirectory(EntryDest)
+                    Else
+                        Directory.CreateDirectory(Path.GetDirectoryName(EntryDest))
+                        System.IO.Compression.ZipFileExtensions.ExtractToFile(entry, EntryDest, True)
+                    End If
+                Next
+            End Using
             Dim Tempstring As String = Mid(MTXFileName, 1, Len(MTXFileName) - 4)
 
             ' After extraction the name becomes the same base with .MTX, so the archive must
