@@ -255,12 +255,20 @@ Partial Public Class frmDashboard
                                 NewName = ""
                                 hMatrixVar = EncoreFunctions.GetMatrixVar(hMatrixSales, MatVar, NewName)
                                 TempFirstCol = EncoreFunctions.GetAPIString(hMatrixVar)
-                                ' Actuals end at LastAddlYear, and unlike the Proj branch below
-                                ' they are not checked for 0.
+                                ' Actuals end at LastAddlYear, and like the Proj branch below
+                                ' they fall back to LastProjYear when it is 0.
                                 NewName = "LastAddlYear"
                                 MatVar = ""
                                 hMatrixVar = EncoreFunctions.GetMatrixVar(hMatrixSales, NewName, MatVar)
                                 TempLastCol = EncoreFunctions.GetAPIString(hMatrixVar)
+
+                                ' No additional projected column; use LastProjYear instead
+                                If TempLastCol = 0 Then
+                                    MatVar = "LastProjYear"
+                                    NewName = ""
+                                    hMatrixVar = EncoreFunctions.GetMatrixVar(hMatrixSales, MatVar, NewName)
+                                    TempLastCol = EncoreFunctions.GetAPIString(hMatrixVar)
+                                End If
                             ElseIf GlobActProjBud = "Proj" Then
                                 MatVar = "FirstHistYear"
                                 NewName = ""
