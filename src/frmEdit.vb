@@ -104,22 +104,27 @@ Public Class frmEdit
                     End While
                     CommandExample(I) = TempStr
                 End While
+                NumEntries = I
+                ReDim Preserve CommandGroup(NumEntries)
+                ReDim Preserve TempRank(NumEntries)
             End If
         End Using
         ' After the sort, equal groups sit together, so each group is added once by comparing it
         ' with the previous one. For example, groups B, A, A give All, A, B.
-        ShellSortStringArray(CommandGroup, TempRank)
+        If NumEntries > 0 Then ShellSortStringArray(CommandGroup, TempRank)
         comboPath.Items.Clear()
         comboPath.Items.Add("All")
         Dim LastPath As String
-        LastPath = CommandGroup(TempRank(1))
-        comboPath.Items.Add(LastPath)
-        For I = 2 To NumEntries
-            If CommandGroup(TempRank(I)) <> LastPath Then
-                LastPath = CommandGroup(TempRank(I))
-                comboPath.Items.Add(LastPath)
-            End If
-        Next
+        If NumEntries > 0 Then
+            LastPath = CommandGroup(TempRank(1))
+            comboPath.Items.Add(LastPath)
+            For I = 2 To NumEntries
+                If CommandGroup(TempRank(I)) <> LastPath Then
+                    LastPath = CommandGroup(TempRank(I))
+                    comboPath.Items.Add(LastPath)
+                End If
+            Next
+        End If
         ' Setting index 0 after the Clear raises SelectedIndexChanged, whose handler refills
         ' listFiles with every name and replaces the items added above.
         comboPath.SelectedIndex = 0
@@ -138,9 +143,9 @@ Public Class frmEdit
             Dim objTextStream = objFSO.GetFile(FileName)
             Dim objTr = objTextStream.openastextstream(1)
             While Not objTr.AtEndOfStream
-                ' Each line is prefixed, not suffixed, with a newline, so lines A and B become
-                ' newline A newline B and the text starts with an empty line.
-                TempStr = TempStr & vbNewLine & objTr.ReadLine
+                ' Each line is suffixed with a newline, so lines A and B become A newline B
+                ' newline.
+                TempStr = TempStr & objTr.ReadLine & vbNewLine
             End While
             objTr.close
             rtxtCodeWindow.Text = TempStr
@@ -198,6 +203,7 @@ Public Class frmEdit
     ''' inserts it at the caret when nothing is selected. A selected list item is required.
     ''' </summary>
     Public Sub DoInsert()
+        If listFiles.SelectedItem Is Nothing Then Exit Sub
         Dim FoundStr = listFiles.SelectedItem.ToString
         Dim TempInt As Int16
         TempInt = FindCommand(FoundStr)
@@ -359,15 +365,15 @@ Public Class frmEdit
                 TempPos = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + LenFind, rtxtCodeWindow.SelectionStart + rtxtCodeWindow.SelectionLength, RichTextBoxFinds.None)
             ElseIf FindStyle = "Rest" Then
                 LenFind = 1
-                TempPos = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + LenFind, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
+                TempPos = rtxtCodeWindow.Find(FindStr, Math.Min(rtxtCodeWindow.SelectionStart + LenFind, Len(rtxtCodeWindow.Text)), Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
             Else
                 LenFind = 1
-                TempPos = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + LenFind, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
-                ' Any other style searches to the end first and then wraps, searching from index 1
+                TempPos = rtxtCodeWindow.Find(FindStr, Math.Min(rtxtCodeWindow.SelectionStart + LenFind, Len(rtxtCodeWindow.Text)), Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
+                ' Any other style searches to the end first and then wraps, searching from the start
                 ' up to the caret.
                 If TempPos <= 0 Then
                     LenFind = 0
-                    TempPos = rtxtCodeWindow.Find(FindStr, 1, rtxtCodeWindow.SelectionStart, RichTextBoxFinds.None)
+                    TempPos = rtxtCodeWindow.Find(FindStr, 0, rtxtCodeWindow.SelectionStart, RichTextBoxFinds.None)
                 End If
             End If
             If TempPos < 0 Then
@@ -394,8 +400,8 @@ Public Class frmEdit
         GlobFileMenu = "Replace"
         'GlobInsertStr will be either "All","Rest, or "Selected"
         frmFindReplace.ShowDialog()
-        ' A caret away from index 0 is moved to index 1 before any mode runs.
-        If rtxtCodeWindow.SelectionStart <> 0 Then
+        ' Before a replace in All mode, a caret away from index 0 is moved to index 1.
+        If GlobDidOK And GlobInsertStr = "All" And rtxtCodeWindow.SelectionStart <> 0 Then
             rtxtCodeWindow.SelectionStart = 1
         End If
         FindStr = GlobFileMenu
@@ -420,7 +426,7 @@ Public Class frmEdit
                 While TempPos > 0
                     StartPos = rtxtCodeWindow.SelectionLength
                     EndPos = rtxtCodeWindow.SelectionStart
-                    TempPos = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + LenFind, rtxtCodeWindow.SelectionStart + rtxtCodeWindow.SelectionLength - LenFind, RichTextBoxFinds.None)
+                    TempPos = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + LenFind, rtxtCodeWindow.SelectionStart + rtxtCodeWindow.SelectionLength, RichTextBoxFinds.None)
                     If TempPos > 0 Then
                         ReplaceMade = True
                         ' After Find, SelectionStart is the 0-based match start p. Mid takes the
@@ -458,11 +464,11 @@ Public Class frmEdit
                 Exit Sub
             ElseIf FindStyle = "Rest" Then
                 ' Replace with a start past 1 returns only the text from that start on, so when
-                ' the caret is past 1 the skipped head is added back with Mid.
-                If rtxtCodeWindow.SelectionStart <= 1 Then
+                ' the caret is past 0 the skipped head is added back with Mid.
+                If rtxtCodeWindow.SelectionStart = 0 Then
                     rtxtCodeWindow.Text = Replace(TempStr, FindStr, FindinRepStr, rtxtCodeWindow.SelectionStart + LenFind, -1, CompareMethod.Text)
                 Else
-                    rtxtCodeWindow.Text = Mid(TempStr, 1, rtxtCodeWindow.SelectionStart - 1) + Replace(TempStr, FindStr, FindinRepStr, rtxtCodeWindow.SelectionStart + LenFind, -1, CompareMethod.Text)
+                    rtxtCodeWindow.Text = Mid(TempStr, 1, rtxtCodeWindow.SelectionStart) + Replace(TempStr, FindStr, FindinRepStr, rtxtCodeWindow.SelectionStart + LenFind, -1, CompareMethod.Text)
                 End If
                 'Replace all occurances in doc
                 If FindinRepStr <> "" Then TempPos = rtxtCodeWindow.Find(FindinRepStr, 1, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
@@ -476,7 +482,7 @@ Public Class frmEdit
             Else
                 'Locate section where changes are made
                 rtxtCodeWindow.SelectionStart = TempPos
-                rtxtCodeWindow.SelectionLength = Len(FindStr)
+                rtxtCodeWindow.SelectionLength = Len(FindinRepStr)
                 rtxtCodeWindow.SelectionFont = New Font(Me.rtxtCodeWindow.SelectionFont, FontStyle.Bold)
                 rtxtCodeWindow.Refresh()
                 RepChangedForSave = True
@@ -495,13 +501,13 @@ Public Class frmEdit
             TempPos = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + LenFind, rtxtCodeWindow.SelectionStart + rtxtCodeWindow.SelectionLength, RichTextBoxFinds.None)
         ElseIf FindStyle = "Rest" Then
             LenFind = 1
-            TempPos = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + LenFind, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
+            TempPos = rtxtCodeWindow.Find(FindStr, Math.Min(rtxtCodeWindow.SelectionStart + LenFind, Len(rtxtCodeWindow.Text)), Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
         Else 'All
             LenFind = 1
-            TempPos = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + LenFind, Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
+            TempPos = rtxtCodeWindow.Find(FindStr, Math.Min(rtxtCodeWindow.SelectionStart + LenFind, Len(rtxtCodeWindow.Text)), Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)
             If TempPos <= 0 Then
                 LenFind = 0
-                TempPos = rtxtCodeWindow.Find(FindStr, 1, rtxtCodeWindow.SelectionStart, RichTextBoxFinds.None)
+                TempPos = rtxtCodeWindow.Find(FindStr, 0, rtxtCodeWindow.SelectionStart, RichTextBoxFinds.None)
             End If
         End If
         If TempPos < 0 Then
@@ -530,14 +536,14 @@ Public Class frmEdit
         RepNeedToSave = RepChangedForSave
     End Function
     ''' <summary>
-    ''' Searches backwards from just before the caret to index 1, so the nearest earlier match is
+    ''' Searches backwards from just before the caret to the start, so the nearest earlier match is
     ''' selected.
     ''' </summary>
     Private Sub FindPreviousToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles FindPreviousToolStripMenuItem.Click
         Dim TempPos As Integer
         Dim LenFind As Integer = 1
         LenFind = 1
-        TempPos = rtxtCodeWindow.Find(FindStr, 1, rtxtCodeWindow.SelectionStart - LenFind, RichTextBoxFinds.Reverse)
+        TempPos = rtxtCodeWindow.Find(FindStr, 0, Math.Max(rtxtCodeWindow.SelectionStart - LenFind, 0), RichTextBoxFinds.Reverse)
         If TempPos < 0 Then
             Beep()
         Else

@@ -32,9 +32,9 @@ Public Class DialogTests
             Dim Editor As New frmEdit
             Editor.Show()
             FindReplace(Editor.ReplaceToolStripMenuItem, "Sales", "Revenue")
-            Assert.Equal(vbLf & "Print 'Revenue'" & vbLf & "Print 'Revenue total'", Editor.rtxtCodeWindow.Text.Replace(vbCr, ""))
+            Assert.Equal("Print 'Revenue'" & vbLf & "Print 'Revenue total'" & vbLf, Editor.rtxtCodeWindow.Text.Replace(vbCr, ""))
             FindReplace(Editor.ReplaceToolStripMenuItem, "Revenue", "")
-            Assert.Equal(vbLf & "Print ''" & vbLf & "Print ' total'", Editor.rtxtCodeWindow.Text.Replace(vbCr, ""))
+            Assert.Equal("Print ''" & vbLf & "Print ' total'" & vbLf, Editor.rtxtCodeWindow.Text.Replace(vbCr, ""))
             GlobInsertStr = ""
             Dim Automator As New frmAutomation
             Automator.Show()
