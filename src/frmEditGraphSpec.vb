@@ -83,8 +83,6 @@ Public Class frmEditGraphSpec
 
         If InitFirstCol <> "" Then comboFirstColName.Items.Add(InitFirstCol)
         If InitLastCol <> "" Then comboLastColName.Items.Add(InitLastCol)
-        comboFirstColName.Items.Add(InitFirstCol)
-        comboLastColName.Items.Add(InitLastCol)
 
         'Establish the boundaries of COntroller rows
         If GlobPEriodType = "Months" Then
