@@ -404,6 +404,7 @@ Public Class frmEditReportList
                 End If
             ElseIf ButtonPressed = DialogResult.No Then
                 SaveBoolean = False
+                If GlobDoingRepList = True Then NeedtoSaveRepList = False Else NeedToSaveColSetList = False
             End If
         End If
         ReturnValue = SaveBoolean
@@ -462,6 +463,7 @@ Public Class frmEditReportList
             gridRepList.Rows(currentrow).Cells(0).Value = GlobAddNewStr
             gridRepList.Rows(currentrow).Cells(1).Value = GlobInsertStr
             If GlobDoingRepList = True Then gridRepList.Rows(currentrow).Cells(2).Value = GlobColSetRequired
+            If GlobDoingRepList = True Then NeedtoSaveRepList = True Else NeedToSaveColSetList = True
         End If
     End Sub
 
