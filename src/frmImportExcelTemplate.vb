@@ -42,6 +42,7 @@ Public Class frmImportExcelTemplate
         Dim LastActualStr As String = (GetAPIString(mnum))
 
         ProjectionStr = "Only time periods AFTER " & LastActualStr & " will be loaded."
+        comboImportTimeperiod_SelectedIndexChanged(comboImportTimeperiod, EventArgs.Empty)
 
         MakeWorkSheetStuffVisible()
     End Sub
