@@ -8,9 +8,10 @@ Public Class frmInsertGraphFormatControl
 
         Me.Text = "RPK File: " & GlobInsertStr
 
-        ' Changing the spinner value raises spinMaxGraphs_ValueChanged, which also writes
-        ' GlobMaxGraphsOnPage and shows the 4-graph checkbox only for a count of 4.
+        ' Changing the spinner value raises spinMaxGraphs_ValueChanged, which shows the
+        ' 4-graph checkbox only for a count of 4.
         spinMaxGraphs.Value = GlobMaxGraphsOnPage
+        CheckDoing4QuadSpecial.Visible = (spinMaxGraphs.Value = 4)
         spinTitlePct.Value = CInt(GlobTitleMarginPCT)
         txtTitle1.Text = GlobTitle1
         txtTitle2.Text = GlobTitle2
@@ -70,8 +71,8 @@ Public Class frmInsertGraphFormatControl
 
     Private Sub spinMaxGraphs_ValueChanged(sender As Object, e As EventArgs) Handles spinMaxGraphs.ValueChanged
 
-        GlobMaxGraphsOnPage = spinMaxGraphs.Value
-        If GlobMaxGraphsOnPage <> 4 Then
+        Dim newMaxGraphs As Integer = CInt(spinMaxGraphs.Value)
+        If newMaxGraphs <> 4 Then
             CheckDoing4QuadSpecial.Visible = False
 
         Else
