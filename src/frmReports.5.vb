@@ -3,6 +3,9 @@ Option Compare Text
 Partial Public Class frmReports
     Inherits System.Windows.Forms.Form
 
+    ' Key number of each ByCol column set, in list order.
+    Private ByColColSetKeys As New System.Collections.Generic.List(Of Integer)
+
     ''' <summary>
     ''' Fills the column set list for the given mode. Normal and ByRow read the Colsets section of
     ''' the SMD file chosen for ColSets; ByCol reads the Consol-Colsets section of the control file
@@ -19,6 +22,7 @@ Partial Public Class frmReports
         Dim ControlFileName As String
         Dim Result As String
         ControlFileName = GetControlFileName(GlobModelName)
+        ByColColSetKeys.Clear()
         listColSet.Items.Clear()
         ' Option Compare Text makes these mode comparisons case-insensitive, so "normal" matches
         ' "Normal".
@@ -36,7 +40,9 @@ Partial Public Class frmReports
             Next i
             ' After Clear the index is -1, so setting it to 0 raises
             ' listColSet_SelectedIndexChanged, which fills txtColSetFile for the first entry.
-            listColSet.SelectedIndex = 0
+            If listColSet.Items.Count > 0 Then
+                listColSet.SelectedIndex = 0
+            End If
         ElseIf ReportMode = "ByCol" Then
             SMDFileToUse = ControlFileName
             Section = "Consol-Colsets"
@@ -53,12 +59,16 @@ Partial Public Class frmReports
                     Result = ReadINIString(Section, "SelectedTmePeriod" & Format(i, ""), SMDFileToUse, Ikeynum)
                     If Result = "Yes" Then
                         listColSet.Items.Add(Item)
+                        ByColColSetKeys.Add(i)
                     End If
                 Else
                     listColSet.Items.Add(Item)
+                    ByColColSetKeys.Add(i)
                 End If
             Next i
-            listColSet.SelectedIndex = 0
+            If listColSet.Items.Count > 0 Then
+                listColSet.SelectedIndex = 0
+            End If
         End If
     End Sub
 
@@ -233,7 +243,8 @@ Partial Public Class frmReports
     ''' <summary>
     ''' Looks up the file for the selected column set and shows it in txtColSetFile. Normal and
     ''' ByRow use the ColSets section of the ColSets SMD file; ByCol uses Consol-ColSets in the
-    ''' control file; any other mode leaves the box empty. Index 0 maps to key ColSet1.
+    ''' control file; any other mode leaves the box empty. In Normal and ByRow, index 0 maps to key
+    ''' ColSet1; ByCol uses the key number recorded when the list was filled.
     ''' </summary>
     Private Sub listColSet_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles listColSet.SelectedIndexChanged
         Dim ColumnSetFileName As String
@@ -256,6 +267,9 @@ Partial Public Class frmReports
         ElseIf ReportMode = "ByCol" Then
             SMDFileToUse = ControlFileName
             Section = "Consol-ColSets"
+            If listColSet.SelectedIndex >= 0 AndAlso listColSet.SelectedIndex < ByColColSetKeys.Count Then
+                SelectedColSetNum = ByColColSetKeys(listColSet.SelectedIndex)
+            End If
             ColumnSetFileName = ReadINIString(Section, "ColSet" & Format(SelectedColSetNum, ""), SMDFileToUse, Ikeynum)
 
         End If
