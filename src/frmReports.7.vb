@@ -539,7 +539,7 @@ Partial Public Class frmReports
 			If (ReportTypeStr <> "Graph") Then
 
 				' GetReportQueueItem fills the ByRef arguments from the queue. When it returns
-				' False, control jumps to the end of the method, past the save and cleanup steps.
+				' False, Excel is closed without saving and control jumps to the end of the method.
 				If GetReportQueueItem(GlobQueueRepNum, TempFirstMonth, GlobComparisonGroup, FocusCol, GlobConsolListFileName, GlobByRowDecimals, ByRowAfterChar, GlobColumnsPerPage, GlobByColWidth, ExpandHierStr, GlobReportPackageFile, GlobColSetFile, GlobColSet, NumMonthsLevel, TempLastMonth, UsedFirstMonth, TempHiddenNodes, RetNumHidden, LevelStr, FirstLevel, LastLevel, SolveFor, ReportTypeStr, TempFirstLevel) Then
 
 					GlobQueueRepNum += 1
@@ -598,6 +598,12 @@ TestForMoreCCLoopToPrint:	' Check for multiple columns
 						End If
 					Loop
 				Else
+					XLSRepFile.DisplayAlerts = False
+					XLSRepFile.Workbooks.Close()
+					XLSRepFile.Application.Quit()
+					XLSRepFile = Nothing
+					DoingPrintToExcel = False
+					Me.Cursor = Cursors.Default
 					GoTo GetNextReport
 				End If
 			End If
