@@ -413,6 +413,7 @@ Partial Public Class frmReports
                     GlobInsType = GlobAddNewStr
                     ColPick = 1
                     gridReportPackage.Rows(RowPick).Cells(ColPick).Value = "Table of Contents"
+                    NeedToSaveRPK = True
 
                 ' Splices a whole saved package in at the current row. The number of entries comes
                 ' from NumReports in section RepPack1 of that package file, and a missing value
@@ -431,7 +432,9 @@ Partial Public Class frmReports
                     If RowPick = 0 Then
                         RowPick = 1
                     End If
-                    gridReportPackage.Rows.Insert(RowPick, NumReports)
+                    If NumReports > 0 Then
+                        gridReportPackage.Rows.Insert(RowPick, NumReports)
+                    End If
                     InsertRowRPKArray(RowPick, NumReports)
 
                     GetRPKFile(MyInsFilePath, 0, 0)
