@@ -1003,10 +1003,15 @@ Partial Public Class frmReports
         End If
 
         If FileExists(fileloc) Then
-            ' Image.FromFile keeps the file open while the image is in use, so the file stays
-            ' locked while the grid shows it.
-            Dim imagetoago = Image.FromFile(fileloc)
+            ' Image.FromFile keeps the file open while the image is in use, so a copy is shown
+            ' and the loaded image is closed at once, leaving the file unlocked.
+            Dim oldImage = TryCast(gridReportPackage.Rows(MasterGridRow).Cells(0).Value, Image)
+            Dim imagetoago As Image
+            Using loadedImage = Image.FromFile(fileloc)
+                imagetoago = New Bitmap(loadedImage)
+            End Using
             gridReportPackage.Rows(MasterGridRow).Cells(0).Value = imagetoago
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         End If
 
     End Sub
