@@ -134,7 +134,7 @@ Partial Class frmRollOver
         Me.gboxRollOverDays.Margin = New System.Windows.Forms.Padding(1)
         Me.gboxRollOverDays.Name = "gboxRollOverDays"
         Me.gboxRollOverDays.Padding = New System.Windows.Forms.Padding(1)
-        Me.gboxRollOverDays.Size = New System.Drawing.Size(545, 124)
+        Me.gboxRollOverDays.Size = New System.Drawing.Size(545, 154)
         Me.gboxRollOverDays.TabIndex = 2
         Me.gboxRollOverDays.TabStop = False
         Me.gboxRollOverDays.Text = "Rollover for Daily Model"
@@ -189,7 +189,7 @@ Partial Class frmRollOver
         Me.gboxArchiveInfo.Controls.Add(Me.lblArchiveFile)
         Me.gboxArchiveInfo.Controls.Add(Me.lblArchiveFolder)
         Me.gboxArchiveInfo.Font = New System.Drawing.Font("Calibri", 10.8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.gboxArchiveInfo.Location = New System.Drawing.Point(28, 312)
+        Me.gboxArchiveInfo.Location = New System.Drawing.Point(28, 329)
         Me.gboxArchiveInfo.Margin = New System.Windows.Forms.Padding(1)
         Me.gboxArchiveInfo.Name = "gboxArchiveInfo"
         Me.gboxArchiveInfo.Padding = New System.Windows.Forms.Padding(1)
