@@ -135,7 +135,7 @@ Public Class frmRollOver
                 Else
                     DoSetLastActMonth(strMonth, "")
                 End If
-                GlobCurrFiscalYear = NewFiscalYear
+                If GlobModelType <> ModType.Daily Then GlobCurrFiscalYear = NewFiscalYear
                 Call DoSaveMatrixBatch(CurrFileName, "")
                 GlobCurrFiscalYear = OriginalFY
             End If
