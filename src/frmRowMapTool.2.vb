@@ -192,6 +192,7 @@ Partial Public Class frmRowMapTool
             End If
 
             oExcel = CreateObject("Excel.Application")
+            Try
             oBooks = oExcel.Workbooks
             oBook = oBooks.Open(FileName)
 
@@ -212,7 +213,7 @@ Partial Public Class frmRowMapTool
                 Else
                     RowName = oSheet.Cells(1, i)
                 End If
-                If IsError(RowName) Then
+                If oExcel.WorksheetFunction.IsError(RowName) Then
                     RowNameFromXLS = ""
                 Else
                     RowNameFromXLS = RowName.Value
@@ -232,11 +233,13 @@ Partial Public Class frmRowMapTool
                 i = i + 1
             End While
 
+            Finally
             ' Turning alerts off lets the workbooks close without a save prompt before Excel
             ' quits.
             oExcel.DisplayAlerts = False
             oExcel.Workbooks.Close()
             oExcel.Application.Quit()
+            End Try
             oExcel = Nothing
 
             NumRowNames = listQBRowNames.Items.Count
