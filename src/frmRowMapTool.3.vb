@@ -46,6 +46,7 @@ Partial Public Class frmRowMapTool
                         ' Excel is late-bound through COM, so the workbook calls below are
                         ' resolved at run time.
                         ExcelApp = CreateObject("Excel.Application")
+                        Try
                         ExcelApp.Workbooks.Open(FileName)
                         ExtractionStart = 0
                         ' Data starts on the row after the headers, so with two header lines the
@@ -70,7 +71,7 @@ Partial Public Class frmRowMapTool
                                     GLAcct = ExcelApp.ActiveSheet.Cells(LineNum, ColumnWithGLAcct)
                                 End If
                                 If ColumnWithGLDesc = 0 Then
-                                    GLDesc.Value = ""
+                                    GLDesc = Nothing
                                 Else
                                     GLDesc = ExcelApp.ActiveSheet.Cells(LineNum, ColumnWithGLDesc)
                                 End If
@@ -81,7 +82,7 @@ Partial Public Class frmRowMapTool
                                     GLAcct = ExcelApp.Worksheets(WS).Cells(LineNum, ColumnWithGLAcct)
                                 End If
                                 If ColumnWithGLDesc = 0 Then
-                                    GLDesc.Value = ""
+                                    GLDesc = Nothing
                                 Else
                                     GLDesc = ExcelApp.Worksheets(WS).Cells(LineNum, ColumnWithGLDesc)
                                 End If
@@ -94,7 +95,7 @@ Partial Public Class frmRowMapTool
                             Else
                                 IntCptn = GLAcct.Value
                             End If
-                            If IsError(GLDesc) = True Then
+                            If GLDesc Is Nothing OrElse IsError(GLDesc) = True Then
                                 IntName = ""
                             Else
                                 IntName = GLDesc.Value
@@ -133,6 +134,7 @@ Partial Public Class frmRowMapTool
                             End If
                             LineNum = LineNum + 1
                         Loop
+                        Finally
 
                         ' DisplayAlerts is turned off so that closing the workbooks does not
                         ' prompt to save before Excel quits.
@@ -142,6 +144,7 @@ Partial Public Class frmRowMapTool
                             .Application.Quit()
                         End With
                         ExcelApp = Nothing
+                        End Try
                     Else
                         Exit Sub
                     End If
