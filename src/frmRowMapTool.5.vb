@@ -100,10 +100,9 @@ Partial Public Class frmRowMapTool
 
                         If AlreadyAdded = False Then
                             MappedTo = SelectNode.Text
-                            ' FindString returns the first item whose text starts with RowName,
-                            ' ignoring case, so its position decides the P&L / balance-sheet side
-                            ' used below.
-                            GlIdxLast = listQBRowNames.FindString(RowName)
+                            ' The selected row's own list position decides the P&L / balance-sheet
+                            ' side used below.
+                            GlIdxLast = CShort(iRowNum)
 
                             'find mapped to row type
                             If GlobImportType = "DailyStats" Then
@@ -250,9 +249,10 @@ Partial Public Class frmRowMapTool
 
                 'NOW FIND GL INDEX
                 LastGLIdx = 0
-                ' For IDF and model-to-model imports no lookup is done here and GlIdx keeps its
-                ' earlier value.
+                ' For IDF and model-to-model imports the spreadsheet lookup is used, with no
+                ' second search.
                 If GlobDoingIDF Or GlobDoingModelToModel Then
+                    GlIdx = GetArrayIndexXLS(RowName)
                 Else
                     GlIdx = GetArrayIndex(RowName, Start)
                     ' Searches again from just past the first hit so a second row with the same
