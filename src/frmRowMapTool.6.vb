@@ -137,14 +137,14 @@ Partial Public Class frmRowMapTool
             GLobImportType = "MAS90"
             BRunQB = False
             StartMonth = 0
-            AWorkStr1 = comboMonthYear.SelectedText
+            AWorkStr1 = comboMonthYear.Text
             RowTextColumn = 1 : BSTextColumn = 2 : PLTextColumn = 3
             YearRow = 1
         ElseIf optSage.Checked Then
             GLobImportType = "SAGE"
             StartMonth = 0
             RowTextColumn = 1 : BSTextColumn = 2 : PLTextColumn = 3
-            AWorkStr1 = comboMonthYear.SelectedText
+            AWorkStr1 = comboMonthYear.Text
             YearRow = 1
         ElseIf optDailyStats.Checked Then
             GLobImportType = "DailyStats"
@@ -370,10 +370,9 @@ Partial Public Class frmRowMapTool
                         If MapF = False Then
                             'RowName has not been mapped to another row so we can now map it.
                             ThisNodeText = targetNode.Text
-                            ' FindString returns the 0-based index of the first item whose text
-                            ' begins with RowName, ignoring case. LineId + 1 is the position
-                            ' compared with BSStart.
-                            LineId = listQBRowNames.FindString(RowName)
+                            ' LineId is the 0-based index of this selected line in the list.
+                            ' LineId + 1 is the position compared with BSStart.
+                            LineId = RowNx
                             ' Get the BS Start = 1st BS row always has a # in col A
                             If GLobImportType = "DailyStats" Then
                                 LineNx = 1
