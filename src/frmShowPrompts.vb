@@ -70,12 +70,12 @@ Public Class frmShowPrompts
             Dim FBD As New FolderBrowserDialog
             FBD.Description = lblFieldName(rItem).Text
             FBD.SelectedPath = PathNameOnly
-            ' The dialog's result is not checked, so the field receives whatever SelectedPath
-            ' holds after the dialog closes.
-            FBD.ShowDialog()
-            Me.txtFieldVal(rItem).Text = FBD.SelectedPath
+            ' The field receives SelectedPath only when the dialog is closed with OK.
+            If FBD.ShowDialog() = DialogResult.OK Then
+                Me.txtFieldVal(rItem).Text = FBD.SelectedPath
 
-            PathSelected = FBD.SelectedPath
+                PathSelected = FBD.SelectedPath
+            End If
         ElseIf PromptType = "ColN" Then
             ' The child dialogs get their data through globals: GlobFileMenu carries the caption
             ' and GlobInsertStr carries the current value in and the chosen value out. The value
@@ -201,6 +201,8 @@ Public Class frmShowPrompts
         End If
 
 FuncExit:
+        ' A child dialog's result must not count as acceptance of this form.
+        GlobDidOK = 0
 
     End Sub
 
