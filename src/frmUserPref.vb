@@ -256,6 +256,24 @@ Public Class frmUserPref
             Result = MessageBox.Show("User Preferences have been changed.  Save changes?", "Need to Save User Preferences", MessageBoxButtons.YesNoCancel)
             If (Result = System.Windows.Forms.DialogResult.Yes) Then
                 ' Click Yes button
+                GlobDataPath = txtDataPath.Text
+                GlobImportPath = txtImportPath.Text
+                GlobArchivePath = txtArchivePath.Text
+                GlobUserPath = txtUserPath.Text
+                GlobConsolListFileName = txtDefaultConsolidationList.Text
+                GlobAlmaLogoFileName = txtDefaultLogoFileforAlmaMater.Text
+                GlobProjLoggingPath = txtLoggingFolder.Text
+                CSVSeparator = txtCSVSeparator.Text
+                GLobLoggingProjections = If(ChkLogProjections.Checked, "Yes", "No")
+                GlobShowFootBall = If(CheckEnableTwoMinuteDrill.Checked, "Yes", "No")
+                GlobUseTeamLogo = If(checkUseTeamLogo.Checked, "Yes", "No")
+                GlobUserActInpFile = txtActualsInpFile.Text
+                GlobUserBudInpFile = txtBudgetInpFile.Text
+                GlobUserProjInpFile = txtProjectionsInpFile.Text
+                GlobAutoGraphRefresh = CheckAutoGraphRefresh.Checked
+                GlobAutoCalc = If(GlobAutoGraphRefresh, "Protected", "AutoCalc")
+                SetMatrixVar(hMatrixSales, "AutoCalc", GlobAutoCalc)
+                GlobBudgetGrText = txtBudgetText.Text
                 WriteUserPreferences(GlobUserName)
                 UserPrefChangedForSave = False
             ElseIf (Result = System.Windows.Forms.DialogResult.Cancel) Then
