@@ -66,16 +66,16 @@ Public Class frmUserPreferences
     End Sub
 
     ''' <summary>
-    ''' Same picker pattern, seeded from GlobAlmaLogoFileName.
+    ''' File picker opening at the desktop, seeded from GlobAlmaLogoFileName.
     ''' </summary>
     Private Sub cmdBrowseDefaultLogoFileforAlmaMater_Click(sender As Object, e As EventArgs) Handles cmdBrowseDefaultLogoFileforAlmaMater.Click
-        Dim logofolder As New FolderBrowserDialog()
+        Dim logofolder As New OpenFileDialog()
 
-        logofolder.RootFolder = Environment.SpecialFolder.Desktop
-        logofolder.SelectedPath = GlobAlmaLogoFileName
+        logofolder.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+        logofolder.FileName = GlobAlmaLogoFileName
         If logofolder.ShowDialog() = DialogResult.OK Then
 
-            txtDefaultLogoFileforAlmaMater.Text = logofolder.SelectedPath
+            txtDefaultLogoFileforAlmaMater.Text = logofolder.FileName
 
         End If
     End Sub
@@ -104,7 +104,7 @@ Public Class frmUserPreferences
         GlobArchivePath = txtArchivePath.Text
         GlobUserPath = txtUserPath.Text
         GlobAlmaLogoFileName = txtDefaultLogoFileforAlmaMater.Text
-        CSVSeparator = txtCSVSeparator.Text
+        If txtCSVSeparator.Text = "," Or txtCSVSeparator.Text = ";" Or txtCSVSeparator.Text = "" Then CSVSeparator = txtCSVSeparator.Text
         Me.Close()
 
     End Sub
@@ -115,7 +115,7 @@ Public Class frmUserPreferences
         GlobArchivePath = txtArchivePath.Text
         GlobUserPath = txtUserPath.Text
         GlobAlmaLogoFileName = txtDefaultLogoFileforAlmaMater.Text
-        CSVSeparator = txtCSVSeparator.Text
+        If txtCSVSeparator.Text = "," Or txtCSVSeparator.Text = ";" Or txtCSVSeparator.Text = "" Then CSVSeparator = txtCSVSeparator.Text
         Me.Close()
 
     End Sub
