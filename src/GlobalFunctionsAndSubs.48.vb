@@ -250,7 +250,7 @@ Partial Module GlobalFunctionsAndSubs
 						RowNumStr = EncoreFunctions.GetAPIString(Var)
 						' Each cell becomes "header",column name,value. The column name here is
 						' the raw matrix name, not the M/d/yyyy form used in the date table.
-						ColStr2 = """" + CurRowHeader + """," + RowNumStr + "," + Format(CellValue, "###0.####")
+						ColStr2 = """" + CurRowHeader + """," + RowNumStr + "," + CellValue.ToString("###0.####", Globalization.CultureInfo.InvariantCulture)
 						TheCSVFile.WriteLine(ColStr2)
 					Next
 				End If
@@ -337,7 +337,7 @@ Partial Module GlobalFunctionsAndSubs
 
 				For ColIndex = FirstCol To LastCol
 					EncoreFunctions.GetCell(hMatrixSales, Var, RowNumber, ColIndex)
-					RowStr = RowStr + "," + Format(Var, "###0.####")
+					RowStr = RowStr + "," + Var.ToString("###0.####", Globalization.CultureInfo.InvariantCulture)
 				Next
 				TheXLSStr = TheXLSStr + vbCrLf + RowStr
 			End If
