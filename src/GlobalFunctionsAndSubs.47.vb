@@ -372,7 +372,7 @@ Partial Module GlobalFunctionsAndSubs
 
                             ' "###0.####" gives at most four decimals and no thousands separator,
                             ' so 1234.56789 is written as 1234.5679 and stays a single CSV field.
-                            GenStr = GenStr & "," & Format(dblValue, "###0.####")
+                            GenStr = GenStr & "," & dblValue.ToString("###0.####", Globalization.CultureInfo.InvariantCulture)
 
                             CSVCols.WriteLine(GenStr)
 
@@ -393,7 +393,7 @@ Partial Module GlobalFunctionsAndSubs
                         If MtrxRow > 0 Then
                             GetCell(hMatrixSales, dblValue, MtrxRow, MtrxCol)
 
-                            OutputStr = OutputStr & "," & Format(dblValue, "###0.####")
+                            OutputStr = OutputStr & "," & dblValue.ToString("###0.####", Globalization.CultureInfo.InvariantCulture)
                         End If
 
                     Next
@@ -499,7 +499,7 @@ Partial Module GlobalFunctionsAndSubs
                                 ColName = GetAPIString(GetRowName(hMatrixSales, MtrxRow, 1))
                                 GenStr = OutputStr & ",""" & ColName & """"
                                 GetCell(hMatrixSales, dblValue, MtrxRow, MtrxCol)
-                                GenStr = GenStr & "," & Format(dblValue, "###0.####")
+                                GenStr = GenStr & "," & dblValue.ToString("###0.####", Globalization.CultureInfo.InvariantCulture)
                                 CSVCols.WriteLine(GenStr)
                             End If
                         Next
@@ -515,7 +515,7 @@ Partial Module GlobalFunctionsAndSubs
                             Call IFMGetCellAddress(hInputSales, RowLoop, 1, MtrxRow, MtrxCol2)
                             If MtrxRow > 0 Then
                                 GetCell(hMatrixSales, dblValue, MtrxRow, MtrxCol)
-                                OutputStr = OutputStr & "," & Format(dblValue, "###0.####")
+                                OutputStr = OutputStr & "," & dblValue.ToString("###0.####", Globalization.CultureInfo.InvariantCulture)
                             End If
                         Next
 
@@ -605,14 +605,14 @@ Partial Module GlobalFunctionsAndSubs
             For ColLoop = FirstCol To LastCol
                 GetCell(hMatrixSales, DblValue, RowLoop, ColLoop)
 
-                ColHeading = ColHeading & "," & Format(DblValue, "###0.####")
+                ColHeading = ColHeading & "," & DblValue.ToString("###0.####", Globalization.CultureInfo.InvariantCulture)
             Next
 
             If FirstCol2 > 0 Then
                 For ColLoop = FirstCol2 To LastCol2
                     GetCell(hMatrixSales, DblValue, RowLoop, ColLoop)
 
-                    ColHeading = ColHeading & "," & Format(DblValue, "###0.####")
+                    ColHeading = ColHeading & "," & DblValue.ToString("###0.####", Globalization.CultureInfo.InvariantCulture)
                 Next
             End If
 
@@ -620,7 +620,7 @@ Partial Module GlobalFunctionsAndSubs
                 For ColLoop = FirstCol3 To LastCol3
                     GetCell(hMatrixSales, DblValue, RowLoop, ColLoop)
 
-                    ColHeading = ColHeading & "," & Format(DblValue, "###0.####")
+                    ColHeading = ColHeading & "," & DblValue.ToString("###0.####", Globalization.CultureInfo.InvariantCulture)
                 Next
             End If
 
@@ -628,7 +628,7 @@ Partial Module GlobalFunctionsAndSubs
                 For ColLoop = FirstCol4 To LastCol4
                     GetCell(hMatrixSales, DblValue, RowLoop, ColLoop)
 
-                    ColHeading = ColHeading & "," & Format(DblValue, "###0.####")
+                    ColHeading = ColHeading & "," & DblValue.ToString("###0.####", Globalization.CultureInfo.InvariantCulture)
                 Next
             End If
 
