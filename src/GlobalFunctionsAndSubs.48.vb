@@ -100,10 +100,11 @@ Partial Module GlobalFunctionsAndSubs
 			CYActMon = TheVarStr
 		End If
 
-		' The file name must contain a dot, because the companion names are built from everything
-		' before the last one. For example, "C:\out\sales.csv" gives "C:\out\sales-DateTable.CSV"
+		' The companion names are built from everything before the last dot, or from the whole
+		' name when it has none. For example, "C:\out\sales.csv" gives "C:\out\sales-DateTable.CSV"
 		' and "C:\out\sales-RowTable.CSV".
 		CRHCode = InStrRev(XLSFileName, ".")
+		If CRHCode = 0 Then CRHCode = Len(XLSFileName) + 1
 
 		ColTableFN = Mid(XLSFileName, 1, CRHCode - 1) + "-DateTable.CSV"
 		RowTableFN = Mid(XLSFileName, 1, CRHCode - 1) + "-RowTable.CSV"
