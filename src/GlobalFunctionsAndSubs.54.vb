@@ -16,7 +16,7 @@ Partial Module GlobalFunctionsAndSubs
         Dim iniModelSubDir As String
         Dim n As Integer
         iniModelSubDir = ReadINIString(ModelName, "SubDir", iniFile, n)
-        If iniModelSubDir = "" Then iniModelSubDir = GlobModelName
+        If iniModelSubDir = "" Then iniModelSubDir = ModelName
 
         FileName = GetControlFileName(ModelName)
 
@@ -53,7 +53,7 @@ Partial Module GlobalFunctionsAndSubs
         Dim iniModelSubDir As String
         Dim n As Integer
         iniModelSubDir = ReadINIString(ModelName, "SubDir", iniFile, n)
-        If iniModelSubDir = "" Then iniModelSubDir = GlobModelName
+        If iniModelSubDir = "" Then iniModelSubDir = ModelName
 
         Dim FileName As String = GetControlFileName(ModelName)
 
