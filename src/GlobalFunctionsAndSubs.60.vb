@@ -357,15 +357,15 @@ Partial Module GlobalFunctionsAndSubs
 
             StoreLogicFileName = AppPath & "\models.ini"
             ' The subdirectory comes from the model's section in models.ini and falls back to the
-            ' global model name when blank.
+            ' model name when blank.
             theSubDir = ReadINIString(ModelName, "SubDir", StoreLogicFileName, 0)
-            If theSubDir = "" Then theSubDir = GlobModelName
+            If theSubDir = "" Then theSubDir = ModelName
             ControlFileName = GetControlFileName(ModelName)
             ' The store logic file name is read from the "Overall" section of the model's control
             ' file and defaults to "Stores.XL".
             storelogic = ReadINIString("Overall", "StoreLogic", ControlFileName, 0)
             If storelogic = "" Then storelogic = "Stores.XL"
-            ' This branch is reached only when both the ini entry and GlobModelName are empty,
+            ' This branch is reached only when both the ini entry and ModelName are empty,
             ' putting the file directly under AppPath.
             If theSubDir = "" Then
                 GetStoreLogicFileName = AppPath & "\" & storelogic
