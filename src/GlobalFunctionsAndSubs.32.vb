@@ -596,9 +596,8 @@ Partial Module GlobalFunctionsAndSubs
         End If
 
         ' The fallback reads ReportLogo and, if that is empty, ModelLogo from the control file. It
-        ' resolves paths the same way as GetModelLogoFileName, but an empty SubDir defaults to
-        ' GlobModelName rather than ModelName. This result is returned without any existence
-        ' check.
+        ' resolves paths the same way as GetModelLogoFileName, an empty SubDir defaulting to
+        ' ModelName. This result is returned without any existence check.
         If ModelName <> "" Then
 
             '... First get the Model Subdir, then read the Model Control File
@@ -608,7 +607,7 @@ Partial Module GlobalFunctionsAndSubs
             SectionString = ModelName
             SubDir = ReadINIString(SectionString, "SubDir", FileString, ErrCode)
             If SubDir = "" Then
-                SubDir = GlobModelName
+                SubDir = ModelName
             End If
 
             ControlFileName = GetControlFileName(ModelName)
