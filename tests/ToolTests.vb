@@ -231,6 +231,23 @@ Public Class ToolTests
         End Try
     End Sub
     <Fact>
+    Public Sub ConsolidationAveragesDivideByTheChildrenFound()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim Folder As String = NewTempFolder()
+        MakeCompanies(Folder, 1, 3)
+        Dim Scl As String = Path.Combine(Folder, "Avg.SCL")
+        File.WriteAllText(Scl, "[Level1]" & vbLf & "Parent1=Avg.CON.MTX" & vbLf & "NumParents=1" & vbLf & "[Avg.CON.MTX]" & vbLf & "NumChildren=3" & vbLf &
+                          "ChildName1=Comp1.MTX" & vbLf & "ChildName2=Comp3.MTX" & vbLf & "ChildName3=Comp5.MTX" & vbLf)
+        Try
+            Assert.Equal(2S, DoConsolidateSCLFile(Scl, Folder & "\", "Both", 0, 0, "All", 0, "", ""))
+            Dim A As Double = CellOf(Path.Combine(Folder, "Comp1.MTX"), 2, 5)
+            Assert.Equal(2 * A, CellOf(Path.Combine(Folder, "Avg.AVG.MTX"), 2, 5))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ConsolidationSettingsAveragesAddAnAverageNodeBesideTheSum()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Dim Folder As String = NewTempFolder()
