@@ -101,6 +101,36 @@ Public Class ToolTests
         End Try
     End Sub
     <Fact>
+    Public Sub CloneWithTwoProjectedYearsDatesTheBudgetMonthsFromTheCurrentYear()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim NewModel As String = "Clone" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim ModelsIni As String = File.ReadAllText(Path.Combine(ProgramPath, "models.ini"))
+        Dim Blank As String = Path.Combine(ProgramPath, NewModel, "Data", "Blank-" & NewModel & ".MTX")
+        Dim Timer As Timer = CloseMessageBoxes()
+        Try
+            WhenShown(Of frmCloneModel)(Sub(f)
+                                            f.comboModelToCopy.Text = "Sample"
+                                            f.txtNewModelName.Text = NewModel
+                                            f.comboProjMonths.Text = "24"
+                                            f.comboAddlYears.Text = "1"
+                                            f.cmdCreate.PerformClick()
+                                            f.Close()
+                                        End Sub)
+            WindowsApplication1.My.MyProject.Forms.frmCloneModel.ShowDialog()
+            ' 24 history, 12 current and 24 projected months: budget column 61 takes the end date
+            ' of column 25, the first current-year month; the one additional year gets one line.
+            Dim Logic() As String = File.ReadAllLines(Path.Combine(ProgramPath, NewModel, NewModel & ".LOG"))
+            Assert.Contains("'End Date of Column' = 'End Date of Column' Lag 36 For_Budget_Months", Logic)
+            Assert.Single(Logic.Where(Function(l) l.Contains("PlusMonths 12.0 For c")))
+        Finally
+            Timer.Stop()
+            WindowsApplication1.My.MyProject.Forms.frmCloneModel = Nothing
+            CloseDashboard()
+            RemoveNewModel(NewModel, ModelsIni, Blank)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CleaveMakesANewModelFromTheRowsOfTheListedTabs()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Dim NewModel As String = "Cleave" & Guid.NewGuid().ToString("N").Substring(0, 6)
