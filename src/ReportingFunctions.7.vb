@@ -175,6 +175,7 @@ done:
                         End If
                         pp = -1
                         ActColNum = 0 ' if we are doing fields or notes .... used fixed spaces, not proportional ones
+                        cn = 0
                     End If
                     ' Colouring is applied only in this rafter loop, not to the columns after the
                     ' name.
