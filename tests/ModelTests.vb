@@ -189,9 +189,19 @@ Public Class ModelTests
             CloseDashboard()
             GlobBudgetGrText = "Budget"
             GlobShowFootBall = "No"
-            ShowDashboard()
+            Dashboard = ShowDashboard()
             Assert.Equal("Plan", GlobBudgetGrText)
             Assert.Equal("Yes", GlobShowFootBall)
+            ' Closing with Cancel and answering Yes to the save question keeps the edits too.
+            WhenShown(Of frmUserPref)(Sub(f)
+                                          f.txtBudgetText.Text = "Forecast"
+                                          f.CheckEnableTwoMinuteDrill.Checked = False
+                                          AnswerDialog("Yes", "", "MessageBoxForm")
+                                          f.cmdCancel.PerformClick()
+                                      End Sub)
+            Dashboard.UserSettingsToolStripMenuItem.PerformClick()
+            Assert.Equal({"Forecast", "No"}, {GlobBudgetGrText, GlobShowFootBall})
+            Assert.Equal("No", ReadINIString("Overall", "ShowFootBall", Profile, 0))
         Finally
             CloseDashboard()
             File.WriteAllBytes(Profile, Shipped)

@@ -110,6 +110,9 @@ Public Class ReportsTests
                                                   End Sub)
                             GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Reports.listReports, {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
                             Assert.EndsWith(vbCrLf & """Net Income""" & vbCrLf & """Rent""" & vbCrLf, DoRepSpecsFile(Spec, 0))
+                            ' A last line of one character is read too, and the read position moves past the end.
+                            Assert.Equal("5", GetLineFromRepString("""Rent""" & vbCrLf & "5", 9))
+                            Assert.Equal(10L, GlobStartPoint)
                         End Sub)
         Finally
             File.WriteAllText(Spec, Saved)
