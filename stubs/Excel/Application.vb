@@ -48,9 +48,19 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
+        Public ReadOnly Property WorksheetFunction As New WorksheetFunction
+
         Public Sub Quit()
             Workbooks.Close()
         End Sub
+    End Class
+
+    ' Excel's worksheet functions, those the program calls.
+    Public Class WorksheetFunction
+        ' True when the cell holds an error value such as #N/A or #DIV/0!.
+        Public Function IsError(Arg As Object) As Boolean
+            Return TypeOf Arg Is Range AndAlso DirectCast(Arg, Range).Cell.Value.IsError
+        End Function
     End Class
 
     Public Class Workbooks
