@@ -90,12 +90,12 @@ Partial Public Class frmRowMapTool
                             Dim IntCptn As String
                             Dim IntName As String
 
-                            If GLAcct Is Nothing OrElse IsError(GLAcct) = True Then
+                            If GLAcct Is Nothing OrElse ExcelApp.WorksheetFunction.IsError(GLAcct) = True Then
                                 IntCptn = ""
                             Else
                                 IntCptn = GLAcct.Value
                             End If
-                            If GLDesc Is Nothing OrElse IsError(GLDesc) = True Then
+                            If GLDesc Is Nothing OrElse ExcelApp.WorksheetFunction.IsError(GLDesc) = True Then
                                 IntName = ""
                             Else
                                 IntName = GLDesc.Value
