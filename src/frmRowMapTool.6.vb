@@ -478,14 +478,14 @@ Partial Public Class frmRowMapTool
             GLobImportType = "MAS90"
             BRunQB = False
             StartMonth = 0
-            AWorkStr1 = comboMonthYear.SelectedText
+            AWorkStr1 = comboMonthYear.Text
             RowTextColumn = 1 : BSTextColumn = 2 : PLTextColumn = 3
             YearRow = 1
         ElseIf optSage.Checked Then
             GLobImportType = "SAGE"
             StartMonth = 0
             RowTextColumn = 1 : BSTextColumn = 2 : PLTextColumn = 3
-            AWorkStr1 = comboMonthYear.SelectedText
+            AWorkStr1 = comboMonthYear.Text
             YearRow = 1
         ElseIf optDailyStats.Checked Then
             GLobImportType = "DailyStats"
