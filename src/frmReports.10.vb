@@ -100,6 +100,9 @@ Partial Public Class frmReports
                 Dim TargetFile As String = GetSMDFileToUse(SMDFileName, "ColSets")
                 strTarget = ReadINIString("ColSets", entryName, TargetFile, intDef)
             ElseIf ReportMode = "ByCol" Then
+                If listColSet.SelectedIndex >= 0 AndAlso listColSet.SelectedIndex < ByColColSetKeys.Count Then
+                    SelectedColSetNum = ByColColSetKeys(listColSet.SelectedIndex)
+                End If
                 Dim entryName As String = "ColSet" & Format(SelectedColSetNum)
                 strTarget = ReadINIString("Consol-ColSets", entryName, SMDFileName, intDef)
             End If
