@@ -507,7 +507,7 @@ EditChartColors:
                 ' PrintY 5 and a count of 10 shade rows 5 to 15.
                 TmpStr = GetExcelColLetter(i + 1) & Format(PrintY) & ":" & GetExcelColLetter(i + 1) & Format(PageLastRow)
 
-                XLSRepFile.ActiveSheet.Range(TmpStr).Interior.Color = tmpcolor
+                XLSRepFile.ActiveSheet.Range(TmpStr).Interior.Color = ColorTranslator.ToOle(tmpcolor)
                 GlobExcelPrintCol = PrintX
                 GlobExcelPrintRow = PrintY
 NextCol:
