@@ -175,6 +175,26 @@ Public Class ReportsTests
     End Sub
 
     <Fact>
+    Public Sub AVariableAfterAGreaterThanSignInASpecLineIsReplaced()
+        Dim Spec As String = Path.Combine(ProgramPath, "Sample", "Compare.Rep")
+        File.WriteAllText(Spec, "Set Who = ""Acme Widgets""" & vbCrLf & "Text 'Sales>Costs for <Who>'" & vbCrLf)
+        Dim Book As String = Path.Combine(NewTempFolder(), "Compare.xlsx")
+        Try
+            WithReports(Sub(Reports)
+                            Reports.txtRepBodyFile.Text = "Compare.Rep"
+                            AnswerDialog("Save", Book)
+                            AnswerDialog("OK", "", "MessageBoxForm")
+                            ClickOn(Reports.pictPrintToExcel)
+                        End Sub)
+        Finally
+            File.Delete(Spec)
+        End Try
+        Dim Excel As Object = CreateObject("Excel.Application")
+        Assert.Equal("Sales>Costs for Acme Widgets", CStr(Excel.Workbooks.Open(Book).ActiveSheet.Cells(3, 1).Value))
+        Excel.Quit()
+    End Sub
+
+    <Fact>
     Public Sub PreviewFollowsTheChosenPackageItem()
         WithReports(Sub(Reports)
                         Dim Legends As New List(Of String)
