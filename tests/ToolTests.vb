@@ -232,6 +232,33 @@ Public Class ToolTests
     End Sub
 
     <Fact>
+    Public Sub RowMapperTakesTheDailyStatsHeadersAndSkipsAnErrorCell()
+        Dim Book As String = Path.Combine(NewTempFolder(), "Stats.xlsx")
+        Dim Excel As Object = CreateObject("Excel.Application")
+        Dim Sheet As Object = Excel.Workbooks.Add().ActiveSheet
+        Sheet.Cells(1, 1).Value = "Visits" : Sheet.Cells(1, 2).Value = "=NA()" : Sheet.Cells(1, 3).Value = "Calls"
+        Excel.ActiveWorkbook.SaveAs(Book)
+        Excel.Quit()
+        Dim Names As String() = Nothing
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        GlobPLImportFile = Book
+        Try
+            WhenShown(Of frmRowMapTool)(Sub(f)
+                                            f.optDailyStats.Checked = True
+                                            f.TabControl1.SelectedIndex = 1
+                                            Names = f.listQBRowNames.Items.Cast(Of Object)().Select(Function(n) n.ToString()).ToArray()
+                                            f.Close()
+                                        End Sub)
+            Dashboard.RowMapperToolStripMenuItem.PerformClick()
+            Assert.Equal({"Visits", "Calls"}, Names)
+        Finally
+            GlobPLImportFile = ""
+            WindowsApplication1.My.MyProject.Forms.frmRowMapTool = Nothing
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DrillDownOnAnImportedLineListsItsLedgerLinesAndBackReturns()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
