@@ -35,6 +35,9 @@ Public Class DialogTests
             Assert.Equal("Print 'Revenue'" & vbLf & "Print 'Revenue total'" & vbLf, Editor.rtxtCodeWindow.Text.Replace(vbCr, ""))
             FindReplace(Editor.ReplaceToolStripMenuItem, "Revenue", "")
             Assert.Equal("Print ''" & vbLf & "Print ' total'" & vbLf, Editor.rtxtCodeWindow.Text.Replace(vbCr, ""))
+            Editor.rtxtCodeWindow.SelectionStart = 5
+            FindReplace(Editor.ReplaceToolStripMenuItem, "total", "sum", Rest:=True)
+            Assert.Equal("Print ''" & vbLf & "Print ' sum'" & vbLf, Editor.rtxtCodeWindow.Text.Replace(vbCr, ""))
             GlobInsertStr = ""
             Dim Automator As New frmAutomation
             Automator.Show()

@@ -78,11 +78,12 @@ Friend Module TestSupport
     End Function
 
     ''' <summary>Clicks Item (a Find or Replace menu item) and answers the Find/Replace window: find Find, replace with ReplaceWith where given, all.</summary>
-    Friend Sub FindReplace(Item As ToolStripMenuItem, Find As String, Optional ReplaceWith As String = Nothing)
+    Friend Sub FindReplace(Item As ToolStripMenuItem, Find As String, Optional ReplaceWith As String = Nothing, Optional Rest As Boolean = False)
         WhenShown(Of frmFindReplace)(Sub(f)
                                          f.txtFind.Text = Find
                                          If ReplaceWith IsNot Nothing Then f.txtReplace.Text = ReplaceWith
-                                         f.optAll.Checked = True
+                                         f.optAll.Checked = Not Rest
+                                         f.optRest.Checked = Rest
                                          f.cmdOK.PerformClick()
                                      End Sub)
         Item.PerformClick()
