@@ -28,14 +28,15 @@ Public Class frmCloneModel
     Dim NewRollingAvgMonths As Short
 
     ''' <summary>
-    ''' If the logo file is missing, the image box is left unchanged, so the previous model's logo
-    ''' can stay on screen.
+    ''' If the logo file is missing, the image box is cleared.
     ''' </summary>
     Private Sub UpdateFromModelLogo(ByVal ModelName As String)
         ' find the model's logo file and place it in the image box.
         FromModelLogoFileName = GetModelLogoFileName(ModelName)
         If FileExists(FromModelLogoFileName) Then
             pictOldModelLogo.ImageLocation = FromModelLogoFileName
+        Else
+            pictOldModelLogo.Image = Nothing
         End If
 
     End Sub
