@@ -320,6 +320,8 @@ Public Class frmCleaveModel
 
         End If
 
+        dlg.Dispose()
+
     End Sub
 
     Private Sub cmdBrowseReportList_Click(sender As Object, e As EventArgs) Handles cmdBrowseReportList.Click
@@ -345,6 +347,8 @@ Public Class frmCleaveModel
             End If
 
         End If
+
+        dlg.Dispose()
 
     End Sub
 
