@@ -181,6 +181,7 @@ Public Class frmCloneModel
                 pictNewModelLogo.ImageLocation = NewModelLogoFileName
             End If
         End If
+        file.Dispose()
     End Sub
 
     ''' <summary>
