@@ -137,6 +137,7 @@ Public Class frmCalcExpectedLife
             UpdateWorkSheetCombo(XLSFileName)
             Cursor = Cursors.Default
         End If
+        OFD.Dispose()
     End Sub
 
     '
