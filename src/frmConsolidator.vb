@@ -1131,6 +1131,7 @@ Public Class frmConsolidator
                 End If
             End If
         End With
+        folderDialog.Dispose()
     End Sub
 
     ''' <summary>
