@@ -76,6 +76,7 @@ Public Class frmShowPrompts
 
                 PathSelected = FBD.SelectedPath
             End If
+            FBD.Dispose()
         ElseIf PromptType = "ColN" Then
             ' The child dialogs get their data through globals: GlobFileMenu carries the caption
             ' and GlobInsertStr carries the current value in and the chosen value out. The value
@@ -166,6 +167,7 @@ Public Class frmShowPrompts
                 ' Remembers the chosen file's folder for the next browse click.
                 PathSelected = GetPathOnly(SFD.FileName)
             End If
+            SFD.Dispose()
         ElseIf PromptType = "RepF" Then
             GlobFileMenu = lblFieldName(rItem).Text
             GlobInsertStr = Response
@@ -198,6 +200,7 @@ Public Class frmShowPrompts
                 Me.txtFieldVal(rItem).Text = OFD.FileName
                 PathSelected = GetPathOnly(OFD.FileName)
             End If
+            OFD.Dispose()
         End If
 
 FuncExit:
