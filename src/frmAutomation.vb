@@ -2150,7 +2150,7 @@ Public Class frmAutomation
     End Sub
 
     Private Sub rtxtHelpSample_Click(sender As Object, e As EventArgs) Handles rtxtHelpSample.Click
-        Call DisplayHelpSample()
+        If listFiles.SelectedItem IsNot Nothing Or ActiveHelperStr = "RowName" Then Call DisplayHelpSample()
 
     End Sub
 
