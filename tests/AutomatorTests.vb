@@ -57,6 +57,16 @@ Public Class AutomatorTests
             Dim Reopened As frmAutomation = OpenAutomator(Script, File.ReadAllText(Script))
             Assert.Equal(Script, Reopened.Recent1ToolStripMenuItem.Text)
             Assert.Equal("Display one" & vbLf & "Display two", Reopened.rtxtCodeWindow.Text.Replace(vbCr, ""))
+            ' A blank script opens as an empty editor.
+            File.WriteAllText(Script, "")
+            Reopened.Recent1ToolStripMenuItem.PerformClick()
+            Assert.Equal("", Reopened.rtxtCodeWindow.Text)
+            ' A script run unattended leaves the recent list as it was.
+            Reopened.Close()
+            GlobInsertStr = Script
+            Dim Unattended As New frmAutomation
+            Unattended.Show()
+            Assert.Equal("1", ReadINIString("RCLRecentFiles", "RCLRecentFiles", Profile, 0))
         Finally
             CloseAutomator()
         End Try
