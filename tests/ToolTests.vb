@@ -349,6 +349,7 @@ Public Class ToolTests
         GlobDataPath = Folder & "\"
         GlobConsolListFileName = ""
         Dim Depth As Integer = 0
+        Dim Moved, MovedTo As TreeNode
         Dim Timer As Timer = CloseMessageBoxes()
         Try
             WhenShown(Of frmConsolidator)(Sub(f)
@@ -374,6 +375,12 @@ Public Class ToolTests
                                                   If Node.LastNode IsNot Nothing AndAlso Node.LastNode.Text Like "ConsolNode*" Then Node = Node.LastNode
                                               Next
                                               Depth = Node.Level
+                                              ' A node moved down takes its children along; moving it up puts it back.
+                                              Moved = Root.Nodes(0)
+                                              f.treeConsol.SelectedNode = Moved
+                                              ClickOn(f.pictDownArrow)
+                                              MovedTo = Root.Nodes(1)
+                                              ClickOn(f.pictUpArrow)
                                               Root.Nodes(0).LastNode.Remove()
                                               GlobConsolListFileName = Scl
                                               f.SaveToolStripMenuItem.PerformClick()
@@ -382,6 +389,7 @@ Public Class ToolTests
                                           End Sub)
             Dashboard.ConsolidatorToolStripMenuItem.PerformClick()
             Assert.Equal(4, Depth)
+            Assert.Same(Moved, MovedTo)
             Assert.Equal("ConsolNode001.CON.MTX", ReadINIString("Level2", "Parent1", Scl))
             Assert.Equal("1", ReadINIString("ConsolNode001.CON.MTX", "NumChildren", Scl))
             Dim A As Double = CellOf(Path.Combine(Folder, "Comp1.MTX"), 3, 20)
