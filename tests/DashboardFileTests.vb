@@ -30,6 +30,28 @@ Public Class DashboardFileTests
     End Sub
 
     <Fact>
+    Public Sub AZippedModelOpensAgainOverTheFilesItsFirstOpenExtracted()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            ' Joined with "\" as the program joins its paths (MONO_IOMAP maps them).
+            Dim Model As String = Path.Combine(NewTempFolder(), "Zipped.MTX").Replace("/", "\")
+            PutCell(hMatrixSales, 4321, Rent, FirstProj)
+            SaveMatrix(hMatrixSales, Model, 1)
+            SaveZip(Model)
+            File.Delete(Model)
+            ' The second open finds the model the first one extracted beside the zip.
+            For Each Time As Integer In {1, 2}
+                PutCell(hMatrixSales, 0, Rent, FirstProj)
+                AnswerDialog("Open", Path.ChangeExtension(Model, ".Zip"))
+                Assert.Empty(WindowErrors(Sub() Dashboard.OpenCompanyToolStripMenuItem.PerformClick()))
+                Assert.Equal(4321.0, Cell(Rent, FirstProj))
+            Next
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ExitAsksToSaveCancelKeepsTheWindowAndNoClosesIt()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
