@@ -533,14 +533,20 @@ Public Class DashboardViewTests
             ClickOn(Dashboard.cmdWhichTab)
             Assert.Equal(1S, IFMGetActiveTab(hInput))
             ' Under Mono the InputBox is a plain form captioned with its title.
+            Dim Typed As String = "1.5"
             Dim Poll As New Timer With {.Interval = 100}
             AddHandler Poll.Tick, Sub()
                                       Dim Box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = "Time Delay for Slide Show" AndAlso f.Visible)
                                       If Box Is Nothing Then Return
                                       Poll.Stop()
-                                      AllControls(Box).OfType(Of TextBox)().First().Text = "1.5"
+                                      AllControls(Box).OfType(Of TextBox)().First().Text = Typed
                                       Box.AcceptButton.PerformClick()
                                   End Sub
+            Poll.Start()
+            Dashboard.TimeDelayForSlideshowToolStripMenuItem.PerformClick()
+            Assert.Equal(1500, Dashboard.Timer1.Interval)
+            ' A delay that is not a number leaves the interval as it was.
+            Typed = "abc"
             Poll.Start()
             Dashboard.TimeDelayForSlideshowToolStripMenuItem.PerformClick()
             Assert.Equal(1500, Dashboard.Timer1.Interval)
