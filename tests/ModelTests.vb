@@ -57,6 +57,36 @@ Public Class ModelTests
     End Sub
 
     <Fact>
+    Public Sub PasteInTheByRowViewWritesTheByRowGridAndLeavesTheSalesCells()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Dim Saved As String = GlobConsolListFileName
+        Dim Profile As String = GetUserProfileFile(GlobModelName, GlobUserName)
+        Dim SavedProfile As String = File.ReadAllText(Profile)
+        Try
+            WhenShown(Of frmConsolSettings)(Sub(f)
+                                                f.txtDefaultConsolidationList.Text = Path.Combine(ProgramPath, "Sample", "Data", "Sample.SCL")
+                                                f.cmdOK.PerformClick()
+                                            End Sub)
+            Dashboard.ConsolidationSettingsToolStripMenuItem.PerformClick()
+            ClickOn(Dashboard.cmdByRow)
+            Dim Sales As Double(,) = AllCells()
+            Dim West As Short = GetRowNum(hMatrixByRow, "   West.MTX")
+            IFMSetFocusCell(hInput, hMatrixByRow, West, LastHist)
+            Clipboard.SetText("1234")
+            Dashboard.PasteToolStripMenuItem.PerformClick()
+            Assert.Equal(Sales, AllCells())
+            Dim Value As Double
+            GetCell(hMatrixByRow, Value, West, LastHist)
+            Assert.Equal(1234.0, Value)
+        Finally
+            GlobConsolListFileName = Saved
+            File.WriteAllText(Profile, SavedProfile)
+            WindowsApplication1.My.MyProject.Forms.frmConsolSettings = Nothing
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AddMatrixFileAddsTheSecondModelCellByCell()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
