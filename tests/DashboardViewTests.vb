@@ -35,6 +35,18 @@ Public Class DashboardViewTests
     End Sub
 
     <Fact>
+    Public Sub YearsInActualsListTheYearsWhenTheModelHasNoAdditionalYears()
+        Dim Dashboard As frmDashboard = OpenDashboard()
+        Try
+            SetMatrixVar(hMatrixSales, "LastAddlYear", "0")
+            Assert.Empty(WindowErrors(Sub() Dashboard.cmdYears.PerformClick()))
+            Assert.NotEmpty(Dashboard.comboFirstColName.Items)
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SmallMediumLargeWidenTheRangeAndThePlusPictureAddsAColumn()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
