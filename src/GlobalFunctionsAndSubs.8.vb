@@ -123,7 +123,7 @@ Partial Module GlobalFunctionsAndSubs
                         LineStr = LineStr & vbCrLf & MyFile.ReadLine
                     Loop
                     MyFile.close()
-                    rtxtDisplay.Text = LineStr
+                    rtxtDisplay.Text = Mid(LineStr, 3)
                 End If
             End If
 
