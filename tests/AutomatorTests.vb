@@ -270,4 +270,40 @@ Public Class AutomatorTests
             CloseDashboard()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub FormatOfATextVariableKeepsItsText()
+        GlobNumBatchVars = 0
+        ReDim BatchVarName(10), BatchTxtVal(10), BatchCellVal(10), BatchDateVal(10), BatchDominantType(10)
+        Dim Name As Short = GetBatchVarNum("Name"), Pattern As Short = GetBatchVarNum("Pattern"), Shown As Short = GetBatchVarNum("Shown")
+        BatchTxtVal(Name) = "West" : BatchDominantType(Name) = "T"
+        BatchTxtVal(Pattern) = "0.00" : BatchDominantType(Pattern) = "T"
+        EvaluateExpression(Shown, 0, Name, "Format", 0, Pattern)
+        Assert.Equal("West", BatchTxtVal(Shown))
+        BatchCellVal(Name) = 2.5 : BatchDominantType(Name) = "N"
+        EvaluateExpression(Shown, 0, Name, "Format", 0, Pattern)
+        Assert.Equal("2.50", BatchTxtVal(Shown))
+    End Sub
+
+    <Fact>
+    Public Sub ReplaceTextFromListRewritesTheFileLineForLine()
+        Dim Folder As String = NewTempFolder()
+        Dim Target As String = Path.Combine(Folder, "Target.txt"), Book As String = Path.Combine(Folder, "List.xlsx")
+        File.WriteAllText(Target, "Sales East" & vbCrLf & "Costs East")
+        Using List As New ClosedXML.Excel.XLWorkbook()
+            List.AddWorksheet("Pairs").Cell(1, 1).Value = "East"
+            List.Worksheet("Pairs").Cell(1, 2).Value = "West"
+            List.SaveAs(Book)
+        End Using
+        Dim Script As String = Path.Combine(Folder, "Replace.RCL")
+        File.WriteAllText(Script, "ReplaceTextFromList " & Target & ", " & Book & ", Pairs, 1, 2, 1" & vbCrLf)
+        OpenDashboard()
+        Try
+            GlobStopAlready = 0
+            DoBatchRunFile(New Drawing.Printing.PrintDocument, New Form, Script, 0, 0, New TextBox, New RichTextBox, New RichTextBox)
+            Assert.Equal({"Sales West", "Costs West"}, File.ReadAllLines(Target))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
 End Class
