@@ -340,7 +340,7 @@ Partial Module GlobalFunctionsAndSubs
         If i = 0 Then
             i = 1
         End If
-        Do While (i > 0) And (RetVal = 0)
+        Do While (i > 0) And (i <= upper) And (RetVal = 0)
             If InputRowNum > GlobInputRows(i) Then
                 lower = i
                 i = CShort((lower + upper) / 2)
