@@ -310,6 +310,7 @@ Partial Public Class frmRowMapTool
         Dim index As Long
         Cursor.Current = Cursors.WaitCursor
         xlapp = CreateObject("Excel.Application")
+        Try
         comboBSWorksheet.Items.Clear()
         xlapp.Workbooks.Open(XLSFileName)
         shcount = xlapp.Worksheets.Count
@@ -329,10 +330,12 @@ Partial Public Class frmRowMapTool
             comboBSWorksheet.SelectedIndex = 0
         End If
         ' Alerts are turned off first so that closing the workbook does not stop on a save prompt.
+        Finally
         xlapp.DisplayAlerts = False
         xlapp.Workbooks.Close()
         xlapp.Application.Quit()
         xlapp = Nothing
+        End Try
         Cursor.Current = Cursors.Default
     End Sub
 
@@ -350,6 +353,7 @@ Partial Public Class frmRowMapTool
         Dim index As Long
         Cursor.Current = Cursors.WaitCursor
         xlapp = CreateObject("Excel.Application")
+        Try
         comboPLWorkSheet.Items.Clear()
         xlapp.Workbooks.Open(XLSFileName)
         shcount = xlapp.Worksheets.Count
@@ -365,10 +369,12 @@ Partial Public Class frmRowMapTool
         If comboPLWorkSheet.Items.Count > 0 Then
             comboPLWorkSheet.SelectedIndex = 0
         End If
+        Finally
         xlapp.DisplayAlerts = False
         xlapp.Workbooks.Close()
         xlapp.Application.Quit()
         xlapp = Nothing
+        End Try
         Cursor.Current = Cursors.Default
     End Sub
 
