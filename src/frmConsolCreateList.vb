@@ -483,6 +483,7 @@ Partial Public Class frmConsolCreateList
         If FileExists(XLSFileName) Then
 
             XLSApp = CreateObject("Excel.Application")
+            Try
             XLSApp.Workbooks.Open(XLSFileName)
             ' An empty sheet name falls back to whichever sheet Excel opens as active.
             If WorkSheetName = "" Then
@@ -545,10 +546,12 @@ Partial Public Class frmConsolCreateList
             comboVF1StartDateField.SelectedIndex = 0
             ' Alerts are turned off so closing the edited workbook does not stop at a save prompt.
             ' Quit then ends the Excel instance started above.
+            Finally
             XLSApp.DisplayAlerts = False
             XLSApp.Workbooks.Close
             XLSApp.Application.Quit()
             XLSApp = Nothing
+            End Try
         End If
     End Sub
     ''' <summary>
@@ -564,6 +567,7 @@ Partial Public Class frmConsolCreateList
         comboWorkSheet.Items.Clear()
         If FileExists(XLSFileName) Then
             XLSApp = CreateObject("Excel.Application")
+            Try
             XLSApp.Workbooks.Open(XLSFileName)
 
             ' X counts sheets only to learn whether there is one to select.
@@ -580,10 +584,12 @@ Partial Public Class frmConsolCreateList
                 MasterWorkSheetName = comboWorkSheet.SelectedItem
             End If
 
+            Finally
             XLSApp.DisplayAlerts = False
             XLSApp.Workbooks.Close
             XLSApp.Application.Quit()
             XLSApp = Nothing
+            End Try
         End If
     End Sub
 
