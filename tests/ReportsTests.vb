@@ -265,6 +265,26 @@ Public Class ReportsTests
     End Sub
 
     <Fact>
+    Public Sub AnIncludedPackageLongerThanItsPackagePrintsAllItsItemsAndThePackageGoesOnAfterIt()
+        Dim Folder As String = NewTempFolder()
+        Dim Rpk As String = Path.Combine(Folder, "Outer.RPK"), Inner As String = Path.Combine(Folder, "Inner.RPK")
+        File.WriteAllText(Path.Combine(Folder, "Line.Rep"), "Text 'Monthly Review'" & vbCrLf & "FormFeed" & vbCrLf)
+        Dim Line As String = Path.Combine(Folder, "Line.Rep")
+        File.WriteAllText(Inner, String.Join(vbCrLf, {"[Overall]", "RepPack1=RepPack1", "[RepPack1]", "NumReports=3",
+            "ReportType1=Standalone", "RepFile1=" & Line, "ReportType2=Standalone", "RepFile2=" & Line, "ReportType3=Standalone", "RepFile3=" & Line}) & vbCrLf)
+        File.WriteAllText(Rpk, String.Join(vbCrLf, {"[Overall]", "RepPack1=RepPack1", "[RepPack1]", "NumReports=2",
+            "ReportType1=Include", "RepFile1=" & Inner, "ReportType2=Standalone", "RepFile2=" & Line}) & vbCrLf)
+        WithReports(Sub(Reports)
+                        Dim Preview As New PreviewPrintController
+                        AddHandler Reports.PrintDocument1.BeginPrint, Sub(s, e) Reports.PrintDocument1.PrintController = Preview
+                        AnswerDialog("OK")
+                        AnswerDialog("OK", "", "MessageBoxForm")
+                        ClickOn(Reports.cmdRunRPK)
+                        Assert.Equal(4, Preview.GetPreviewPageInfo().Length)
+                    End Sub, Rpk)
+    End Sub
+
+    <Fact>
     Public Sub ReportListEditorAddsAReportToTheRowSets()
         Dim ControlFile As String = Path.Combine(ProgramPath, "Sample", "FinMod.SMD"), Shipped As Byte() = File.ReadAllBytes(ControlFile)
         Try
