@@ -8,7 +8,7 @@ Partial Module GlobalFunctionsAndSubs
     ''' Evaluates every data row of the workbook against up to three configured filter rules and
     ''' records, for each file name, whether the row passed all of them. The settings are read first
     ''' from the given section of CreateListSpecFile, and each enabled rule resolves its field name
-    ''' to a source through GetXLSCol. Rows 2 through LastRowXLS are then walked, applying the rules
+    ''' to a source through GetXLSCol, or GetSheetXLSCol on a named sheet. Rows 2 through LastRowXLS are then walked, applying the rules
     ''' in the order 1, 2, 3, with each later rule consulted only while the row still stands at
     ''' Pass or no earlier rule has run. A rule's value comes from the row's cell when its source is positive, or from VFArray
     ''' at the row's index when its source is negative. Results go to the FilterResults section of
@@ -78,7 +78,7 @@ Partial Module GlobalFunctionsAndSubs
 
             ' The sign of this value picks the source in the row loop: positive is a column number
             ' on the sheet, negative means VFArray, and zero means the rule never runs.
-            Col1XLSSource = GetXLSCol(XLSFile, 1, FieldName1)
+            Col1XLSSource = If(WorkSheetName = "", GetXLSCol(XLSFile, 1, FieldName1), GetSheetXLSCol(XLSFile.Worksheets(WorkSheetName), FieldName1))
 
         End If
 
@@ -93,7 +93,7 @@ Partial Module GlobalFunctionsAndSubs
 
             Col2Val2 = ReadINIString(Section, "Filter2Val2", CreateListSpecFile, IndexVar)
 
-            Col2XLSSource = GetXLSCol(XLSFile, 1, FieldName2)
+            Col2XLSSource = If(WorkSheetName = "", GetXLSCol(XLSFile, 1, FieldName2), GetSheetXLSCol(XLSFile.Worksheets(WorkSheetName), FieldName2))
 
         End If
 
@@ -106,7 +106,7 @@ Partial Module GlobalFunctionsAndSubs
 
             Col3Val2 = ReadINIString(Section, "Filter3Val2", CreateListSpecFile, IndexVar)
 
-            Col3XLSSource = GetXLSCol(XLSFile, 1, FieldName3)
+            Col3XLSSource = If(WorkSheetName = "", GetXLSCol(XLSFile, 1, FieldName3), GetSheetXLSCol(XLSFile.Worksheets(WorkSheetName), FieldName3))
 
         End If
 
@@ -116,7 +116,7 @@ Partial Module GlobalFunctionsAndSubs
 
             '# test for file name empty
             'new or changed files may exists in the source (AC log file) but not be copied into $FileInventory
-            FileNameVal = CType(XLSFile.ActiveSheet.Cells(RowNumb, FileNameCol), Excel.Range).Value
+            FileNameVal = CType(If(WorkSheetName = "", XLSFile.ActiveSheet, XLSFile.Worksheets(WorkSheetName)).Cells(RowNumb, FileNameCol), Excel.Range).Value
 
             ' Each row starts as Fail, so an operator that matches no Case below leaves the row
             ' failing.
@@ -131,8 +131,7 @@ Partial Module GlobalFunctionsAndSubs
                 If Col1XLSSource Then
                     If Col1XLSSource > 0 Then
                         ' An empty WorkSheetName reads the rule value from the active sheet and
-                        ' otherwise from the named sheet, while the file name itself is always
-                        ' taken from the active sheet.
+                        ' otherwise from the named sheet, as for the file name.
                         If WorkSheetName = "" Then
                             TextBox1 = CType(XLSFile.ActiveSheet.Cells(RowNumb, Col1XLSSource), Excel.Range).Value
                         Else
