@@ -551,7 +551,7 @@ Partial Module GlobalFunctionsAndSubs
             objFSO = CreateObject("Scripting.FileSystemObject")
             Datafilestream = objFSO.GetFile(SortedDatafname).openastextstream(1)
             ItemCount = 1
-            EOF = 0
+            EOF = Datafilestream.AtEndOfStream
             Do While EOF = 0
                 strDataFromFile = Datafilestream.ReadLine
                 EOF = Datafilestream.AtEndOfStream
