@@ -15,8 +15,8 @@ Partial Module GlobalFunctionsAndSubs
     ''' FilterFileName keyed by file name, and the return is 0 when no rule is enabled (nothing
     ''' written) and -1 otherwise.
     ''' </summary>
-    Public Function CreateFilterFile(CreateListSpecFile As String, Section As String, FilterFileName As String, ByRef VFArray() As String, XLSFile As Object, WorkSheetName As String, FileNameCol As Int16, LastRowXLS As Int16) As Int16
-        Dim Result, RowNumb As Int16
+    Public Function CreateFilterFile(CreateListSpecFile As String, Section As String, FilterFileName As String, ByRef VFArray() As String, XLSFile As Object, WorkSheetName As String, FileNameCol As Int16, LastRowXLS As Integer) As Int16
+        Dim Result As Int16, RowNumb As Integer
 
 
         Dim SearchVal1, Col1Val1, Col1Val2, Col1ValA, Col1ValB, FoundIt1, Col1VFVal1, Col1VFVal2, Col1Oper, FieldName1 As String
