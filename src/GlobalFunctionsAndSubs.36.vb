@@ -6,7 +6,7 @@ Partial Module GlobalFunctionsAndSubs
 
     'the final return code is the number of variables written to the summary file
     'VFArray iS 1 based array containing the VF values where 1 = R1C2 and the last nonblank row
-    Function CreateVFArray(ByRef VFArray() As String, XLSFile As Object, WorkSheetName As String, ByVal FileNameCol As Short, LastXLSRow As Short,
+    Function CreateVFArray(ByRef VFArray() As String, XLSFile As Object, WorkSheetName As String, ByVal FileNameCol As Short, LastXLSRow As Integer,
                                ByVal CreateListSpecFile As String, ByVal Section As String, ByVal AsOfDateStr As String) As Short
         ' Returns -1 once every data row from 2 to LastXLSRow has a label in VFArray, and 0 with
         ' VFArray left unlabelled when the band is switched off or the date column is not found.
