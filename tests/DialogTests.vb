@@ -138,6 +138,11 @@ Public Class DialogTests
             Assert.Equal({"East-Large.CON.MTX", "East-Small.CON.MTX"}, {1, 2}.Select(Function(n) ReadINIString("East.CON.MTX", "ChildName" & n, Nested)))
             Assert.Equal("Comp3.MTX", ReadINIString("East-Large.CON.MTX", "ChildName1", Nested))
             Assert.Equal("Error - Field1 not found - Owner", CreateSCLFile(Xlsx, "", 1, "Owner", "", Nested, Path.Combine(Folder, "none.ini"), "CreateList", "10/31/2026"))
+            ' A list filtered by its second rule alone keeps the rows that rule passes.
+            Dim Spec As String = Path.Combine(Folder, "Spec.ini"), Filtered As String = Path.Combine(Folder, "Filtered.SCL")
+            File.WriteAllLines(Spec, {"[CreateList]", "Filter2ApplyThisTest=Yes", "Filter2Field=Region", "Filter2Operator==", "Filter2Val1=East"})
+            Assert.Equal("OK", CreateSCLFile(Xlsx, "", 0, "", "", Filtered, Spec, "CreateList", "10/31/2026"))
+            Assert.Equal({"Comp1.MTX", "Comp3.MTX"}, {1, 2}.Select(Function(n) ReadINIString("Filtered.Con.Mtx", "Childname" & n, Filtered)))
         Finally
             CloseDashboard()
         End Try
