@@ -179,12 +179,12 @@ Partial Module GlobalFunctionsAndSubs
         CalcMatrix(hMatrixSales)
     End Sub
     ''' <summary>
-    ''' Converts the projection months into whole years. Assigning the Double to a Short rounds it,
-    ''' so 60 months gives 5, and 18 months (1.5) rounds to even, giving 2.
+    ''' Converts the projection months into whole years. Integer division drops any partial year,
+    ''' so 60 months gives 5, and 18 months gives 1.
     ''' </summary>
     Function GetDefaultNumProjYearsAsMonths() As Short
         Dim Result As Short
-        Result = GetNumProjMonths(GlobModelName) / 12
+        Result = GetNumProjMonths(GlobModelName) \ 12
         Return Result
     End Function
     ''' <summary>
