@@ -259,6 +259,35 @@ Public Class ToolTests
     End Sub
 
     <Fact>
+    Public Sub GeneralImportMapsLinesByTheAccountColumnOrTheDescriptionColumnAlone()
+        OpenDashboard()
+        Dim Folder As String = NewTempFolder()
+        Dim Csv As String = Path.Combine(Folder, "Ledger.csv")
+        File.WriteAllLines(Csv, {"Account,Description,Amount", "4000,Product A Sales,100", "4100,Consulting,50"})
+        Dim SalesA As Short = GetRowNum(hMatrixSales, "Sales - Product A")
+        Dim Jan As Short = LookupColName(hMatrixSales, "Jan 2026")
+        Dim v As Double
+        Try
+            ' The map's GL lines hold what its one key column holds: the account numbers, or else the descriptions.
+            For Each Keys In {({"1", "0", "4000", "4100"}), ({"0", "2", "Product A Sales", "Consulting"})}
+                Dim Map As String = Path.Combine(Folder, "Ledger" & Keys(0) & ".SRM")
+                File.WriteAllText(Map, "[GLRowMapping]" & vbLf & "NumItems=2" & vbLf & "LastPLItem=2" & vbLf &
+                                  "GLLine1=" & Keys(2) & vbLf & "MappedTo1=Sales - Product A" & vbLf & "Omitted1=No" & vbLf &
+                                  "GLLine2=" & Keys(3) & vbLf & "MappedTo2=Sales - Services" & vbLf & "Omitted2=No" & vbLf &
+                                  "[FileFormat]" & vbLf & "ColumnWithGLAccts=" & Keys(0) & vbLf & "ColumnWithGLDescs=" & Keys(1) & vbLf &
+                                  "FirstDataCol=3" & vbLf & "NumHeaderLines=1" & vbLf & "MultiMonths=N" & vbLf)
+                Assert.Equal(0S, ImportDataGeneralized(hMatrixSales, Csv, "", "PL", Map, "Jan 2026", New TextBox, 0))
+                GetCell(hMatrixSales, v, SalesA, Jan)
+                Assert.Equal(100.0, v)
+                GetCell(hMatrixSales, v, GetRowNum(hMatrixSales, "Sales - Services"), Jan)
+                Assert.Equal(50.0, v)
+            Next
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DrillDownOnAnImportedLineListsItsLedgerLinesAndBackReturns()
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
