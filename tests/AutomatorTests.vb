@@ -190,6 +190,28 @@ Public Class AutomatorTests
     End Sub
 
     <Fact>
+    Public Sub ScriptMenuKeepsEachItemsTextWhenTheTextsAreSetByNumberOutOfOrder()
+        OpenDashboard()
+        Try
+            Dim Automator As frmAutomation = OpenAutomator(Path.Combine(NewTempFolder(), "Menu.RCL"),
+                "StartMenu ""Pick a job""" & vbCrLf &
+                "MenuItem 1" & vbCrLf & "Display one" & vbCrLf & "ExitMenu" & vbCrLf &
+                "MenuItem 2" & vbCrLf & "Display two" & vbCrLf & "ExitMenu" & vbCrLf &
+                "SetShortText ""Second"", 2" & vbCrLf & "SetShortText ""First"", 1" & vbCrLf &
+                "EndMenu")
+            Dim Shown As New List(Of String)
+            WhenShown(Of frmBatchMenu)(Sub(Menu)
+                                           Shown.Add(String.Join(",", Menu.Controls.OfType(Of RadioButton)().Select(Function(b) b.Text)))
+                                           Menu.cmdOK.PerformClick()
+                                       End Sub)
+            Assert.Equal("one|", RunScript(Automator).Replace(vbCr, "").Replace(vbLf, "|"))
+            Assert.Equal({"First,Second"}, Shown)
+        Finally
+            CloseAutomator()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ScriptPromptsPutTheAnswersInTheirVariables()
         OpenDashboard()
         Try
