@@ -145,6 +145,18 @@ Public Class AutomatorTests
     End Sub
 
     <Fact>
+    Public Sub ScriptReadsTheVersionNumberAndGoesOn()
+        OpenDashboard()
+        Try
+            Dim Automator As frmAutomation = OpenAutomator(Path.Combine(NewTempFolder(), "Version.RCL"),
+                "<Version> = GetVersionNumber" & vbCrLf & "Display Version <Version>" & vbCrLf & "Display after")
+            Assert.Equal("Version 2023.1.21|after|", RunScript(Automator).Replace(vbCr, "").Replace(vbLf, "|"))
+        Finally
+            CloseAutomator()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ScriptWritesAWorkbookSavesItAndSavesItAgain()
         OpenDashboard()
         Dim Book As String = Path.Combine(NewTempFolder(), "Book.xlsx")
