@@ -340,4 +340,22 @@ Public Class AutomatorTests
             CloseDashboard()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub FalseIfEndingOnTheLastLineSkipsItsBodyAfterAnEarlierIfWithElse()
+        Dim Script As String = Path.Combine(NewTempFolder(), "Last.RCL")
+        File.WriteAllText(Script,
+            "<i> = 1" & vbCrLf &
+            "IF <i> = 1" & vbCrLf & "Display one" & vbCrLf & "END" & vbCrLf & "ELSE" & vbCrLf & "<i> = 3" & vbCrLf & "END" & vbCrLf &
+            "IF <i> = 3" & vbCrLf & "Display three" & vbCrLf & "END")
+        OpenDashboard()
+        Try
+            GlobRCLOutputStr = ""
+            GlobStopAlready = 0
+            DoBatchRunFile(New Drawing.Printing.PrintDocument, New Form, Script, 0, 0, New TextBox, New RichTextBox, New RichTextBox)
+            Assert.Equal("one|", GlobRCLOutputStr.Replace(vbCr, "").Replace(vbLf, "|"))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
 End Class
