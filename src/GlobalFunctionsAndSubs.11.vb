@@ -135,7 +135,17 @@ Partial Module GlobalFunctionsAndSubs
         ' Option Compare Text makes this test case-insensitive, so ".xlsx" also matches; any other
         ' extension is read as a text file.
         If Extension = ".XLS" Or Extension = ".XLSX" Then
-            Call objExcel.Workbooks.Open(DataFile)    'Create Excel object and open the file in the Excel object.
+            ' A sheet name the workbook lacks fails here, before the model is touched, and Excel is
+            ' shut down first.
+            Try
+                Call objExcel.Workbooks.Open(DataFile)    'Create Excel object and open the file in the Excel object.
+                If WorkSheet <> "" Then rer = objExcel.Worksheets(WorkSheet).Cells(1, 1)
+            Catch
+                objExcel.DisplayAlerts = False
+                objExcel.Workbooks.Close()
+                objExcel.Application.Quit()
+                Throw
+            End Try
         Else
             ' The second call is OpenAsTextStream with mode 1, read-only; the stream stays open
             ' until the end of the import.
