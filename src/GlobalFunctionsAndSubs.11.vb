@@ -204,7 +204,7 @@ Partial Module GlobalFunctionsAndSubs
                         rer = objExcel.Worksheets(WorkSheet).Cells(NumericColNum, FirstDataColNum)
                     End If
 
-                    If IsError(rer) Then
+                    If objExcel.WorksheetFunction.IsError(rer) Then
                         RowCount = RowCount + 1
                     Else
                         ValueTemp = rer.Value
@@ -361,13 +361,13 @@ Partial Module GlobalFunctionsAndSubs
                 GLLineDesc = GetCSVItem(TxtStr, GLDescCol)
             End If
             ' An error cell in the key column counts as an empty row.
-            If IsError(rer) Then
+            If objExcel.WorksheetFunction.IsError(rer) Then
                 IsDataRow = 0
                 EmptyRowCount = EmptyRowCount + 1
             Else        'rer and (possibly) red are valid objects.
                 If Extension = ".XLS" Or Extension = ".XLSX" Then
                     ValueTemp = rer.Value
-                    If IsError(rec) Then
+                    If objExcel.WorksheetFunction.IsError(rec) Then
                         GLLineDesc = ""
                     Else
                         GLLineDesc = rec.Value
@@ -542,7 +542,7 @@ Partial Module GlobalFunctionsAndSubs
                                         ValueTemp = GetCSVItem(TxtStr, ColNames(i))
                                     End If
 
-                                    If (Not IsError(rer)) Then
+                                    If (Not objExcel.WorksheetFunction.IsError(rer)) Then
                                         If Extension = ".XLS" Or Extension = ".XLSX" Then
                                             ValueTemp = rer.Value
                                         End If
