@@ -2299,7 +2299,7 @@ nextloop:
 
                             ' A cell whose range reads as an error is stored as "", otherwise its
                             ' value.
-                            If IsError(tmpRange) Then
+                            If XLSFile.WorksheetFunction.IsError(tmpRange) Then
                                 GlobXLSRowNames(xlRow) = ""
                             Else
 
@@ -2356,7 +2356,7 @@ nextloop:
                                     End If
 
                                 End If
-                                If IsError(tmpRange) Then       ''function evaluates to #ref
+                                If XLSFile.WorksheetFunction.IsError(tmpRange) Then       ''function evaluates to #ref
                                     tmpRange = Nothing
                                 End If
                                 ' The cell is typed by testing numeric first, then date, then
@@ -2417,7 +2417,7 @@ nextloop:
                                         tmpRange = XLSFile.Worksheets(Arg(2)).Cells(xlRow, xlCol)
                                     End If
                                 End If
-                                If IsError(tmpRange) Then
+                                If XLSFile.WorksheetFunction.IsError(tmpRange) Then
                                     tmpRange = Nothing
                                 End If
                                 ' The cell value is stored as text with no type detection, so a
