@@ -1,5 +1,5 @@
 ' Stand-in for kernel32 GetPrivateProfileString / WritePrivateProfileString (their Declares in
-' src/GlobalFunctionsAndSubs.vb and GlobalFunctionsAndSubs.69.vb are fenced by ENGINE_DLL): Windows
+' src/GlobalFunctionsAndSubs.vb and GlobalFunctionsAndSubs.ColumnDatesAndSorting.vb are fenced by ENGINE_DLL): Windows
 ' INI files read and written in place. Sections and keys match without regard to case or to the
 ' spaces around their names (a write keeps the names without them); a missing file, section or
 ' key gives the default; a write creates the file and the section and replaces or appends the key;
