@@ -69,13 +69,13 @@ Public Class frmUserPreferences
     ''' File picker opening at the desktop, seeded from GlobAlmaLogoFileName.
     ''' </summary>
     Private Sub cmdBrowseDefaultLogoFileforAlmaMater_Click(sender As Object, e As EventArgs) Handles cmdBrowseDefaultLogoFileforAlmaMater.Click
-        Dim logofolder As New OpenFileDialog()
+        Dim OFD As New OpenFileDialog()
 
-        logofolder.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
-        logofolder.FileName = GlobAlmaLogoFileName
-        If logofolder.ShowDialog() = DialogResult.OK Then
+        OFD.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+        OFD.FileName = GlobAlmaLogoFileName
+        If OFD.ShowDialog() = DialogResult.OK Then
 
-            txtDefaultLogoFileforAlmaMater.Text = logofolder.FileName
+            txtDefaultLogoFileforAlmaMater.Text = OFD.FileName
 
         End If
     End Sub
