@@ -34,10 +34,10 @@ Partial Module GlobalFunctionsAndSubs
 
         If FileExists(INPFileName) Then
 
-            Dim kl As String = GetAPIString(GetMatrixVar(hMatrixSales, "BudColSelection", ""))
-            Dim kl2 As String = GetAPIString(GetMatrixVar(hMatrixSales, "HistMonths", ""))
-            Dim kl3 As String = GetAPIString(GetMatrixVar(hMatrixSales, "ProtectedCols", ""))
-            Dim kl4 As String = GetAPIString(GetMatrixVar(hMatrixSales, "ProjectedCols", ""))
+            Dim SaveBudColSelection As String = GetAPIString(GetMatrixVar(hMatrixSales, "BudColSelection", ""))
+            Dim SaveHistMonths As String = GetAPIString(GetMatrixVar(hMatrixSales, "HistMonths", ""))
+            Dim SaveProtectedCols As String = GetAPIString(GetMatrixVar(hMatrixSales, "ProtectedCols", ""))
+            Dim SaveProjectedCols As String = GetAPIString(GetMatrixVar(hMatrixSales, "ProjectedCols", ""))
 
             FirstColToEx = LookupColName(hMatrixSales, FirstColName)
             LastColToEx = LookupColName(hMatrixSales, LastColName)
@@ -91,10 +91,10 @@ Partial Module GlobalFunctionsAndSubs
             Call IFMDestroyForm(hInputMtx, 0)
 
             ' put back the matrix settings that were in place before the export
-            SetMatrixVar(hMatrixSales, "BudColSelection", kl)
-            SetMatrixVar(hMatrixSales, "HistMonths", kl2)
-            SetMatrixVar(hMatrixSales, "ProtectedCols", kl3)
-            SetMatrixVar(hMatrixSales, "ProjectedCols", kl4)
+            SetMatrixVar(hMatrixSales, "BudColSelection", SaveBudColSelection)
+            SetMatrixVar(hMatrixSales, "HistMonths", SaveHistMonths)
+            SetMatrixVar(hMatrixSales, "ProtectedCols", SaveProtectedCols)
+            SetMatrixVar(hMatrixSales, "ProjectedCols", SaveProjectedCols)
 
             DoBatchExporttoCSVTransposed = RtnValue
 
