@@ -169,12 +169,12 @@ Partial Module EncoreFunctions
         Return 0
     End Function
 
-    Public Function InsertRows(ByVal hMatrix As Integer, ByVal InsertionPoint As Short, ByVal NumCols As Short) As Short
+    Public Function InsertRows(ByVal hMatrix As Integer, ByVal InsertionPoint As Short, ByVal NumRows As Short) As Short
         Dim m As EngMatrix = Mtx(hMatrix)
         If m Is Nothing Then Return MtxErr_Bad_RowCol
         Dim At As Integer = Math.Min(Math.Max(CInt(InsertionPoint), 1), m.Rows.Count + 1)
         Dim i As Integer
-        For i = 1 To NumCols
+        For i = 1 To NumRows
             m.Rows.Insert(At - 1, NewEngRow(m.NumCols))
         Next
         m.RowIndex = Nothing
