@@ -12,8 +12,8 @@ Partial Module EncoreFunctions
 
     Private LogicOverrideDir As String = ""
 
-    Public Sub SetLogicOverrideDir(ByVal lpszMatrixFile As String)
-        LogicOverrideDir = If(lpszMatrixFile, "")
+    Public Sub SetLogicOverrideDir(ByVal lpszDir As String)
+        LogicOverrideDir = If(lpszDir, "")
     End Sub
 
     ' Under Mono, File.Exists does not map "\" in a relative path, so the "/" spelling is tried too.
