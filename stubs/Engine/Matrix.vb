@@ -104,7 +104,7 @@ Partial Module EncoreFunctions
         m.NumCols = NumCols
     End Sub
 
-    Public Function CreateMatrix(ByVal TempULong As Integer, ByVal flags As Short, ByVal hWndNotify As Integer) As Integer
+    Public Function CreateMatrix(ByVal NumCells As Integer, ByVal flags As Short, ByVal hWndNotify As Integer) As Integer
         LastHandle += 1
         Matrices(LastHandle) = NewEngMatrix()
         Return LastHandle
@@ -125,7 +125,7 @@ Partial Module EncoreFunctions
 
     ' The column count is set afterwards through metric 2 and the rows come from the logic, so the
     ' total cell count needs no storage of its own here.
-    Public Function ResizeMatrix(ByVal hMatrix As Integer, ByVal TempULong As Integer) As Short
+    Public Function ResizeMatrix(ByVal hMatrix As Integer, ByVal NumCells As Integer) As Short
         If Mtx(hMatrix) Is Nothing Then Return MtxErr_Bad_RowCol
         Return 0
     End Function
