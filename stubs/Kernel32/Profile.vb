@@ -76,11 +76,11 @@ Partial Module GlobalFunctionsAndSubs
     End Function
 
     ' Returns non-zero on success.
-    Public Function WritePrivateProfileString(ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lplFilename As String) As Integer
-        If lpApplicationName Is Nothing Or lplFilename = "" Then Return 0
+    Public Function WritePrivateProfileString(ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
+        If lpApplicationName Is Nothing Or lpFileName = "" Then Return 0
         lpApplicationName = Trim(lpApplicationName)
         If lpKeyName IsNot Nothing Then lpKeyName = Trim(lpKeyName)
-        Dim Lines As List(Of String) = ReadProfileLines(lplFilename)
+        Dim Lines As List(Of String) = ReadProfileLines(lpFileName)
         If Lines Is Nothing Then Return 0
         Dim s As Integer = ProfileSection(Lines, lpApplicationName)
         Dim k, i As Integer
@@ -106,7 +106,7 @@ Partial Module GlobalFunctionsAndSubs
             End If
         End If
         Try
-            File.WriteAllBytes(lplFilename, Text.Encoding.Default.GetBytes(String.Join(vbCrLf, Lines) & vbCrLf))
+            File.WriteAllBytes(lpFileName, Text.Encoding.Default.GetBytes(String.Join(vbCrLf, Lines) & vbCrLf))
         Catch ex As Exception
             Return 0
         End Try
