@@ -314,18 +314,15 @@ Partial Module GlobalFunctionsAndSubs
         Dim i, RowNum, FirstRowNum, LastRowNum As Integer
 
         'get row range to delete
-        Dim Temp As Integer
         If FirstRowStr = "" Then
             FirstRowNum = 1
         Else
-            Temp = GetRowNum(hMatrixSales, FirstRowStr)
-            FirstRowNum = Temp
+            FirstRowNum = GetRowNum(hMatrixSales, FirstRowStr)
         End If
         If LastRowStr = "" Then
             LastRowNum = VLastRow
         Else
-            Temp = GetRowNum(hMatrixSales, LastRowStr)
-            LastRowNum = Temp
+            LastRowNum = GetRowNum(hMatrixSales, LastRowStr)
         End If
 
         'get notes for that column and range and delete them
