@@ -35,7 +35,7 @@ Public Class frmAskColName
             Me.Text = GlobFileMenu
         End If
         listColNames.Items.Clear()
-        Dim LastCol As Short = EncoreFunctions.GetMatrixMetrics(hMatrixSales, 2)
+        Dim LastCol As Short = EncoreFunctions.GetMatrixMetrics(hMatrixSales, MM_LastCol)
         For SC = 1 To LastCol
             listColNames.Items.Add(EncoreFunctions.GetAPIString(EncoreFunctions.GetColName(hMatrixSales, SC)))
         Next SC
