@@ -242,9 +242,9 @@ Partial Public Class frmDashboard
             Else
                 hPasteMatrix = hMatrixByRow
             End If
-            ' Metric 2 of the current view's matrix is the highest column written. ColCtr counts from the
+            ' MM_LastCol of the current view's matrix is the highest column written. ColCtr counts from the
             ' focus column, so fields that would run past that limit are dropped.
-            LastByColNum = GetMatrixMetrics(hPasteMatrix, 2)
+            LastByColNum = GetMatrixMetrics(hPasteMatrix, MM_LastCol)
             IFMGetFocusCell(hInput, ByRow, ByCol)
             IFMGetFocusCell(-hInput, CurRow, CurCol)
             IFMGetCurSel(hInput, SelSRow, SelScol, SelERow, SelEcol)
