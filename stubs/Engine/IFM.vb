@@ -67,7 +67,7 @@ Partial Module EncoreFunctions
         IFMReadINP(f, FileName, ColSpec, Decimals, 0)
         If f.Tabs.Count = 0 Then f.Tabs.Add(New IFMTab With {.Name = "Tab 1"})
 
-        MaxCol = GetMatrixMetrics(f.hMatrix, 2)
+        MaxCol = GetMatrixMetrics(f.hMatrix, MM_LastCol)
         For Each t In f.Tabs
             t.Cols = IFMColList(t.ColSpec, MaxCol)
         Next
@@ -242,7 +242,7 @@ Partial Module EncoreFunctions
     End Function
 
     ' Sorts the rows FirstRow..LastRow (form rows of the active tab) by the values in form column
-    ' SortColA, ascending, or descending when flags has bit 1. Section rows keep their places.
+    ' SortColA, ascending, or descending when flags has ISRF_Descending. Section rows keep their places.
     Public Function IFMSortRows(ByVal hInput As Short, ByVal FirstRow As Short, ByVal LastRow As Short, ByVal SortColA As Short, ByVal SortColB As Short, ByVal SortColC As Short, ByVal flags As Short) As Short
         Dim f As IFMForm = IFMGet(hInput)
         Dim t As IFMTab
@@ -260,7 +260,7 @@ Partial Module EncoreFunctions
                 Moved.Add(t.Rows(r - 1))
             End If
         Next
-        If (flags And 1) <> 0 Then
+        If (flags And ISRF_Descending) <> 0 Then
             Moved = Moved.OrderByDescending(Function(x) IFMCellValue(f.hMatrix, x.MtxRow, Col)).ToList()
         Else
             Moved = Moved.OrderBy(Function(x) IFMCellValue(f.hMatrix, x.MtxRow, Col)).ToList()
@@ -385,7 +385,7 @@ Partial Module EncoreFunctions
                     Row.Cells(j).Value = ""
                 Next
             Else
-                Name = GetAPIString(GetRowName(f.hMatrix, t.Rows(i).MtxRow, 1))
+                Name = GetAPIString(GetRowName(f.hMatrix, t.Rows(i).MtxRow, GRN_FlexNames))
                 Row.DefaultCellStyle.BackColor = Color.Empty
                 For j = 0 To t.Cols.Count - 1
                     v = IFMCellValue(f.hMatrix, t.Rows(i).MtxRow, t.Cols(j))
@@ -439,7 +439,7 @@ Partial Module EncoreFunctions
         Dim Tokens As List(Of String)
         Dim First, Last, RowNum As Short
         Dim RowDecimals As Short
-        Dim NumRows As Integer = GetMatrixMetrics(f.hMatrix, 1)
+        Dim NumRows As Integer = GetMatrixMetrics(f.hMatrix, MM_LastRow)
 
         For Each RawLine As String In System.IO.File.ReadAllLines(FileName)
             Line = Trim(Replace(RawLine, vbTab, " "))
