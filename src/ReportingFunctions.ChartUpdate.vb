@@ -55,8 +55,8 @@ Partial Module ReportingFunctions
             Exit Sub
         End If
 
-        FocusName = GetAPIString(GetRowName(hMatrixSales, FocusRow, 1))
-        RowKey = GetAPIString(GetRowName(hMatrixSales, FocusRow, 0))
+        FocusName = GetAPIString(GetRowName(hMatrixSales, FocusRow, GRN_FlexNames))
+        RowKey = GetAPIString(GetRowName(hMatrixSales, FocusRow, GRN_LogicRowNames))
         ' Monthly moving averages come from the matrix's own rolling block, which follows the
         ' month, budget and both YTD blocks with one column per month, the same block
         ' frmEditGraphSpec offers. Daily rolls average the last 7 or 30 day columns (GlobDailyRollName).
@@ -96,7 +96,7 @@ Partial Module ReportingFunctions
                 LagToUse = LagNum
             End If
             If AnchorRow > 0 Then
-                SecondName = GetAPIString(GetRowName(hMatrixSales, AnchorRow, 1))
+                SecondName = GetAPIString(GetRowName(hMatrixSales, AnchorRow, GRN_FlexNames))
             End If
             TheChart.Titles.Add(FocusName + " vs. " + SecondName)
             LabelStr = FocusName
