@@ -123,7 +123,7 @@ Partial Module EncoreFunctions
         Return 0
     End Function
 
-    ' The column count is set afterwards through metric 2 and the rows come from the logic, so the
+    ' The column count is set afterwards through MM_LastCol and the rows come from the logic, so the
     ' total cell count needs no storage of its own here.
     Public Function ResizeMatrix(ByVal hMatrix As Integer, ByVal NumCells As Integer) As Short
         If Mtx(hMatrix) Is Nothing Then Return MtxErr_Bad_RowCol
