@@ -16,7 +16,7 @@ Public Class ChartTests
     End Function
 
     Private Function RowTitle(Row As Short) As String
-        Return GetAPIString(GetRowName(hMatrixSales, Row, 1))
+        Return GetAPIString(GetRowName(hMatrixSales, Row, GRN_FlexNames))
     End Function
 
     ''' <summary>The series holds the row's cells over the shown columns (each taken Lag columns earlier), labelled with the column names.</summary>

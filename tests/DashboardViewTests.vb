@@ -284,7 +284,7 @@ Public Class DashboardViewTests
             SaveProjLoggingFile(FMFileName, "Yes", Saved)
             Dim Projected As Double = Cell(SalesA, LastProj)
             Assert.Equal(1, ReadOldForecasts(GetAPIString(GetColName(hMatrixSales, LastProj))))
-            Dim Spare As Short = CShort(GetMatrixMetrics(hMatrixSales, 2)) - GetNumSpares(GlobModelName) + 1
+            Dim Spare As Short = CShort(GetMatrixMetrics(hMatrixSales, MM_LastCol)) - GetNumSpares(GlobModelName) + 1
             Assert.Equal("from " & MONTHNAMES(10) & " 2026", GetAPIString(GetColName(hMatrixSales, Spare)))
             Assert.Equal(Projected, Cell(SalesA, Spare))
         Finally
@@ -386,7 +386,7 @@ Public Class DashboardViewTests
                                                f.cmdOK.PerformClick()
                                            End Sub)
             Dashboard.EnterEditNoteToolStripMenuItem.PerformClick()
-            Assert.Equal("Row: " & GetAPIString(GetRowName(hMatrixSales, Rent, 1)), RowShown)
+            Assert.Equal("Row: " & GetAPIString(GetRowName(hMatrixSales, Rent, GRN_FlexNames)), RowShown)
             Assert.Equal("Rent went up", GetNote(RowShown.Substring(5), ColShown))
             Dim Shown As Boolean = Dashboard.ShowNotesToolStripMenuItem.Checked
             Dashboard.ShowNotesToolStripMenuItem.PerformClick()
@@ -580,7 +580,7 @@ Public Class DashboardViewTests
             Assert.True(File.Exists(Likes))
             ClickOn(Dashboard.pictRight)
             Dashboard.LikesOnlyToolStripMenuItem.PerformClick()
-            Assert.Equal(GetAPIString(GetRowName(hMatrixSales, Rent, 1)), Dashboard.dvchart.Titles(0).Text)
+            Assert.Equal(GetAPIString(GetRowName(hMatrixSales, Rent, GRN_FlexNames)), Dashboard.dvchart.Titles(0).Text)
             Assert.True(GlobIsLiked)
             ClickOn(Dashboard.pictLike)
             Assert.Equal("0", ReadINIString("RepPack1", "NumReports", Likes))

@@ -142,7 +142,7 @@ Public Class ExcelTests
             Assert.Equal(0, CellAt("Marketing", "Jan 2027"))
             ' Nothing of the unknown row or the row without an account lands anywhere, and the note goes on the
             ' last header column of each imported row.
-            Assert.Equal(0, Enumerable.Range(1, 12).Count(Function(r) CellAt(GetAPIString(GetRowName(hMatrixSales, r, 0)), "Dec 2026") = 7 Or CellAt(GetAPIString(GetRowName(hMatrixSales, r, 0)), "Dec 2026") = 99))
+            Assert.Equal(0, Enumerable.Range(1, 12).Count(Function(r) CellAt(GetAPIString(GetRowName(hMatrixSales, r, GRN_LogicRowNames)), "Dec 2026") = 7 Or CellAt(GetAPIString(GetRowName(hMatrixSales, r, GRN_LogicRowNames)), "Dec 2026") = 99))
             Assert.Contains(Enumerable.Range(1, GlobNumNotes), Function(i) GlobNoteRowName(i) = "Rent" And GlobNoteColName(i) = "Jan 2027" And GlobNoteDesc(i).EndsWith("Plan.xlsx"))
         Finally
             CloseDashboard()

@@ -12,7 +12,7 @@ Public Class ModelTests
     Private Const LastHist As Short = 34, FirstProj As Short = 35, LastProj As Short = 48
 
     Private Shared Function AllCells() As Double(,)
-        Dim Rows As Integer = GetMatrixMetrics(hMatrixSales, 1), Cols As Integer = GetMatrixMetrics(hMatrixSales, 2)
+        Dim Rows As Integer = GetMatrixMetrics(hMatrixSales, MM_LastRow), Cols As Integer = GetMatrixMetrics(hMatrixSales, MM_LastCol)
         Dim Values(Rows, Cols) As Double
         For r As Short = 1 To Rows
             For c As Short = 1 To Cols
@@ -255,7 +255,7 @@ Public Class ModelTests
             Assert.Equal({"Sample"}, Models)
             Assert.Equal(NewFile, FMFileName)
             Assert.True(File.Exists(NewFile))
-            Assert.Equal("Sales - Product A", GetAPIString(GetRowName(hMatrixSales, SalesA, 0)))
+            Assert.Equal("Sales - Product A", GetAPIString(GetRowName(hMatrixSales, SalesA, GRN_LogicRowNames)))
             Assert.Equal(0.0, Cell(SalesA, 1))
             Assert.Equal("Acme Widgets", GetAPIString(GetMatrixVar(hMatrixSales, "CompName", "")))
         Finally

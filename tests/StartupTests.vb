@@ -4,7 +4,7 @@ Public Class StartupTests
         Dim Dashboard As frmDashboard = OpenDashboard()
         Try
             Assert.True(hMatrixSales > 0)
-            Assert.Equal(GetAPIString(GetRowName(hMatrixSales, 1, 0)), "Sales - Product A")
+            Assert.Equal(GetAPIString(GetRowName(hMatrixSales, 1, GRN_LogicRowNames)), "Sales - Product A")
             Dim Grid As DataGridView = Dashboard.gboxMTX.Controls.OfType(Of DataGridView)().First()
             Assert.Contains(Grid.Rows.Cast(Of DataGridViewRow)(), Function(r) CStr(r.HeaderCell.Value) = "Net Income")
         Finally

@@ -81,8 +81,8 @@ Public Class ToolTests
             Assert.True(File.Exists(Blank))
             Dim h As Integer = CreateMatrix(1, 0, 0)
             GetMatrix(h, Blank)
-            Assert.Equal(GetMatrixMetrics(hMatrixSales, 1), GetMatrixMetrics(h, 1))
-            Assert.Equal("Net Income", GetAPIString(GetRowName(h, 12, 0)))
+            Assert.Equal(GetMatrixMetrics(hMatrixSales, MM_LastRow), GetMatrixMetrics(h, MM_LastRow))
+            Assert.Equal("Net Income", GetAPIString(GetRowName(h, 12, GRN_LogicRowNames)))
             DestroyMatrix(h)
             ' The consol and bench logics name the model logic bare ("!Names 'X.XL'"); both compile and list its rows.
             For Each Logic As String In {"main", "consol", "benchmark"}
@@ -151,8 +151,8 @@ Public Class ToolTests
             Dim h As Integer = CreateMatrix(1, 0, 0)
             GetMatrix(h, Blank)
             Dim Rows As New List(Of String)
-            For r As Integer = 1 To GetMatrixMetrics(h, 1)
-                Rows.Add(GetAPIString(GetRowName(h, r, 0)))
+            For r As Integer = 1 To GetMatrixMetrics(h, MM_LastRow)
+                Rows.Add(GetAPIString(GetRowName(h, r, GRN_LogicRowNames)))
             Next
             DestroyMatrix(h)
             ' The shipped tab list names both tabs: the new model has each of their rows once (Net Income only a formula's target
