@@ -153,7 +153,7 @@ Partial Module GlobalFunctionsAndSubs
         Dim AddendStr As String
         Dim Addend2Num As Double
         Dim ExprDivider As Int16
-        Dim SecondChar As String = ""
+        Dim FirstChar As String = ""
         Dim Symbol As String = ""
         Dim Addend2Str As String
         Dim QuoteDivider As Int16
@@ -161,12 +161,11 @@ Partial Module GlobalFunctionsAndSubs
 
         ExpandedArg = ""
 
-        ' Despite its name, SecondChar holds the first character here, which chooses the
-        ' variable branch or the numeric branch.
-        SecondChar = Mid(Linestr, 1, 1)
+        ' The first character chooses the variable branch or the numeric branch.
+        FirstChar = Mid(Linestr, 1, 1)
         WrkStr = Linestr
 
-        If SecondChar = "<" Then
+        If FirstChar = "<" Then
             'Looks like <Fld on left side of expression 
             ExprDivider = InStr(WrkStr, ">", CompareMethod.Text)
             ' Requires at least one character between the angle brackets; "<>" or a missing
@@ -204,9 +203,9 @@ Partial Module GlobalFunctionsAndSubs
                         Symbol = Mid(WrkStr, 1, EndFld1 - 1)
                         WrkStr = Trim(Mid(WrkStr, EndFld1 + 1))
                     Else
-                        SecondChar = Mid(WrkStr, 1, 1)
-                        If SecondChar = "+" Or SecondChar = "-" Or SecondChar = "/" Or SecondChar = "*" Or SecondChar = "%" Then
-                            Symbol = SecondChar
+                        FirstChar = Mid(WrkStr, 1, 1)
+                        If FirstChar = "+" Or FirstChar = "-" Or FirstChar = "/" Or FirstChar = "*" Or FirstChar = "%" Then
+                            Symbol = FirstChar
                             If Len(WrkStr) > 1 Then
                                 WrkStr = Trim(Mid(WrkStr, 2))
                             Else
@@ -217,20 +216,20 @@ Partial Module GlobalFunctionsAndSubs
                             End If
                         End If
                     End If
-                    SecondChar = Mid(WrkStr, 1, 1)
-                    If SecondChar = "<" Then
+                    FirstChar = Mid(WrkStr, 1, 1)
+                    If FirstChar = "<" Then
                         Addend2Num = 0.0
                         ExprDivider = InStr(WrkStr, ">", CompareMethod.Text)
                         If ExprDivider > 2 Then
                             Fld2Title = Mid(WrkStr, 2, ExprDivider - 2)
                             Fld2Num = GetBatchVarNum(Fld2Title)
                         End If
-                    ElseIf SecondChar >= "0" And SecondChar <= "9" Then
+                    ElseIf FirstChar >= "0" And FirstChar <= "9" Then
                         Fld2Num = 0
                         ' The whole remainder must convert to a number; any trailing text
                         ' makes CDbl throw.
                         Addend2Num = CDbl(WrkStr)
-                    ElseIf SecondChar = CStr(Chr(34)) Then
+                    ElseIf FirstChar = CStr(Chr(34)) Then
                         ' Searches for the closing quote from position 2. A result above 2
                         ' means at least one character lies between the quotes.
                         QuoteDivider = InStr(2, WrkStr, CStr(Chr(34)), CompareMethod.Text)
@@ -277,7 +276,7 @@ Partial Module GlobalFunctionsAndSubs
 
             End If
 
-        ElseIf SecondChar >= "0" And SecondChar <= "9" Then
+        ElseIf FirstChar >= "0" And FirstChar <= "9" Then
             'Is a numeric addend
             Fld1Num = 0
             ' For "2 + <B>" EndFld1 is 2, the addend text is "2" and the rest becomes "+ <B>".
@@ -314,18 +313,18 @@ Partial Module GlobalFunctionsAndSubs
                     Symbol = Mid(WrkStr, 1, EndFld1 - 1)
                     WrkStr = Mid(WrkStr, EndFld1 + 1)
                 Else
-                    SecondChar = Mid(WrkStr, 1, 1)
+                    FirstChar = Mid(WrkStr, 1, 1)
                     Symbol = ""
-                    If SecondChar = "+" Then
-                        Symbol = SecondChar
-                    ElseIf SecondChar = "-" Then
-                        Symbol = SecondChar
-                    ElseIf SecondChar = "/" Then
-                        Symbol = SecondChar
-                    ElseIf SecondChar = "*" Then
-                        Symbol = SecondChar
-                    ElseIf SecondChar = "%" Then
-                        Symbol = SecondChar
+                    If FirstChar = "+" Then
+                        Symbol = FirstChar
+                    ElseIf FirstChar = "-" Then
+                        Symbol = FirstChar
+                    ElseIf FirstChar = "/" Then
+                        Symbol = FirstChar
+                    ElseIf FirstChar = "*" Then
+                        Symbol = FirstChar
+                    ElseIf FirstChar = "%" Then
+                        Symbol = FirstChar
                     End If
                     If Symbol <> "" Then
                         ' See if the operand is followed by a numeric value or some other variable in angle brackets?
@@ -333,15 +332,15 @@ Partial Module GlobalFunctionsAndSubs
                     End If
                 End If
 
-                SecondChar = Mid(WrkStr, 1, 1)
-                If SecondChar = "<" Then
+                FirstChar = Mid(WrkStr, 1, 1)
+                If FirstChar = "<" Then
                     Addend2Num = 0.0
                     ExprDivider = InStr(WrkStr, ">", CompareMethod.Text)
                     If ExprDivider > 2 Then
                         Fld2Title = Mid(WrkStr, 2, ExprDivider - 2)
                         Fld2Num = GetBatchVarNum(Fld2Title)
                     End If
-                ElseIf SecondChar >= "0" And SecondChar <= "9" Then
+                ElseIf FirstChar >= "0" And FirstChar <= "9" Then
                     Fld2Num = 0
                     Addend2Num = CDbl(WrkStr)
                 End If
