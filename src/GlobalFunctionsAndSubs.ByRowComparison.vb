@@ -228,18 +228,17 @@ Partial Module GlobalFunctionsAndSubs
         '   First check if there is an .XLS file that needs to be extracted. SpreadSheetST
         '   contains the extension ie .XLS
         If (FileExists(LoadFileName)) Then
-            Dim xlBook As Object
+            Dim xlApp As Object
             ' Option Compare Text makes these comparisons case-insensitive, so ".xlsx" and ".Xls"
             ' match too.
             If (SpreadSheetST = ".XLS" Or SpreadSheetST = ".XLSX") Then
-                ' Despite its name, xlBook holds a late-bound Excel application object. The
-                ' workbook is opened inside it, and all cell access below goes through that
-                ' application's Worksheets.
-                xlBook = CreateObject("Excel.Application")
+                ' The workbook is opened inside a late-bound Excel application, and all cell
+                ' access below goes through that application's Worksheets.
+                xlApp = CreateObject("Excel.Application")
                 Try
-                xlBook.Workbooks.Open(LoadFileName)
-                FileNameCol = GetFileNameCol(xlBook)
-                StoreNameCol = GetStoreNameCol(xlBook)
+                xlApp.Workbooks.Open(LoadFileName)
+                FileNameCol = GetFileNameCol(xlApp)
+                StoreNameCol = GetStoreNameCol(xlApp)
                 ' Without a store name column, rows are named from the file name column.
                 If StoreNameCol = 0 Then StoreNameCol = FileNameCol
 
@@ -288,7 +287,7 @@ Partial Module GlobalFunctionsAndSubs
                     ' spreadsheet column that GetFieldColNum finds for it.
                     If ColType(NomColCounter) = "Field" Then
                         GlobRepFieldName(GlobNumRepFields) = ReadINIString(Section, "ColRowName" & Format(NomColCounter, ""), BRFileName, 0)
-                        GlobRepFieldColNum(GlobNumRepFields) = GetFieldColNum(xlBook, GlobRepFieldName(GlobNumRepFields))
+                        GlobRepFieldColNum(GlobNumRepFields) = GetFieldColNum(xlApp, GlobRepFieldName(GlobNumRepFields))
                     End If
                 Next NomColCounter
 
@@ -303,7 +302,7 @@ Partial Module GlobalFunctionsAndSubs
                     NomRowCounter = 0
                     FirstFilterRow = 0
                     Do Until NomRowCounter > 20
-                        xlSpecs = xlBook.Worksheets(WorksheetNum).Cells(FirstSpreadSheetRow, NomColCounter)
+                        xlSpecs = xlApp.Worksheets(WorksheetNum).Cells(FirstSpreadSheetRow, NomColCounter)
                         If Not IsError(xlSpecs) Then
                             If xlSpecs.Value = "" Then
                                 NomRowCounter = NomRowCounter + 1
@@ -336,7 +335,7 @@ Partial Module GlobalFunctionsAndSubs
                 GoodRowCounter = 0
                 SpreadSheetRow = FirstSpreadSheetRow + 1
                 Do Until NomRowCounter > 20
-                    xlSpecs = xlBook.Worksheets(WorksheetNum).Cells(SpreadSheetRow, FileNameCol)
+                    xlSpecs = xlApp.Worksheets(WorksheetNum).Cells(SpreadSheetRow, FileNameCol)
                     If Not IsError(xlSpecs) Then
                         If xlSpecs.Value = "" Then
                             NomRowCounter = NomRowCounter + 1
@@ -348,7 +347,7 @@ Partial Module GlobalFunctionsAndSubs
                                 End If
                             Else
                                 ' Check the filter field of the row.
-                                xlSpecs = xlBook.Worksheets(WorksheetNum).Cells(SpreadSheetRow, FirstFilterRow)
+                                xlSpecs = xlApp.Worksheets(WorksheetNum).Cells(SpreadSheetRow, FirstFilterRow)
                                 ' A row whose filter field is blank or an error never passes a
                                 ' field filter.
                                 If Not IsError(xlSpecs) Then
@@ -383,7 +382,7 @@ Partial Module GlobalFunctionsAndSubs
                 GoodRowCounter = 0
                 SpreadSheetRow = FirstSpreadSheetRow + 1
                 Do Until NomRowCounter > 20
-                    xlSpecs = xlBook.Worksheets(WorksheetNum).Cells(SpreadSheetRow, FileNameCol)
+                    xlSpecs = xlApp.Worksheets(WorksheetNum).Cells(SpreadSheetRow, FileNameCol)
                     If Not IsError(xlSpecs) Then
                         If xlSpecs.Value = "" Then
                             NomRowCounter = NomRowCounter + 1
@@ -399,7 +398,7 @@ Partial Module GlobalFunctionsAndSubs
                                     End If
                                 Else
                                     ' Check the filter field of the row.
-                                    xlFilterCell = xlBook.Worksheets(WorksheetNum).Cells(SpreadSheetRow, FirstFilterRow)
+                                    xlFilterCell = xlApp.Worksheets(WorksheetNum).Cells(SpreadSheetRow, FirstFilterRow)
                                     If Not IsError(xlFilterCell) Then
                                         If xlFilterCell.Value <> "" Then
                                             If PassesFilter(xlFilterCell.Value, FilterFieldOperator, FilterValue1, FilterValue2) Then
@@ -421,14 +420,14 @@ Partial Module GlobalFunctionsAndSubs
                                 ' by the store name when one is present, and ExcludeRow becomes
                                 ' the row's label in hMatrixBR.
                                 ExcludeRow(GoodRowCounter) = xlSpecs.Value
-                                xlStoreCell = xlBook.Worksheets(WorksheetNum).Cells(SpreadSheetRow, StoreNameCol)
+                                xlStoreCell = xlApp.Worksheets(WorksheetNum).Cells(SpreadSheetRow, StoreNameCol)
                                 If Not IsError(xlStoreCell) Then
                                     If xlStoreCell.Value <> "" Then
                                         ExcludeRow(GoodRowCounter) = xlStoreCell.Value
                                     End If
                                 End If
                                 For RepFieldCounter = 1 To GlobNumRepFields
-                                    xlFieldCell = xlBook.Worksheets(WorksheetNum).Cells(SpreadSheetRow, GlobRepFieldColNum(RepFieldCounter))
+                                    xlFieldCell = xlApp.Worksheets(WorksheetNum).Cells(SpreadSheetRow, GlobRepFieldColNum(RepFieldCounter))
                                     If Not IsError(xlFieldCell) Then
                                         ' A field cell that holds an error is stored as an empty
                                         ' string.
@@ -448,10 +447,10 @@ Partial Module GlobalFunctionsAndSubs
                 ' Alerts are turned off so that closing the unsaved workbook doesn't prompt. Quit
                 ' then ends the Excel process started above.
                 Finally
-                xlBook.DisplayAlerts = False
-                xlBook.Workbooks.Close()
-                xlBook.Application.Quit()
-                xlBook = Nothing
+                xlApp.DisplayAlerts = False
+                xlApp.Workbooks.Close()
+                xlApp.Application.Quit()
+                xlApp = Nothing
                 End Try
             ElseIf SpreadSheetST = ".CSV" Then
                 ' No rows are read from a CSV store table.
