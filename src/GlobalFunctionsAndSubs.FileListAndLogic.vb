@@ -17,7 +17,7 @@ Partial Module GlobalFunctionsAndSubs
         Dim StrCtr As Short
         Dim SFileName As String
         Dim HashRowName As String
-        Dim RowCount As Long
+        Dim hMatrixTemp As Long
         Dim EmbeddedFman As String
         Dim HashCtr As Short
         Dim LastHashCtr As Short
@@ -46,22 +46,22 @@ Partial Module GlobalFunctionsAndSubs
 
             ' The by-row logic must be written before this scratch matrix is created and
             ' associated with it, because the row names are read from the result.
-            RowCount = CreateMatrix(1, 0, 0)
-            Call AssociateLogicWithMatrix(RowCount, EmbeddedFman)
+            hMatrixTemp = CreateMatrix(1, 0, 0)
+            Call AssociateLogicWithMatrix(hMatrixTemp, EmbeddedFman)
 
             ' All rows are taken unless a "~WorkRow" row exists. In that case only the rows above
             ' it are listed; with "~WorkRow" at row 8, rows 1 to 7 are copied.
-            LastHashCtr = GetMatrixMetrics(RowCount, MM_LastRow)
-            Dim hr As Short = GetRowNum(RowCount, "~WorkRow")
+            LastHashCtr = GetMatrixMetrics(hMatrixTemp, MM_LastRow)
+            Dim hr As Short = GetRowNum(hMatrixTemp, "~WorkRow")
             If hr > 0 Then LastHashCtr = hr - 1
             For HashCtr = 1 To LastHashCtr Step 1
-                HashRowName = GetAPIString(GetRowName(RowCount, HashCtr, 0))
+                HashRowName = GetAPIString(GetRowName(hMatrixTemp, HashCtr, 0))
                 StrCtr = StrCtr + 1
                 ReDim Preserve GlobFileList(StrCtr)
                 GlobFileList(StrCtr) = Trim(HashRowName)
             Next
             ' The scratch matrix is destroyed here and is used only within this call.
-            Call DestroyMatrix(RowCount)
+            Call DestroyMatrix(hMatrixTemp)
 
         Else
 
