@@ -130,27 +130,27 @@ Partial Module GlobalFunctionsAndSubs
         Dim LogicFileName As String
         Dim IniFlag As Short
         If ModelName <> "" Then
-            Dim CurMetalCode As String
+            Dim ModelSubDir As String
             Dim INIFileName As String = AppPath & "\models.ini"
             ' The model's SubDir entry in models.ini names the folder holding the logic file, and
             ' GlobModelName is used when that entry is empty.
-            CurMetalCode = ReadINIString(ModelName, "SubDir", INIFileName, IniFlag)
-            If CurMetalCode = "" Then CurMetalCode = GlobModelName
+            ModelSubDir = ReadINIString(ModelName, "SubDir", INIFileName, IniFlag)
+            If ModelSubDir = "" Then ModelSubDir = GlobModelName
             Dim SectionStr As String = "Overall"
             ' The LogicFile name is read from the Overall section of the supplied CS file itself,
             ' not from models.ini.
             LogicFileName = ReadINIString(SectionStr, "LogicFile", CSFileName, IniFlag)
             If LogicFileName <> "" Then
-                If CurMetalCode = "" Then
+                If ModelSubDir = "" Then
                     GetCSLogicFileName = AppPath & "\" & LogicFileName
                 Else
                     ' A colon or a double backslash marks the folder as a full drive or network
                     ' path, so it is used as given; otherwise the folder is taken as relative to
                     ' AppPath.
-                    If InStr(CurMetalCode, ":") > 0 Or InStr(CurMetalCode, "\\") > 0 Then
-                        GetCSLogicFileName = CurMetalCode & "\" & LogicFileName
+                    If InStr(ModelSubDir, ":") > 0 Or InStr(ModelSubDir, "\\") > 0 Then
+                        GetCSLogicFileName = ModelSubDir & "\" & LogicFileName
                     Else
-                        GetCSLogicFileName = AppPath & "\" & CurMetalCode & "\" & LogicFileName
+                        GetCSLogicFileName = AppPath & "\" & ModelSubDir & "\" & LogicFileName
                     End If
                 End If
             Else
