@@ -33,8 +33,8 @@ Partial Module GlobalFunctionsAndSubs
 		Dim ArrayPosition As Short
 		Dim ArrayUnpopulated As Boolean
 		Dim TheCurSource As String
-		Dim BearCol As Short
-		Dim BearRow As Short
+		Dim MtxCol As Short
+		Dim MtxRow As Short
 		Dim BearTabName As String
 		Dim BodyStr As String
 		Dim BodyStrX As String
@@ -126,29 +126,29 @@ Partial Module GlobalFunctionsAndSubs
 			' Finds the first display row that maps to a real matrix row. If there is none, CurRow
 			' ends at NumRows + 1.
 			For CurRow = 1 To NumRows
-				BearCol = 0
-				BearRow = 0
-				EncoreFunctions.IFMGetCellAddress(hInputSales, CurRow, 1, BearRow, BearCol)
-				If BearRow > 0 Then
+				MtxCol = 0
+				MtxRow = 0
+				EncoreFunctions.IFMGetCellAddress(hInputSales, CurRow, 1, MtxRow, MtxCol)
+				If MtxRow > 0 Then
 					Exit For
 				End If
 			Next
 			For CurCol = 1 To NumCols
-				BearCol = 0
-				BearRow = 0
-				EncoreFunctions.IFMGetCellAddress(hInputSales, CurRow, CurCol, BearRow, BearCol)
-				Var = EncoreFunctions.GetColName(hMatrixSales, BearCol)
+				MtxCol = 0
+				MtxRow = 0
+				EncoreFunctions.IFMGetCellAddress(hInputSales, CurRow, CurCol, MtxRow, MtxCol)
+				Var = EncoreFunctions.GetColName(hMatrixSales, MtxCol)
 				RowNumStr = EncoreFunctions.GetAPIString(Var)
 				' Daily models keep column names as they are; other models reformat only the date
 				' columns.
 				If GlobModelType = ModType.Daily Then
 					ColStr1 = RowNumStr
-				ElseIf BearCol <= LastProjMon Then
+				ElseIf MtxCol <= LastProjMon Then
 					ColStr1 = Format(CDate(RowNumStr), "M/d/yyyy")
 				Else
 					ColStr1 = RowNumStr
 				End If
-				' The index is the display column position CurCol, not the matrix column BearCol.
+				' The index is the display column position CurCol, not the matrix column MtxCol.
 				ColStr2 = ColStr1 + "," + Format(CurCol, "")
 				TheCSVFile.WriteLine(ColStr2)
 			Next
@@ -165,9 +165,9 @@ Partial Module GlobalFunctionsAndSubs
 			PrevRowHeader = ""
 			For CurRow = 1 To NumRows
 
-				EncoreFunctions.IFMGetCellAddress(hInputSales, CurRow, 1, BearRow, BearCol)
-				If BearRow > 0 Then
-					Var = EncoreFunctions.GetRowName(hMatrixSales, BearRow, 1)
+				EncoreFunctions.IFMGetCellAddress(hInputSales, CurRow, 1, MtxRow, MtxCol)
+				If MtxRow > 0 Then
+					Var = EncoreFunctions.GetRowName(hMatrixSales, MtxRow, 1)
 					CurRowHeader = EncoreFunctions.GetAPIString(Var)
 					If CurRowHeader <> PrevRowHeader Then
 						CriteriaRowNum = CriteriaRowNum + 1
@@ -187,8 +187,8 @@ Partial Module GlobalFunctionsAndSubs
 		' Searches for the first display row with a real matrix column. FirstCol holds that row
 		' number and is used for the column headings; it stays at 2 if no row is found.
 		For CurRow = 1 To NumRows
-			EncoreFunctions.IFMGetCellAddress(hInputSales, CurRow, 1, BearRow, BearCol)
-			If BearCol > 0 Then
+			EncoreFunctions.IFMGetCellAddress(hInputSales, CurRow, 1, MtxRow, MtxCol)
+			If MtxCol > 0 Then
 				FirstCol = CurRow
 				Exit For
 			End If
@@ -196,11 +196,11 @@ Partial Module GlobalFunctionsAndSubs
 		' ColData1 starts as a single space, so the header line has a blank first cell above the
 		' quoted row headers, followed by one label per display column.
 		For CurCol = 1 To NumCols
-			EncoreFunctions.IFMGetCellAddress(hInputSales, FirstCol, CurCol, BearRow, BearCol)
-			Var = EncoreFunctions.GetColName(hMatrixSales, BearCol)
+			EncoreFunctions.IFMGetCellAddress(hInputSales, FirstCol, CurCol, MtxRow, MtxCol)
+			Var = EncoreFunctions.GetColName(hMatrixSales, MtxCol)
 			RowNumStr = EncoreFunctions.GetAPIString(Var)
-			ColNumArray(CurCol) = BearCol
-			If BearCol <= LastProjMon Then
+			ColNumArray(CurCol) = MtxCol
+			If MtxCol <= LastProjMon Then
 				ColStr1 = Format(CDate(RowNumStr), "M/d/yyyy")
 			Else
 				ColStr1 = RowNumStr
@@ -222,20 +222,20 @@ Partial Module GlobalFunctionsAndSubs
 		NumRows = EncoreFunctions.IFMGetNumRows(hInputSales)
 
 		For CurRow = 1 To NumRows
-			BearCol = 0
-			BearRow = 0
-			EncoreFunctions.IFMGetCellAddress(hInputSales, CurRow, 1, BearRow, BearCol)
-			' Display rows with no matrix row (BearRow 0) are skipped entirely.
-			If BearRow > 0 Then
-				Var = EncoreFunctions.GetRowName(hMatrixSales, BearRow, 1)
+			MtxCol = 0
+			MtxRow = 0
+			EncoreFunctions.IFMGetCellAddress(hInputSales, CurRow, 1, MtxRow, MtxCol)
+			' Display rows with no matrix row (MtxRow 0) are skipped entirely.
+			If MtxRow > 0 Then
+				Var = EncoreFunctions.GetRowName(hMatrixSales, MtxRow, 1)
 				CurRowHeader = EncoreFunctions.GetAPIString(Var)
 				If ExportStyle = "SpreadSheet" Then
 					ColStr2 = """" + CurRowHeader + """"
 					For CurCol = 1 To NumCols
-						BearCol = 0
-						BearRow = 0
-						EncoreFunctions.IFMGetCellAddress(hInputSales, CurRow, CurCol, BearRow, BearCol)
-						EncoreFunctions.GetCell(hMatrixSales, CellValue, BearRow, BearCol)
+						MtxCol = 0
+						MtxRow = 0
+						EncoreFunctions.IFMGetCellAddress(hInputSales, CurRow, CurCol, MtxRow, MtxCol)
+						EncoreFunctions.GetCell(hMatrixSales, CellValue, MtxRow, MtxCol)
 						' "###0.####" keeps at most four decimals and uses no thousands separator,
 						' so 1234.56789 is written as 1234.5679 and 5 is written as 5.
 						ColStr2 = ColStr2 + "," + CellValue.ToString("###0.####", Globalization.CultureInfo.InvariantCulture)
@@ -243,11 +243,11 @@ Partial Module GlobalFunctionsAndSubs
 					TheCSVFile.WriteLine(ColStr2)
 				Else
 					For CurCol = 1 To NumCols
-						BearCol = 0
-						BearRow = 0
-						EncoreFunctions.IFMGetCellAddress(hInputSales, CurRow, CurCol, BearRow, BearCol)
-						EncoreFunctions.GetCell(hMatrixSales, CellValue, BearRow, BearCol)
-						Var = EncoreFunctions.GetColName(hMatrixSales, BearCol)
+						MtxCol = 0
+						MtxRow = 0
+						EncoreFunctions.IFMGetCellAddress(hInputSales, CurRow, CurCol, MtxRow, MtxCol)
+						EncoreFunctions.GetCell(hMatrixSales, CellValue, MtxRow, MtxCol)
+						Var = EncoreFunctions.GetColName(hMatrixSales, MtxCol)
 						RowNumStr = EncoreFunctions.GetAPIString(Var)
 						' Each cell becomes "header",column name,value. The column name here is
 						' the raw matrix name, not the M/d/yyyy form used in the date table.
