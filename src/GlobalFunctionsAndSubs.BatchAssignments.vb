@@ -1377,8 +1377,8 @@ Partial Module GlobalFunctionsAndSubs
                             ' Rows are scanned in order and the first name equal to Arg(0),
                             ' ignoring case, wins; v3 then holds its row number.
                             For v3 = v1 To v2
-                                Dim heyyu As Integer = EncoreFunctions.GetFlexName(hMatrixSales, v3)
-                                TextStr = EncoreFunctions.GetAPIString(heyyu)
+                                Dim FlexNameKey As Integer = EncoreFunctions.GetFlexName(hMatrixSales, v3)
+                                TextStr = EncoreFunctions.GetAPIString(FlexNameKey)
                                 If TextStr = Arg(0) Then
                                     FlexFound = -1
                                     Exit For
@@ -1426,8 +1426,8 @@ Partial Module GlobalFunctionsAndSubs
 
                         If v1 > 0 And v2 >= v1 Then
                             For v3 = v1 To v2
-                                Dim heyyu As Integer = EncoreFunctions.GetFlexName(hMatrixSales, v3)
-                                TextStr = EncoreFunctions.GetAPIString(heyyu)
+                                Dim FlexNameKey As Integer = EncoreFunctions.GetFlexName(hMatrixSales, v3)
+                                TextStr = EncoreFunctions.GetAPIString(FlexNameKey)
 
                                 ' A fuzzy match only needs the row name to start with Arg(0); an
                                 ' exact match needs the whole name equal, ignoring case.
