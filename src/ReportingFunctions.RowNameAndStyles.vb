@@ -157,7 +157,7 @@ DoneMultiColPrint:
     ''' </summary>
     Sub PrintAfter(RepSpecArg As String)
         Dim StartPos As Short, EndPos As Short, AfterString As String, i As Short, LastColStart As Short
-        Dim StartColToPrintOn As Short, letz As Object, num As Short
+        Dim StartColToPrintOn As Short, ThisChar As Object, num As Short
         Dim Quotechar As Object, DoingDash As Object
 
         StartPos = InStr(1, RepSpecArg, "FOR", CompareMethod.Text)
@@ -186,11 +186,11 @@ DoneMultiColPrint:
             ' range. Single columns outside 1 to TotCols are skipped. A range is applied only if
             ' its start is within 1 to TotCols and its end is not below its start.
             For i = StartPos + 1 To Len(RepSpecArg)
-                letz = Mid$(RepSpecArg, i, 1)
-                If letz >= "0" And letz <= "9" Then
-                    LastColStart = LastColStart * 10 + Asc(letz) - 48
+                ThisChar = Mid$(RepSpecArg, i, 1)
+                If ThisChar >= "0" And ThisChar <= "9" Then
+                    LastColStart = LastColStart * 10 + Asc(ThisChar) - 48
                 End If
-                If (letz = "," Or i = Len(RepSpecArg)) Then
+                If (ThisChar = "," Or i = Len(RepSpecArg)) Then
                     If LastColStart > 0 Then
                         If DoingDash = True Then
                             If StartColToPrintOn > 0 And StartColToPrintOn <= TotCols And LastColStart >= StartColToPrintOn Then
@@ -205,7 +205,7 @@ DoneMultiColPrint:
                         End If
                         LastColStart = 0 : DoingDash = False
                     End If
-                ElseIf letz = "-" Then
+                ElseIf ThisChar = "-" Then
                     StartColToPrintOn = LastColStart : DoingDash = True : LastColStart = 0
                 End If
             Next i
@@ -335,7 +335,7 @@ DoneMultiColPrint:
     End Sub
     Sub PrintDecimals(RepSpecArg As String)
         Dim StartPos As Short, DecChar As Short, DecimalVal As Short, i As Short, LastColStart As Short
-        Dim StartColToPrintOn As Short, letz As Object, num As Short
+        Dim StartColToPrintOn As Short, ThisChar As Object, num As Short
         Dim DoingDash As Object
 
         StartPos = InStr(1, RepSpecArg, "FOR", CompareMethod.Text)
@@ -355,9 +355,9 @@ DoneMultiColPrint:
             LastColStart = 0
             DoingDash = False
             For i = StartPos + 1 To Len(RepSpecArg)
-                letz = Mid$(RepSpecArg, i, 1)
-                If letz >= "0" And letz <= "9" Then LastColStart = LastColStart * 10 + Asc(letz) - 48
-                If (letz = "," Or i = Len(RepSpecArg)) Then
+                ThisChar = Mid$(RepSpecArg, i, 1)
+                If ThisChar >= "0" And ThisChar <= "9" Then LastColStart = LastColStart * 10 + Asc(ThisChar) - 48
+                If (ThisChar = "," Or i = Len(RepSpecArg)) Then
                     If LastColStart > 0 Then
                         If DoingDash = True Then
                             If StartColToPrintOn > 0 And StartColToPrintOn <= TotCols And LastColStart >= StartColToPrintOn Then
@@ -372,7 +372,7 @@ DoneMultiColPrint:
                         End If
                         LastColStart = 0 : DoingDash = False
                     End If
-                ElseIf letz = "-" Then
+                ElseIf ThisChar = "-" Then
                     StartColToPrintOn = LastColStart : DoingDash = True : LastColStart = 0
                 End If
             Next i
@@ -390,7 +390,7 @@ DoneMultiColPrint:
     End Sub
     Sub PrintWidthSet(RepSpecArg As String)
         Dim StartPos As Short, ColWidthValue As Short, i As Short, LastColStart As Short
-        Dim StartColToPrintOn As Short, letz As String, num As Short
+        Dim StartColToPrintOn As Short, ThisChar As String, num As Short
         Dim SelCol As String
         Dim DoingDash As Object
 
@@ -410,9 +410,9 @@ DoneMultiColPrint:
             LastColStart = 0
             DoingDash = False
             For i = StartPos + 1 To Len(RepSpecArg)
-                letz = Mid$(RepSpecArg, i, 1)
-                If letz >= "0" And letz <= "9" Then LastColStart = LastColStart * 10 + Asc(letz) - 48
-                If (letz = "," Or i = Len(RepSpecArg)) Then
+                ThisChar = Mid$(RepSpecArg, i, 1)
+                If ThisChar >= "0" And ThisChar <= "9" Then LastColStart = LastColStart * 10 + Asc(ThisChar) - 48
+                If (ThisChar = "," Or i = Len(RepSpecArg)) Then
                     If LastColStart > 0 Then
                         If DoingDash = True Then
                             If StartColToPrintOn > 0 And StartColToPrintOn <= TotCols And LastColStart >= StartColToPrintOn Then
@@ -427,7 +427,7 @@ DoneMultiColPrint:
                         End If
                         LastColStart = 0 : DoingDash = False
                     End If
-                ElseIf letz = "-" Then
+                ElseIf ThisChar = "-" Then
                     StartColToPrintOn = LastColStart : DoingDash = True : LastColStart = 0
                 End If
             Next i
