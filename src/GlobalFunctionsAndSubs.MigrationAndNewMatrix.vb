@@ -79,7 +79,7 @@ Partial Module GlobalFunctionsAndSubs
                     SrcRowNum = GetRowNum(hSrcHMTX, GLLineName)
                     DestRowNum = GetRowNum(hMatrixSales, SFDCLineName)
                     ' A mapping is ignored when either row name is missing from its matrix.
-                    If SrcRowNum <> 0 And DestRowNum <> 0 Then ' Check added 7/15/04 for #212
+                    If SrcRowNum <> 0 And DestRowNum <> 0 Then
                         For j = 1 To SrcColsToCopy
                             If KeyCoord(j) <> 0 Then
                                 GetCell(hSrcHMTX, SrcCellVal, SrcRowNum, KeyCoord(j))
