@@ -171,7 +171,7 @@ Partial Module GlobalFunctionsAndSubs
         ' The DDT copy needs a current model file name, because the destination name is derived
         ' from FMFileName with a .DDT extension.
         If FileExists(CSDDTableFile) And FMFileName <> "" Then
-            DestDDTableFile = GetBaseFileName(FMFileName) & ".DDT" ' TASK #441 To set the DDT file while importing a csd model
+            DestDDTableFile = GetBaseFileName(FMFileName) & ".DDT" ' Sets the DDT file when importing a CSD model
             CopyFile(CSDDTableFile, DestDDTableFile)
         End If
         DestroyMatrix(hSrcHMTX)
