@@ -252,7 +252,7 @@ Partial Module GlobalFunctionsAndSubs
                 GlobEndDateWeek1 = NewFYEnd
                 SetColName(hMatrixSales, 7, GlobEndDateWeek1)
                 Dim DateWeek1ValueStr As Date = DateAdd("d", -6, CDate(GlobEndDateWeek1))
-                SetColName(hMatrixSales, 1, Format(DateWeek1ValueStr, "M/d/yyyy")) 'TFS #602 setting the value of date week1 to modle
+                SetColName(hMatrixSales, 1, Format(DateWeek1ValueStr, "M/d/yyyy")) ' Sets the date of week 1 as column 1's name
             End If
             DoSetLastActDate(GlobEndDateWeek1)
             ' The last actual date defaults to the end of week 1. NewLastActMonth overrides it
