@@ -164,36 +164,36 @@ Partial Public Class frmDashboard
     ''' </summary>
     Private Sub DoSortRows(ByVal hinputSales1 As Integer)
 
-        Dim HerehInput As Integer = hinputSales1
+        Dim hInputForm As Integer = hinputSales1
 
-        Dim LeftCol As Short
-        Dim RightCol As Short
         Dim TopRow As Short
+        Dim LeftCol As Short
         Dim BottomRow As Short
+        Dim RightCol As Short
         Dim Row As Short
         Dim Col As Short
 
-        Call IFMGetFocusCell(-HerehInput, Row, Col)
+        Call IFMGetFocusCell(-hInputForm, Row, Col)
 
-        Call IFMGetCurSel(HerehInput, LeftCol, RightCol, TopRow, BottomRow)
-        ' With no selection the bounds fall back to focus values: the right column to FocusCol and
-        ' the left column to the focused row read above.
-        If RightCol = 0 Then
-            RightCol = FocusCol
-        End If
+        Call IFMGetCurSel(hInputForm, TopRow, LeftCol, BottomRow, RightCol)
+        ' With no selection the bounds fall back to focus values: the left (sort) column to FocusCol
+        ' and the top row to the focused row read above.
         If LeftCol = 0 Then
-            LeftCol = Row
+            LeftCol = FocusCol
+        End If
+        If TopRow = 0 Then
+            TopRow = Row
         End If
 
         If JustDidSort Then
-            IFMSortRows(HerehInput, LeftCol, TopRow, RightCol, 0, 0, 0)
+            IFMSortRows(hInputForm, TopRow, BottomRow, LeftCol, 0, 0, 0)
             JustDidSort = 0
         Else
-            IFMSortRows(HerehInput, LeftCol, TopRow, RightCol, 0, 0, 1)
+            IFMSortRows(hInputForm, TopRow, BottomRow, LeftCol, 0, 0, 1)
             JustDidSort = -1
         End If
 
-        IFMRefreshDisplay(HerehInput)
+        IFMRefreshDisplay(hInputForm)
 
     End Sub
     ''' <summary>
