@@ -344,18 +344,17 @@ Partial Public Class frmDashboard
     ''' </summary>
     Private Function DoTheSum(ByVal hmatrixsales As Integer) As String
         Dim ThisByRow As Short, ThisByCol As Short, SRow As Short, SCol As Short, ERow As Short, ECol As Short
-        Dim MatrixValue As Double, mRow As Short, mCol As Short, ByRow As Short, FocRow As Short, FocCol As Short
+        Dim MatrixValue As Double, mRow As Short, mCol As Short, hGrid As Short, FocRow As Short, FocCol As Short
         Dim RetStr As String, Tot As Double, CountThem As Integer, Avg As Double
 
         CountThem = 0
         Tot = 0.0
         Avg = 0.0
-        ' ByRow holds the grid handle here, not a row number. -ByRow requests the focus cell the
-        ' same way the paste does.
-        ByRow = hInput
+        ' -hGrid requests the focus cell the same way the paste does.
+        hGrid = hInput
 
-        IFMGetFocusCell(-ByRow, FocRow, FocCol)
-        IFMGetCurSel(ByRow, SRow, SCol, ERow, ECol)
+        IFMGetFocusCell(-hGrid, FocRow, FocCol)
+        IFMGetCurSel(hGrid, SRow, SCol, ERow, ECol)
         ' With no selection, only the focus cell is summed.
         If SCol = 0 Then
             SCol = FocCol
@@ -402,7 +401,7 @@ Partial Public Class frmDashboard
     ''' </summary>
     Private Sub DoTheCopy(hMatrixSales As Integer, CopyType As String)
         Dim mRow As Short, mCol As Short, FirstByRow As Short, lastbyrow As Short, FirstByCol As Short, lastbycol As Short
-        Dim ByRow As Short, ByCol As Short, Temp As String, MatrixValue As Double, FocRow As Short, FocCol As Short
+        Dim hGrid As Short, ByRow As Short, ByCol As Short, Temp As String, MatrixValue As Double, FocRow As Short, FocCol As Short
         Dim DataStr As String
 
         DataStr = ""
@@ -411,9 +410,9 @@ Partial Public Class frmDashboard
         ' The clipboard is cleared first, so an exception while the text is built leaves it empty.
         My.Computer.Clipboard.Clear()
 
-        ByRow = hInput
-        IFMGetFocusCell(-ByRow, FocRow, FocCol)
-        IFMGetCurSel(ByRow, FirstByRow, FirstByCol, lastbyrow, lastbycol)
+        hGrid = hInput
+        IFMGetFocusCell(-hGrid, FocRow, FocCol)
+        IFMGetCurSel(hGrid, FirstByRow, FirstByCol, lastbyrow, lastbycol)
         If FirstByCol = 0 Then
             FirstByCol = FocCol
             lastbycol = FocCol
