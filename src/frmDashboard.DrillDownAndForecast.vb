@@ -576,10 +576,10 @@ Partial Public Class frmDashboard
         Dim SelEndRow As Int16
         Dim SelEndCol As Int16
         Dim CurrRowNum As Int16
-        Dim CurrColNum As Int16
+        Dim MtxRowNum As Int16
         Dim RecordsInSelectedBlock As Int16
         Dim RecordsCanForecast As Int16
-        Dim FirstCol As Int16
+        Dim MtxColNum As Int16
         Dim InputHandle As Int16
         Dim ReturnCode As Object
 
@@ -704,17 +704,17 @@ Partial Public Class frmDashboard
                 Call ForecastRow(RowName, StartYear, StartMonth, EndYear, EndMonth, FCSTHowType, EndFType, CurrBudget, TempS, TempString)
             Else
                 For CurrRowNum = SelStartRow To SelEndRow
-                    CurrColNum = 0
-                    ' Maps each selected form row to its matrix row in CurrColNum. A result of 0
+                    MtxRowNum = 0
+                    ' Maps each selected form row to its matrix row. A result of 0
                     ' means the form row has no matrix row.
-                    ReturnCode = IFMGetCellAddress(InputHandle, CurrRowNum, 1, CurrColNum, FirstCol)
+                    ReturnCode = IFMGetCellAddress(InputHandle, CurrRowNum, 1, MtxRowNum, MtxColNum)
                     ' RecordsInSelectedBlock stays 0, so this counts consecutive unmapped form
                     ' rows. Any mapped row is forecast and resets the count.
-                    If CurrColNum = RecordsInSelectedBlock Then
+                    If MtxRowNum = RecordsInSelectedBlock Then
                         RecordsCanForecast = RecordsCanForecast + 1
                     Else
-                        If CurrColNum > 0 Then
-                            RowName = GetAPIString(GetRowName(hMatrixSales, CurrColNum, 0))
+                        If MtxRowNum > 0 Then
+                            RowName = GetAPIString(GetRowName(hMatrixSales, MtxRowNum, 0))
                             Call ForecastRow(RowName, StartYear, StartMonth, EndYear, EndMonth, FCSTHowType, EndFType, CurrBudget, TempS, TempString)
                             RecordsCanForecast = 0
                         End If
