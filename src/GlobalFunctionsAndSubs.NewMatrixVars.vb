@@ -23,7 +23,7 @@ Partial Module GlobalFunctionsAndSubs
         Dim CurrOBCol As Short
         Dim CYChar As String
         Dim LYChar As String
-        Dim CurrFiscalYear As Short
+        Dim NumHistMonths As Short
         Dim LYOpenBalCol As Short
         Dim NumQtrs As Short
         Dim NumYears As Short
@@ -90,7 +90,7 @@ Partial Module GlobalFunctionsAndSubs
         Dim LastBudYTD As Short
         ' A single As clause types every name in this list, so all of them are Short.
         Dim i, NumOfSpecials, NumAddlYTD, FirstProjMon, LastProjMon, NumAvgMonths As Short
-        Dim FiscalYearAsC As Short
+        Dim NumHistYears As Short
         Dim NumProjYearsAsMonths As Short
         Dim FirstFcstDisplayMon, LastFcstProtectedMon As Short
         Dim NumBudMons, NumAddlBudYTD, NumBudMonths, NumBudQtrs As Short
@@ -107,9 +107,9 @@ Partial Module GlobalFunctionsAndSubs
 
         ' Then the column header and formula column variables.
 
-        CurrFiscalYear = GetNumHistMonths(GlobModelName)
-        ' CurrFiscalYear holds the number of history months, not a year. CYOpenBalCol is added to
-        ' it below to skip the opening-balance columns before the current year's first month.
+        NumHistMonths = GetNumHistMonths(GlobModelName)
+        ' CYOpenBalCol is added to NumHistMonths below to skip the opening-balance columns before
+        ' the current year's first month.
         CYOpenBalCol = GetHistOpenBalCols(GlobModelName)
         NumAddlMons = GetNumProjMonths(GlobModelName)
         NumMons = GetNumMonths(GlobModelName)
@@ -117,7 +117,7 @@ Partial Module GlobalFunctionsAndSubs
         NumYears = GetNumYears(GlobModelName)
         ' This is a count of history years, for example 24 history months / 12 = 2. A count that
         ' is not a multiple of 12 is rounded, not truncated.
-        FiscalYearAsC = CurrFiscalYear / 12
+        NumHistYears = NumHistMonths / 12
         NumSpares = GetNumSpares(GlobModelName)
         FiscalMonths = GetTotMatrixCols(GlobModelName)
 
@@ -126,7 +126,7 @@ Partial Module GlobalFunctionsAndSubs
         NumProjYearsAsMonths = GetMatrixVarInt(hMatrixSales, "NumProjYearsAsMonths", 0)
 
         ' For example, 2 history years, plus 1, plus 0 projection years as months gives 3.
-        Call SetMatrixVar(hMatrixSales, "ProtectedYears", Format(FiscalYearAsC + 1 + NumProjYearsAsMonths, ""))
+        Call SetMatrixVar(hMatrixSales, "ProtectedYears", Format(NumHistYears + 1 + NumProjYearsAsMonths, ""))
 
         ' Spare columns fill the very end of the matrix. With FiscalMonths = 100 and NumSpares =
         ' 3, Spare1 to Spare3 are columns 98, 99 and 100.
@@ -178,15 +178,15 @@ Partial Module GlobalFunctionsAndSubs
         ' Now the actual column variables
         ' First the obvious ones.
 
-        Call SetMatrixVar(hMatrixSales, "CYActFirstMon", Format(CurrFiscalYear + CYOpenBalCol + 1, ""))
+        Call SetMatrixVar(hMatrixSales, "CYActFirstMon", Format(NumHistMonths + CYOpenBalCol + 1, ""))
         ' For example, with 24 history months and 1 opening-balance column, CYActFirstMon is 26,
         ' LYActFirstMon is 14 and CYActLastMon is 37.
-        Call SetMatrixVar(hMatrixSales, "LYActFirstMon", Format(CurrFiscalYear + CYOpenBalCol + 1 - 12, ""))
-        Call SetMatrixVar(hMatrixSales, "CYActLastMon", Format(CurrFiscalYear + CYOpenBalCol + 12, ""))
+        Call SetMatrixVar(hMatrixSales, "LYActFirstMon", Format(NumHistMonths + CYOpenBalCol + 1 - 12, ""))
+        Call SetMatrixVar(hMatrixSales, "CYActLastMon", Format(NumHistMonths + CYOpenBalCol + 12, ""))
 
         ' This is the absolute column of the last actual month. With GlobLastActMonth = 5 it is 5
         ' + 24 + 1 = 30, so the same month last year is 18 and next year is 42.
-        CurrOBCol = GlobLastActMonth + CurrFiscalYear + CYOpenBalCol
+        CurrOBCol = GlobLastActMonth + NumHistMonths + CYOpenBalCol
         LYOpenBalCol = CurrOBCol - 12
         NYActMon = CurrOBCol + 12
 
@@ -197,7 +197,7 @@ Partial Module GlobalFunctionsAndSubs
         If GlobLastActMonth > 2 Then
             ' From month 3 onward, display starts at the current year's first month, and every
             ' actual month so far is protected.
-            FirstFcstDisplayMon = CurrFiscalYear + CYOpenBalCol + 1
+            FirstFcstDisplayMon = NumHistMonths + CYOpenBalCol + 1
             LastFcstProtectedMon = GlobLastActMonth
         Else
             ' In months 1 and 2, display reaches back two columns into last year. With CurrOBCol =
@@ -283,7 +283,7 @@ Partial Module GlobalFunctionsAndSubs
             ' The averages are indexed like the months: the offset to the block, plus 12 per
             ' history year, plus the last actual month. For example, 60 + 12 + 0 + 0 + 24 + 5 =
             ' 101, so LYActAvg is 89 and NYActAvg is 113.
-            CYActAvg = NumMons + NumBudMons + NumAddlYTD + NumAddlBudYTD + FiscalYearAsC * 12 + GlobLastActMonth
+            CYActAvg = NumMons + NumBudMons + NumAddlYTD + NumAddlBudYTD + NumHistYears * 12 + GlobLastActMonth
             LYActAvg = CYActAvg - 12
             NYActAvg = CYActAvg + 12
             ' With the same numbers the average block starts at 73. LastProjAvg is then the
@@ -336,7 +336,7 @@ Partial Module GlobalFunctionsAndSubs
         Call SetMatrixVar(hMatrixSales, "LastBudAvg", Format(LastBudAvg, ""))
         ' These counts are read again from the model before the quarter section, overwriting the
         ' values read earlier.
-        CurrFiscalYear = GetNumHistMonths(GlobModelName)
+        NumHistMonths = GetNumHistMonths(GlobModelName)
 
         NumQtrs = GetNumQtrs(GlobModelName)
 
@@ -347,7 +347,7 @@ Partial Module GlobalFunctionsAndSubs
             ' at the last history quarter.
             CYActQtr = NumMons + NumBudMons + NumAddlYTD + NumAddlBudYTD _
             + NumAvgMonths + NumBudMonths _
-            + (CurrFiscalYear / 3) + Int(GlobLastActMonth / 3)
+            + (NumHistMonths / 3) + Int(GlobLastActMonth / 3)
             LYActQtr = CYActQtr - 4
             NYActQtr = CYActQtr + 4
             FirstHistQtr = NumMons + NumBudMons + NumAddlYTD + NumAddlBudYTD + NumAvgMonths + NumBudMonths + 1
@@ -415,7 +415,7 @@ Partial Module GlobalFunctionsAndSubs
             ' gives 143, with LYActYear 142 and NYActYear 144.
             CYActYear = NumMons + NumBudMons + NumAddlYTD + NumAddlBudYTD _
             + NumAvgMonths + NumBudMonths + NumQtrs + NumBudQtrs _
-            + FiscalYearAsC + 1
+            + NumHistYears + 1
 
             LYActYear = CYActYear - 1
             NYActYear = CYActYear + 1
@@ -500,7 +500,7 @@ Partial Module GlobalFunctionsAndSubs
         ' months. Current, last and next year are therefore 12 columns apart, just as in the month
         ' block.
         If NumAddlYTD > 0 Then
-            CYActYTD = NumMons + NumBudMons + FiscalYearAsC * 12 + GlobLastActMonth
+            CYActYTD = NumMons + NumBudMons + NumHistYears * 12 + GlobLastActMonth
             LYActYTD = CYActYTD - 12
             LY1ActYTD = LYActYTD - 12
             NYActYTD = CYActYTD + 12
@@ -515,13 +515,13 @@ Partial Module GlobalFunctionsAndSubs
             ' history years plus one.
             CYActYTD = NumMons + NumBudMons + NumAddlYTD + NumAddlBudYTD _
             + NumAvgMonths + NumBudMonths + NumQtrs + NumBudQtrs + NumYears _
-            + NumAddlYears + NumBudYears + FiscalYearAsC + 1
+            + NumAddlYears + NumBudYears + NumHistYears + 1
             LYActYTD = CYActYTD - 1
             LY1ActYTD = LYActYTD - 1
             NYActYTD = CYActYTD + 1
             ' In the per-year layout, the first history YTD column is the one holding the first
             ' history year.
-            FirstHistYTD = CYActYTD - FiscalYearAsC
+            FirstHistYTD = CYActYTD - NumHistYears
             LastHistYTD = CYActYTD
             CYActFirstYTD = LastHistYTD
             FirstProjYTD = LastHistYTD + 1
@@ -556,7 +556,7 @@ Partial Module GlobalFunctionsAndSubs
             ' the first and last budget YTD columns are that same column.
             CYBudYTD = NumMons + NumBudMons + NumAddlYTD + NumAddlBudYTD _
             + NumAvgMonths + NumBudMonths + NumQtrs + NumBudQtrs + NumYears _
-            + NumAddlYears + NumBudYears + FiscalYearAsC + NumYTDs + 1
+            + NumAddlYears + NumBudYears + NumHistYears + NumYTDs + 1
             FirstBudYTD = CYBudYTD
             LastBudYTD = CYBudYTD
         End If
@@ -574,7 +574,7 @@ Partial Module GlobalFunctionsAndSubs
             ' adding the history years plus one, the same way as for years and YTD.
             CYActYearINP = NumMons + NumBudMons + NumAddlYTD + NumAddlBudYTD _
             + NumAvgMonths + NumBudMonths + NumQtrs + NumBudQtrs + NumYears _
-            + NumAddlYears + NumBudYears + NumYTDs + NumBudYTD + FiscalYearAsC + 1
+            + NumAddlYears + NumBudYears + NumYTDs + NumBudYTD + NumHistYears + 1
             LYActYearINP = CYActYearINP - 1
             NYActYearINP = CYActYearINP + 1
         Else
@@ -630,15 +630,15 @@ Partial Module GlobalFunctionsAndSubs
 
         ' The month markers sit one column past the last actual month in this year, last year and
         ' the year before. With CurrOBCol = 30 they are 31, 19 and 7.
-        MonthMarkerCol = CYOpenBalCol + CurrFiscalYear + CurrMon + 1
+        MonthMarkerCol = CYOpenBalCol + NumHistMonths + CurrMon + 1
         Call SetMatrixVar(hMatrixSales, "MonthMarkCol", Format(MonthMarkerCol, ""))
-        MonthMarkerCol = CYOpenBalCol + CurrFiscalYear + CurrMon + 1 - 12
+        MonthMarkerCol = CYOpenBalCol + NumHistMonths + CurrMon + 1 - 12
         Call SetMatrixVar(hMatrixSales, "MonthMarkCol1", Format(MonthMarkerCol, ""))
-        MonthMarkerCol = CYOpenBalCol + CurrFiscalYear + CurrMon + 1 - 24
+        MonthMarkerCol = CYOpenBalCol + NumHistMonths + CurrMon + 1 - 24
         Call SetMatrixVar(hMatrixSales, "MonthMarkCol2", Format(MonthMarkerCol, ""))
         ' The quarter marker adds no block offset, unlike CYActQtr, so it counts quarters from
         ' one. With 24 history months and month 5 it is 8 + 1 + 1 = 10.
-        MonthMarkerCol = CurrFiscalYear / 3 + Int(CurrMon / 3) + 1
+        MonthMarkerCol = NumHistMonths / 3 + Int(CurrMon / 3) + 1
         Call SetMatrixVar(hMatrixSales, "QtrMarkCol", Format(MonthMarkerCol, ""))
         ' Each earlier year is 4 quarters back, so from 10 the next markers are 6 and then 2.
         MonthMarkerCol = MonthMarkerCol - 4
