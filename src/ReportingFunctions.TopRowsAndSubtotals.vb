@@ -527,7 +527,7 @@ Partial Module ReportingFunctions
         ' [2803854]
         ' 
         '-----------------------------------------------------------------------------------------------
-        Dim CommaLoc As Short
+        Dim QuotePos As Short
         Dim FirstPart As String
         Dim ListFile As String
         Dim TopPercent As Short
@@ -553,19 +553,19 @@ Partial Module ReportingFunctions
         Dim ListTotals() As Double
         Dim OtherRowTotal As Double
 
-        ' CommaLoc actually holds the position of the first quote. The text before it is the
-        ' count and the quoted text after it is the file name.
-        CommaLoc = InStr(RepSpecArg, "'")
-        If CommaLoc = 0 Then
-            CommaLoc = InStr(RepSpecArg, Chr(34))
+        ' The text before the first quote is the count and the quoted text after it is the file
+        ' name.
+        QuotePos = InStr(RepSpecArg, "'")
+        If QuotePos = 0 Then
+            QuotePos = InStr(RepSpecArg, Chr(34))
         End If
-        FirstPart = Mid(RepSpecArg, 1, CommaLoc - 1)
+        FirstPart = Mid(RepSpecArg, 1, QuotePos - 1)
         ' Val reads the leading number, so " 3 " gives 3, and text with no leading number
         ' gives 0, which prints no rows.
         TopPercent = Val(FirstPart)
         ' As in the other quote parsers, the last character is dropped as the closing quote,
         ' so "'AbsRows.csv'" yields AbsRows.csv.
-        ListFile = Mid(RepSpecArg, CommaLoc + 1, Len(RepSpecArg) - CommaLoc - 1)
+        ListFile = Mid(RepSpecArg, QuotePos + 1, Len(RepSpecArg) - QuotePos - 1)
 
 
         '---------------------------------------------------------------------
