@@ -34,11 +34,10 @@ Partial Module GlobalFunctionsAndSubs
         Dim FMFileSystemObject0 As Object
         ' Writer for the regenerated main logic file. It must be closed before the file is
         ' compiled, so that buffered output reaches disk.
-        Dim FMFileSystemObject1 As System.IO.StreamWriter
-        ' Despite its name, FSO holds the read-only TextStream over the old model logic file.
+        Dim NewLogicWriter As System.IO.StreamWriter
         ' Every scan and copy loop below advances this one shared reader, so the old file's
         ' sections must appear in the order the loops expect.
-        Dim FSO As Object
+        Dim OldLogicStream As Object
         Dim NewModelPath As String
         Dim ErrNumber As Short
         Dim ProjFileName As String
@@ -317,7 +316,7 @@ Partial Module GlobalFunctionsAndSubs
         ' Get a handle to the existing file
         FMFile0 = FMFileSystemObject0.GetFile(ModelLogicFileName)
         ' Mode 1 is the FileSystemObject ForReading mode.
-        FSO = FMFile0.OpenAsTextStream(1)
+        OldLogicStream = FMFile0.OpenAsTextStream(1)
 
         WriteLineToOutput(txtCloneOutput, " ")
         WriteLineToOutput(txtCloneOutput, "Re-creating logic file: " + NewLogicFileName)
@@ -325,26 +324,26 @@ Partial Module GlobalFunctionsAndSubs
             Kill(NewLogicFileName)
         End If
 
-        FMFileSystemObject1 = New System.IO.StreamWriter(NewLogicFileName)
+        NewLogicWriter = New System.IO.StreamWriter(NewLogicFileName)
 
         'Start writing logic file
-        FMFileSystemObject1.WriteLine("// FILE NOTES")
+        NewLogicWriter.WriteLine("// FILE NOTES")
         ' The header lines are the only text written before the generated part 1.
-        FMFileSystemObject1.WriteLine("// BrisaTra Model: " & NewModelName & " - " & NewModelDescription)
-        FMFileSystemObject1.WriteLine("// Date created: " & CurrDateAndTime)
-        FMFileSystemObject1.WriteLine("// ")
-        FMFileSystemObject1.WriteLine("//*************************************************************************")
+        NewLogicWriter.WriteLine("// BrisaTra Model: " & NewModelName & " - " & NewModelDescription)
+        NewLogicWriter.WriteLine("// Date created: " & CurrDateAndTime)
+        NewLogicWriter.WriteLine("// ")
+        NewLogicWriter.WriteLine("//*************************************************************************")
 
         ' The generated section comes first. Everything the old file holds before its ByRow line
         ' is read below only to be discarded, so this output replaces it.
-        CloneGeneratePart1(FMFileSystemObject1, HistOpenBalCols, NumHistMonths, NumProjMonths, NumBudMonths, MovAvgCols, NumAddlYears, NumSpares, TotCols) '1. Number sums, standard ratios and column variables section.
+        CloneGeneratePart1(NewLogicWriter, HistOpenBalCols, NumHistMonths, NumProjMonths, NumBudMonths, MovAvgCols, NumAddlYears, NumSpares, TotCols) '1. Number sums, standard ratios and column variables section.
 
         WriteLineToOutput(txtCloneOutput, "  Finished generating part 1.")
 
         ' Skip phase: lines are read and dropped until a trimmed line starts with ByRow, compared
         ' without regard to case. If the end of the file comes first, the loop stops and none of
         ' the copy phases below write anything from the old file.
-        CurrLine = FSO.ReadLine
+        CurrLine = OldLogicStream.ReadLine
         TempStr = Trim(CurrLine)
 
         'find by row section
@@ -356,10 +355,10 @@ Partial Module GlobalFunctionsAndSubs
                 IsPartOfCreatedSum = 0
             Else
                 ' continue to analyze lines following Column ... files.
-                CurrLine = FSO.ReadLine
+                CurrLine = OldLogicStream.ReadLine
                 TempStr = Trim(CurrLine)
 
-                If FSO.AtEndOfStream Then
+                If OldLogicStream.AtEndOfStream Then
                     IsPartOfCreatedSum = 0
                 End If
             End If
@@ -370,20 +369,20 @@ Partial Module GlobalFunctionsAndSubs
 
         'now write the rest from the original logic file until we get to a Column line or the End Bud marker
 
-        If FSO.AtEndOfStream = False Then
+        If OldLogicStream.AtEndOfStream = False Then
             ' Writes the ByRow line itself, then copies lines until one starts with Column or
             ' contains End Bud. That stopping line is consumed but not written.
-            FMFileSystemObject1.WriteLine(CurrLine)
+            NewLogicWriter.WriteLine(CurrLine)
             IsPartOfCreatedSum = -1
 
-            Do While (IsPartOfCreatedSum = -1) And (FSO.Atendofstream = False)
-                CurrLine = FSO.Readline()
+            Do While (IsPartOfCreatedSum = -1) And (OldLogicStream.Atendofstream = False)
+                CurrLine = OldLogicStream.Readline()
                 If LineStartsWith(CurrLine, "Column ") Or
                    ContainsMarker(CurrLine, "End Bud") Then
                     'new section header found in logic file. set flag to stop loop
                     IsPartOfCreatedSum = 0
                 Else
-                    FMFileSystemObject1.WriteLine(CurrLine)
+                    NewLogicWriter.WriteLine(CurrLine)
                 End If
             Loop
 
@@ -391,16 +390,16 @@ Partial Module GlobalFunctionsAndSubs
 
         ' Generated sums come next, taking the place of the old file's lines between that stopping
         ' line and ByColumn.
-        FMFileSystemObject1.WriteLine("//**************  Sum months into years in prep for Proj Years calcs *****************************")
-        CloneGenerateInitialColCalcs(FMFileSystemObject1, HistOpenBalCols, NumHistMonths, NumProjMonths, NumBudMonths, MovAvgCols, NumAddlYears, NumSpares, TotCols)
+        NewLogicWriter.WriteLine("//**************  Sum months into years in prep for Proj Years calcs *****************************")
+        CloneGenerateInitialColCalcs(NewLogicWriter, HistOpenBalCols, NumHistMonths, NumProjMonths, NumBudMonths, MovAvgCols, NumAddlYears, NumSpares, TotCols)
 
         ' Discards the old lines up to the ByColumn header. They are dropped rather than copied
         ' because the generated sums above replace them.
-        If FSO.AtEndOfStream = False Then
-            FMFileSystemObject1.WriteLine("//**************  Proj Years *****************************")
+        If OldLogicStream.AtEndOfStream = False Then
+            NewLogicWriter.WriteLine("//**************  Proj Years *****************************")
             IsPartOfCreatedSum = -1
-            Do While (IsPartOfCreatedSum = -1) And (FSO.AtendofStream = False)
-                CurrLine = FSO.Readline()
+            Do While (IsPartOfCreatedSum = -1) And (OldLogicStream.AtendofStream = False)
+                CurrLine = OldLogicStream.Readline()
                 If LineStartsWith(CurrLine, "ByColumn") Then
                     'ByColumn header found in logic file. set flag to stop loop
                     IsPartOfCreatedSum = 0
@@ -410,19 +409,19 @@ Partial Module GlobalFunctionsAndSubs
 
         'copy the ByColumn section of the original logic file up to and including EndByColumn.
 
-        If FSO.AtEndOfStream = False Then
+        If OldLogicStream.AtEndOfStream = False Then
             ' CurrLine is the ByColumn header found above. The block through EndByColumn is copied
             ' verbatim with both ends included, since both branches write the line.
-            FMFileSystemObject1.WriteLine(CurrLine)
+            NewLogicWriter.WriteLine(CurrLine)
             IsPartOfCreatedSum = -1
-            Do While (IsPartOfCreatedSum = -1) And (FSO.AtendofStream = False)
-                CurrLine = FSO.Readline()
+            Do While (IsPartOfCreatedSum = -1) And (OldLogicStream.AtendofStream = False)
+                CurrLine = OldLogicStream.Readline()
                 If LineStartsWith(CurrLine, "EndByColumn") Then
                     'EndByColumn found in logic file. set flag to stop loop
                     IsPartOfCreatedSum = 0
-                    FMFileSystemObject1.WriteLine(CurrLine)
+                    NewLogicWriter.WriteLine(CurrLine)
                 Else
-                    FMFileSystemObject1.WriteLine(CurrLine)
+                    NewLogicWriter.WriteLine(CurrLine)
                 End If
             Loop
         End If
@@ -430,26 +429,26 @@ Partial Module GlobalFunctionsAndSubs
         ' The generated column calcs, beginning balances and YOY calcs follow the copied ByColumn
         ' block in this fixed order. The old file's lines up to Begin Ratios are skipped
         ' afterwards.
-        CloneGenerateColCalcs(FMFileSystemObject1, HistOpenBalCols, NumHistMonths, NumProjMonths, NumBudMonths, MovAvgCols, NumAddlYears, NumSpares, TotCols)
+        CloneGenerateColCalcs(NewLogicWriter, HistOpenBalCols, NumHistMonths, NumProjMonths, NumBudMonths, MovAvgCols, NumAddlYears, NumSpares, TotCols)
         WriteLineToOutput(txtCloneOutput, "  Finished generating the column calculations.")
 
         '2b. Beginning Balance Calcs
-        CloneBeginningBalanceCalcs(FMFileSystemObject1, ProjFileName, HistOpenBalCols, NumHistMonths, NumProjMonths, NumBudMonths, MovAvgCols, NumYears, NumAddlYears, NumSpares)
-        FMFileSystemObject1.WriteLine("//**************  End of Beginning Balance Calculations *****************************")
+        CloneBeginningBalanceCalcs(NewLogicWriter, ProjFileName, HistOpenBalCols, NumHistMonths, NumProjMonths, NumBudMonths, MovAvgCols, NumYears, NumAddlYears, NumSpares)
+        NewLogicWriter.WriteLine("//**************  End of Beginning Balance Calculations *****************************")
 
         WriteLineToOutput(txtCloneOutput, "  Finished Beginning Balance Calcs")
         ' 3. Generate YOY calcs
 
-        CloneGenerateYOYCalcs(FMFileSystemObject1, ProjFileName, HistOpenBalCols, NumHistMonths, NumProjMonths, NumBudMonths, MovAvgCols, NumAddlYears)
+        CloneGenerateYOYCalcs(NewLogicWriter, ProjFileName, HistOpenBalCols, NumHistMonths, NumProjMonths, NumBudMonths, MovAvgCols, NumAddlYears)
         WriteLineToOutput(txtCloneOutput, "  FInished YOY Calcs")
 
         'skip the rest of the original file up to the Begin Ratios marker
-        If FSO.AtEndOfStream = False Then
+        If OldLogicStream.AtEndOfStream = False Then
             ' Discards the old file up to the Begin Ratios line and echoes each skipped line to
             ' the output box, so the user can see what was dropped.
             IsPartOfCreatedSum = -1
-            Do While (IsPartOfCreatedSum = -1) And (FSO.AtendofStream = False)
-                CurrLine = FSO.Readline()
+            Do While (IsPartOfCreatedSum = -1) And (OldLogicStream.AtendofStream = False)
+                CurrLine = OldLogicStream.Readline()
                 WriteLineToOutput(txtCloneOutput, CurrLine)
                 If ContainsMarker(CurrLine, "Begin Ratios") Then
                     WriteLineToOutput(txtCloneOutput, "Found Begin Ratios.")
@@ -460,22 +459,22 @@ Partial Module GlobalFunctionsAndSubs
         End If
 
         'output begin ratios marker
-        FMFileSystemObject1.WriteLine(CurrLine)
+        NewLogicWriter.WriteLine(CurrLine)
 
         'output the rest of the original file
-        Do While FSO.AtendofStream = False
+        Do While OldLogicStream.AtendofStream = False
             ' The line written just before this loop is the Begin Ratios line, or the last line
             ' read if no marker was found. From here on, the old file is copied unchanged and
             ' echoed.
-            CurrLine = FSO.Readline
+            CurrLine = OldLogicStream.Readline
             WriteLineToOutput(txtCloneOutput, CurrLine)
-            FMFileSystemObject1.WriteLine(CurrLine)
+            NewLogicWriter.WriteLine(CurrLine)
         Loop
 
         ' Both streams are closed before compiling, because the compiler reads the new file from
         ' disk.
-        FSO.close()
-        FMFileSystemObject1.Close()
+        OldLogicStream.close()
+        NewLogicWriter.Close()
 
         WriteLineToOutput(txtCloneOutput, "Done.")
 
