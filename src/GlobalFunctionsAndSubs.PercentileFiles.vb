@@ -74,9 +74,9 @@ Partial Module GlobalFunctionsAndSubs
         ' CompIndexLookup(rank, column, slot) is read as the member number holding that rank's
         ' value.
         Dim CompIndexLookup(,,) As Short
-        ' Despite the name, this holds a column shift per member. Column J of the base layout is
-        ' read from column J + offset in that member's file.
-        Dim FileRowOffset() As Short
+        ' A column shift per member. Column J of the base layout is read from column J + offset in
+        ' that member's file.
+        Dim FileColOffset() As Short
         ' Counts, per column, the members whose "Count" value is non-zero. It is only filled when
         ' inclusion checking is on.
         Dim ColSums() As Short
@@ -198,7 +198,7 @@ Partial Module GlobalFunctionsAndSubs
             ' block.
             ReDim CalcValues(NumComparisonGroupFiles, EncoreFunctions.GetMatrixMetrics(Module2.hMatrixSales, 2), 20)
             ReDim CompIndexLookup(NumComparisonGroupFiles, EncoreFunctions.GetMatrixMetrics(Module2.hMatrixSales, 2), 20)
-            ReDim FileRowOffset(NumComparisonGroupFiles)
+            ReDim FileColOffset(NumComparisonGroupFiles)
 
             'In case groups have different numbers of rows, this will be used to use the right row from each
             ReDim ColSums(EncoreFunctions.GetMatrixMetrics(Module2.hMatrixSales, 2))
@@ -239,7 +239,7 @@ Partial Module GlobalFunctionsAndSubs
                             RefRow = EncoreFunctions.GetRowNum(hMatrixSales, "Count")
 
                             For J = FirstCalCol To NumFutRows Step 1 'copy down out historical column data
-                                CompIndex = J + FileRowOffset(FileNum)
+                                CompIndex = J + FileColOffset(FileNum)
                                 If CompIndex > 0 Then
                                     CalcVal = GetCleanCellVal(hTmpMatrix, RefRow, CompIndex)
                                     ' An NA count becomes 999999999, which is non-zero, so that
@@ -255,7 +255,7 @@ Partial Module GlobalFunctionsAndSubs
 
                             If PlanningYears6_10 > 0 Then
                                 For J = PlanningYears6_10 To PlanningYears6_10_Last Step 1 'copy down out historical column data
-                                    CompIndex = J + FileRowOffset(FileNum)
+                                    CompIndex = J + FileColOffset(FileNum)
                                     If CompIndex > 0 Then
                                         CalcVal = GetCleanCellVal(hTmpMatrix, K, CompIndex)
                                         If CalcVal = EncoreFunctions.NAConst Then
@@ -283,11 +283,11 @@ Partial Module GlobalFunctionsAndSubs
                             If K = FirstCalcRow Then 'calculate row offset
                                 ColName = EncoreFunctions.GetAPIString(EncoreFunctions.GetColName(OriginalhMatrixSales, 12))
                                 CompIndex = LookupColumnVariable(hTmpMatrix, ColName, 0)
-                                FileRowOffset(FileNum) = CompIndex - 12
+                                FileColOffset(FileNum) = CompIndex - 12
                             End If
 
                             For J = FirstCalCol To NumFutRows Step 1 'load next Data Block into memory
-                                CompIndex = J + FileRowOffset(FileNum)
+                                CompIndex = J + FileColOffset(FileNum)
                                 ' Columns that map before the member's first column are skipped,
                                 ' leaving whatever value that slot already held.
                                 If CompIndex > 0 Then
@@ -311,7 +311,7 @@ Partial Module GlobalFunctionsAndSubs
 
                             If PlanningYears6_10 > 0 Then
                                 For J = PlanningYears6_10 To PlanningYears6_10_Last Step 1
-                                    CompIndex = J + FileRowOffset(FileNum)
+                                    CompIndex = J + FileColOffset(FileNum)
                                     If CompIndex > 0 Then
                                         If ConsolidateOverall Then
                                             If CalcValues(FileNum, J, 0) = 0 Then
