@@ -8,9 +8,10 @@ Partial Module GlobalFunctionsAndSubs
     ''' Evaluates every data row of the workbook against up to three configured filter rules and
     ''' records, for each file name, whether the row passed all of them. The settings are read first
     ''' from the given section of CreateListSpecFile, and each enabled rule resolves its field name
-    ''' to a source through GetXLSCol, or GetSheetXLSCol on a named sheet. Rows 2 through LastRowXLS are then walked, applying the rules
-    ''' in the order 1, 2, 3, with each later rule consulted only while the row still stands at
-    ''' Pass or no earlier rule has run. A rule's value comes from the row's cell when its source is positive, or from VFArray
+    ''' to a source through GetXLSCol on the named sheet, or on the active sheet when none is named.
+    ''' Rows 2 through LastRowXLS are then walked, applying the rules in the order 1, 2, 3, with
+    ''' each later rule consulted only while the row still stands at Pass or no earlier rule has
+    ''' run. A rule's value comes from the row's cell when its source is positive, or from VFArray
     ''' at the row's index when its source is negative. Results go to the FilterResults section of
     ''' FilterFileName keyed by file name, and the return is 0 when no rule is enabled (nothing
     ''' written) and -1 otherwise.
@@ -78,7 +79,7 @@ Partial Module GlobalFunctionsAndSubs
 
             ' The sign of this value picks the source in the row loop: positive is a column number
             ' on the sheet, negative means VFArray, and zero means the rule never runs.
-            Col1XLSSource = If(WorkSheetName = "", GetXLSCol(XLSFile, 1, FieldName1), GetSheetXLSCol(XLSFile.Worksheets(WorkSheetName), FieldName1))
+            Col1XLSSource = GetXLSCol(If(WorkSheetName = "", XLSFile.ActiveSheet, XLSFile.Worksheets(WorkSheetName)), 1, FieldName1)
 
         End If
 
@@ -93,7 +94,7 @@ Partial Module GlobalFunctionsAndSubs
 
             Col2Val2 = ReadINIString(Section, "Filter2Val2", CreateListSpecFile, IndexVar)
 
-            Col2XLSSource = If(WorkSheetName = "", GetXLSCol(XLSFile, 1, FieldName2), GetSheetXLSCol(XLSFile.Worksheets(WorkSheetName), FieldName2))
+            Col2XLSSource = GetXLSCol(If(WorkSheetName = "", XLSFile.ActiveSheet, XLSFile.Worksheets(WorkSheetName)), 1, FieldName2)
 
         End If
 
@@ -106,7 +107,7 @@ Partial Module GlobalFunctionsAndSubs
 
             Col3Val2 = ReadINIString(Section, "Filter3Val2", CreateListSpecFile, IndexVar)
 
-            Col3XLSSource = If(WorkSheetName = "", GetXLSCol(XLSFile, 1, FieldName3), GetSheetXLSCol(XLSFile.Worksheets(WorkSheetName), FieldName3))
+            Col3XLSSource = GetXLSCol(If(WorkSheetName = "", XLSFile.ActiveSheet, XLSFile.Worksheets(WorkSheetName)), 1, FieldName3)
 
         End If
 

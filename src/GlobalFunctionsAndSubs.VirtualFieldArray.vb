@@ -92,11 +92,7 @@ Partial Module GlobalFunctionsAndSubs
             Next R
         Else
             'get xls column number of variable being put into quintiles
-            If WorkSheetName = "" Then
-                VFCol = GetXLSCol(XLSFile, 1, StartDateField)
-            Else
-                VFCol = GetSheetXLSCol(XLSFile.Worksheets(WorkSheetName), StartDateField)
-            End If
+            VFCol = GetXLSCol(If(WorkSheetName = "", XLSFile.ActiveSheet, XLSFile.Worksheets(WorkSheetName)), 1, StartDateField)
             ' GetXLSCol gives 0 when no header matches and -1 for names starting with "VF1:", so
             ' either case stops here with a return of 0.
             If VFCol <= 0 Then
@@ -251,10 +247,10 @@ Partial Module GlobalFunctionsAndSubs
     End Function
 
     ''' <summary>
-    ''' Returns the 1-based column whose header in row 1 of the active sheet matches FieldName
+    ''' Returns the 1-based column whose header in row 1 of the given sheet matches FieldName
     ''' without regard to case, 0 when no header matches, or -1 for names starting with "VF1:".
     ''' </summary>
-    Function GetXLSCol(XlsFile As Object, RowNum As Short, ByVal FieldName As String) As Short
+    Function GetXLSCol(Sheet As Object, RowNum As Short, ByVal FieldName As String) As Short
         Dim ColNum, NumCols As Short
 
         GetXLSCol = 0
@@ -267,32 +263,12 @@ Partial Module GlobalFunctionsAndSubs
 
         ' Starting from column 256 and moving left to the last filled header cell gives the right
         ' edge of the header row, so only columns up to that edge are searched.
-        NumCols = XlsFile.ActiveSheet.Cells(1, 256).End(Excel.XlDirection.xlToLeft).Column
+        NumCols = Sheet.Cells(1, 256).End(Excel.XlDirection.xlToLeft).Column
         For ColNum = 1 To NumCols
             ' The first matching column wins, so a duplicate header further right is never
             ' returned.
-            If CType(XlsFile.ActiveSheet.Cells(1, ColNum), Excel.Range).Value = FieldName Then
-                GetXLSCol = ColNum
-                Exit Function
-            End If
-        Next ColNum
-    End Function
-
-    ' Same search as GetXLSCol, but on row 1 of the given sheet rather than the active sheet.
-    Private Function GetSheetXLSCol(Sheet As Object, ByVal FieldName As String) As Short
-        Dim ColNum, NumCols As Short
-
-        GetSheetXLSCol = 0
-
-        If InStr(FieldName, "VF1:", CompareMethod.Text) = 1 Then
-            GetSheetXLSCol = -1
-            Exit Function
-        End If
-
-        NumCols = Sheet.Cells(1, 256).End(Excel.XlDirection.xlToLeft).Column
-        For ColNum = 1 To NumCols
             If CType(Sheet.Cells(1, ColNum), Excel.Range).Value = FieldName Then
-                GetSheetXLSCol = ColNum
+                GetXLSCol = ColNum
                 Exit Function
             End If
         Next ColNum
