@@ -35,7 +35,7 @@ Partial Module GlobalFunctionsAndSubs
         Dim GLLineStrSrc As String, MappedRow As String, GLRowIndexPos As Short, IsDataRow As Short, curr As Short, oldperc As Short
         Dim Trimmed As String, Firstchar As String, I2 As Integer, rc As Object, TextLen As Long
         Dim MultiMonths As Boolean
-        Dim GLLineDescArray() As String, InputRowsArray(1) As String, MappedToRowNames(1) As String, ImportedRowNames(1) As String
+        Dim InputRowsArray(1) As String, MappedToRowNames(1) As String, ImportedRowNames(1) As String
         Dim GLLineCategoryNum As Short, UseGLLineCategory As Short, UseChartOfAccounts As Short
         Dim GLLineDesc As String = ""
         Dim ConvertSign As Short, ConvSignValue As String
@@ -88,7 +88,6 @@ Partial Module GlobalFunctionsAndSubs
         ReDim GLRowNames(NumRowNames)
         ReDim ImportedRowNames(NumRowNames)
         ReDim MappedToRowNames(NumRowNames)
-        ReDim GLLineDescArray(NumRowNames)
         ReDim InputRowsArray(NumRowNames)
         INIString = ReadINIString("FileFormat", "ConvertSign", RowMapFileName, SortTableNum)
         If INIString = "Y" Then ConvertSign = True Else ConvertSign = False
@@ -402,14 +401,12 @@ Partial Module GlobalFunctionsAndSubs
                     ' Sales", and an empty account gives "|Sales". These strings must match the
                     ' GLLine entries in the mapping file.
                     If ValueTemp = "" Then GLLineStr = "|" + GLLineDesc Else If GLLineDesc = "" Then GLLineStr = ValueTemp + "|" Else GLLineStr = ValueTemp + " " + GLLineDesc
-                    GLRowIndexPos = FindRowNameIndex(GLLineStr, InputRowsArray, FoundNameInd, NumRowNames, GLLineCategoryNum, UseGLLineCategory)
                 ElseIf GLDescCol <> 0 Then
                     GLLineStr = GLLineDesc
-                    GLRowIndexPos = FindRowNameIndex(GLLineStr, InputRowsArray, FoundNameInd, NumRowNames, GLLineCategoryNum, UseGLLineCategory)
                 Else
                     GLLineStr = ValueTemp
-                    GLRowIndexPos = FindRowNameIndex(GLLineStr, InputRowsArray, FoundNameInd, NumRowNames, GLLineCategoryNum, UseGLLineCategory)
                 End If
+                GLRowIndexPos = FindRowNameIndex(GLLineStr, InputRowsArray, FoundNameInd, NumRowNames, GLLineCategoryNum, UseGLLineCategory)
 
                 ' An index of 0 means the key isn't in the mapping file, and the line is reported
                 ' as unmapped.
