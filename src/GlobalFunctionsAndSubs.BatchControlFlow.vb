@@ -245,6 +245,7 @@ Partial Module GlobalFunctionsAndSubs
         Dim ClassName As String = Space(20)
         Dim subctr As Short
         Dim RetStr As String = ""
+        Dim CountVarName As String = ""
         Dim NumImportPLRows As Short
         Dim FirstImportPLRow As Short
         Dim LastImportPLRowNum As Short
@@ -282,20 +283,21 @@ Partial Module GlobalFunctionsAndSubs
             If Mid(ClassName, 1, 8) = "ImportPL" Then
                 FirstImportPLRow = GetRowNum(hMatrixSales, "ImportPL 001")
                 LastImportPLRowNum = GetRowNum(hMatrixSales, "ImportPL 999")
-                RetStr = GetAPIString(GetMatrixVar(hMatrixSales, "NumImportPLRows", ""))
+                CountVarName = "NumImportPLRows"
             ElseIf Mid(ClassName, 1, 8) = "ImportBS" Then
                 FirstImportPLRow = GetRowNum(hMatrixSales, "ImportBS 001")
                 LastImportPLRowNum = GetRowNum(hMatrixSales, "ImportBS 999")
-                RetStr = GetAPIString(GetMatrixVar(hMatrixSales, "NumImportBSRows", ""))
+                CountVarName = "NumImportBSRows"
             ElseIf Mid(ClassName, 1, 8) = "ImportOt" Then
                 FirstImportPLRow = GetRowNum(hMatrixSales, "ImportOther 001")
                 LastImportPLRowNum = GetRowNum(hMatrixSales, "ImportOther 999")
-                RetStr = GetAPIString(GetMatrixVar(hMatrixSales, "NumImportOthRows", ""))
+                CountVarName = "NumImportOthRows"
             ElseIf Mid(ClassName, 1, 8) = "ImportSa" Then
                 FirstImportPLRow = GetRowNum(hMatrixSales, "ImportSales 001")
                 LastImportPLRowNum = GetRowNum(hMatrixSales, "ImportSales 999")
-                RetStr = GetAPIString(GetMatrixVar(hMatrixSales, "NumImportSalesRows", ""))
+                CountVarName = "NumImportSalesRows"
             End If
+            If CountVarName <> "" Then RetStr = GetAPIString(GetMatrixVar(hMatrixSales, CountVarName, ""))
             ImportPLRowNum = 0
             If RetStr <> "" Then
                 ' The last used row is first + count - 1, so a first row of 200 with a count of 3
@@ -334,15 +336,7 @@ Partial Module GlobalFunctionsAndSubs
                 '
                 If CurrField > ImportPLRowNum Then
                     ImportPLRowNum = CurrField
-                    If Mid(ClassName, 1, 8) = "ImportPL" Then
-                        SetMatrixVar(hMatrixSales, "NumImportPLRows", Format(ImportPLRowNum - FirstImportPLRow + 1))
-                    ElseIf Mid(ClassName, 1, 8) = "ImportBS" Then
-                        SetMatrixVar(hMatrixSales, "NumImportBSRows", Format(ImportPLRowNum - FirstImportPLRow + 1))
-                    ElseIf Mid(ClassName, 1, 8) = "ImportOt" Then
-                        SetMatrixVar(hMatrixSales, "NumImportOthRows", Format(ImportPLRowNum - FirstImportPLRow + 1))
-                    ElseIf Mid(ClassName, 1, 8) = "ImportSa" Then
-                        SetMatrixVar(hMatrixSales, "NumImportSalesRows", Format(ImportPLRowNum - FirstImportPLRow + 1))
-                    End If
+                    If CountVarName <> "" Then SetMatrixVar(hMatrixSales, CountVarName, Format(ImportPLRowNum - FirstImportPLRow + 1))
                 End If
             End If
 
@@ -363,15 +357,7 @@ Partial Module GlobalFunctionsAndSubs
                     ImportPLRowNum = ImportPLRowNum + 1
                     ' The count goes back to the variable of the row's own group, so the next call
                     ' sees the new row.
-                    If Mid(ClassName, 1, 8) = "ImportPL" Then
-                        SetMatrixVar(hMatrixSales, "NumImportPLRows", Format(ImportPLRowNum - FirstImportPLRow + 1))
-                    ElseIf Mid(ClassName, 1, 8) = "ImportBS" Then
-                        SetMatrixVar(hMatrixSales, "NumImportBSRows", Format(ImportPLRowNum - FirstImportPLRow + 1))
-                    ElseIf Mid(ClassName, 1, 8) = "ImportOt" Then
-                        SetMatrixVar(hMatrixSales, "NumImportOthRows", Format(ImportPLRowNum - FirstImportPLRow + 1))
-                    ElseIf Mid(ClassName, 1, 8) = "ImportSa" Then
-                        SetMatrixVar(hMatrixSales, "NumImportSalesRows", Format(ImportPLRowNum - FirstImportPLRow + 1))
-                    End If
+                    If CountVarName <> "" Then SetMatrixVar(hMatrixSales, CountVarName, Format(ImportPLRowNum - FirstImportPLRow + 1))
                 Else
                     ' not able to add new line
                     FoundNamed = -1
