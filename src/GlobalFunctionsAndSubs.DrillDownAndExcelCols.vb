@@ -61,9 +61,8 @@ Partial Module GlobalFunctionsAndSubs
     ''' <summary>
     ''' Searches the focus row's import block for the row whose trimmed flex name equals FlexName.
     ''' The block runs from the "... 001" row of its class through as many rows as the stored count
-    ''' says. Returns the matching row, or
-    ''' the negated row just after the block when nothing matches. A row with no class, or a class
-    ''' outside these four, gives -1.
+    ''' says. Returns the matching row, or the negated row just after the block when nothing
+    ''' matches. A row with no class, or a class outside these four, gives -1.
     ''' </summary>
     Public Function GetDetailedRownum(hMatrixSales As Long, FocusRowNum As Short, FlexName As String) As Short
         Dim i As Short
