@@ -228,11 +228,9 @@ Partial Module GlobalFunctionsAndSubs
         WriteINIString(ProjFileName, Section, "TotMatrixcols", Format(TotCols))
 
         ' These fixed values are written after the computed ones, so they win for any key they
-        ' match. NumCurrAvg is written again from its computed value, so it stays 0 when
-        ' MovAvgCols is 0 and agrees with TotCols.
+        ' match.
         WriteINIString(ProjFileName, Section, "BudOpenBalCols", "0")
         WriteINIString(ProjFileName, Section, "NumCurrMonths", "12")
-        WriteINIString(ProjFileName, Section, "NumCurrAvg", Format(NumCurrAvgCols))
         WriteINIString(ProjFileName, Section, "NumCurrYTD", "12")
 
         ' Each UpdateFileNameAndCopy call receives one file-entry key in this section of the new
