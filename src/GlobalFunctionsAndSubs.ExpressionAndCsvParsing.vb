@@ -47,9 +47,7 @@ Partial Module GlobalFunctionsAndSubs
                     ' dropped after the loop; lines "a","b" give "a" & vbCrLf & "b".
                     UpdatedTxt = UpdatedTxt & vbCrLf & MyFile.ReadLine
                 Loop
-                If Left(UpdatedTxt, 2) = vbCrLf Then
-                    UpdatedTxt = Mid(UpdatedTxt, 3)
-                End If
+                UpdatedTxt = Mid(UpdatedTxt, 3)
                 MyFile.close()
                 ' Snapshot compared at the end to decide whether the target file must be
                 ' rewritten.
@@ -91,9 +89,9 @@ Partial Module GlobalFunctionsAndSubs
                     UpdatedTxt = Replace(UpdatedTxt, FoundTxt, ReplTxt,,, CompareMethod.Text)
                 Next
 
+                Finally
                 ' Turning alerts off lets the workbook close without a save prompt, so the
                 ' workbook is left unchanged; Quit then ends the Excel instance.
-                Finally
                 XLSAppObj.DisplayAlerts = False
                 XLSAppObj.Workbooks.Close
                 XLSAppObj.Application.Quit
