@@ -365,8 +365,8 @@ Partial Module GlobalFunctionsAndSubs
             ' file and defaults to "Stores.XL".
             storelogic = ReadINIString("Overall", "StoreLogic", ControlFileName, 0)
             If storelogic = "" Then storelogic = "Stores.XL"
-            ' This branch is reached only when both the ini entry and ModelName are empty,
-            ' putting the file directly under AppPath.
+            ' theSubDir defaults to ModelName, which is not empty here, so this branch is never
+            ' taken and the path is always built from theSubDir.
             If theSubDir = "" Then
                 GetStoreLogicFileName = AppPath & "\" & storelogic
             Else
