@@ -444,9 +444,9 @@ Partial Module GlobalFunctionsAndSubs
                     SpreadSheetRow = SpreadSheetRow + 1
                 Loop
 
+                Finally
                 ' Alerts are turned off so that closing the unsaved workbook doesn't prompt. Quit
                 ' then ends the Excel process started above.
-                Finally
                 xlApp.DisplayAlerts = False
                 xlApp.Workbooks.Close()
                 xlApp.Application.Quit()
@@ -455,14 +455,14 @@ Partial Module GlobalFunctionsAndSubs
             ElseIf SpreadSheetST = ".CSV" Then
                 ' No rows are read from a CSV store table.
             ElseIf SpreadSheetST = ".MTX" Then
-                ' For a matrix pattern, every file that Dir matches becomes a row. The first loop
-                ' only counts matches so that the arrays can be sized, and the second loop walks
-                ' the same pattern again to fill them.
                 For NomColCounter = 1 To TempNumFixedCols
                     If ReadINIString(Section, "HideColumn" & Format(NomColCounter, ""), BRFileName, 0) <> "Yes" Then
                         ColType(NomColCounter) = ReadINIString(Section, "ColType" & Format(NomColCounter, ""), BRFileName, 0)
                     End If
                 Next NomColCounter
+                ' For a matrix pattern, every file that Dir matches becomes a row. The first loop
+                ' only counts matches so that the arrays can be sized, and the second loop walks
+                ' the same pattern again to fill them.
                 TempConstFilename = Dir(LoadFileName)
 
                 GoodRowCounter = 0
