@@ -419,14 +419,6 @@ NextStep1:
         Dim RowNum As Short
         Dim TempStr As String
         Dim ReturnCode As Integer
-        ' GetAvgMonths reads the model name stored in the matrix, so it sees the model being
-        ' loaded rather than the one set before this call.
-        If GetAvgMonths(GetAPIString(GetMatrixVar(hMatrixSales, "ModelName", ""))) > 0 Then
-            GlobDoingMovAvg = True
-        Else
-            GlobDoingMovAvg = False
-        End If
-
         'Get the fiscal year end month for the company's reporting period.
         TempStr = GetAPIString(GetMatrixVar(hMatrixSales, "FYEnd", ""))
         If TempStr <> "" Then
@@ -459,6 +451,13 @@ NextStep1:
         ReturnCode = GetMatrixVar(hMatrixSales, "ModelName", "")
         ' Assigned unconditionally, so a missing ModelName variable clears GlobModelName.
         GlobModelName = GetAPIString(ReturnCode)
+        ' GetAvgMonths runs after GlobModelName is reloaded from the matrix, so it sees the model
+        ' being loaded.
+        If GetAvgMonths(GlobModelName) > 0 Then
+            GlobDoingMovAvg = True
+        Else
+            GlobDoingMovAvg = False
+        End If
 
         'Check if the model is budgeted only 
         TempStr = GetAPIString(GetMatrixVar(hMatrixSales, "BenchMark", ""))
