@@ -217,9 +217,8 @@ Partial Module GlobalFunctionsAndSubs
         WriteInfo.WriteLine("'Beginning Date of Column' = ('Beginning Date of Column' Lag 1) PlusMonths 1.0 for_Months")
         WriteInfo.WriteLine("'End Date of Column' = 'Beginning Date of Column' PlusDays (DaysInMonth('Beginning Date of Column')-1.0) For_Months")
         ' Budget months copy end dates from 12 plus NumProjMonths columns earlier (24 in the
-        ' example). In the example column 50 reads
-        ' column 26, the first current-year month, so the two budget years line up with the
-        ' current and projected years.
+        ' example). In the example column 50 reads column 26, the first current-year month, so
+        ' the two budget years line up with the current and projected years.
         WriteInfo.WriteLine("'End Date of Column' = 'End Date of Column' Lag " & Format(12 + NumProjMonths, "") & " For_Budget_Months")
         ' The first additional year takes the last projected month's end date plus 12 months, and
         ' each later additional year adds 12 months to the column before it.

@@ -90,7 +90,7 @@ Partial Module GlobalFunctionsAndSubs
 
             Call IFMDestroyForm(hInputMtx, 0)
 
-            ' put back the matrix settings that were in place before the export
+            ' Put back the matrix settings that were in place before the export.
             SetMatrixVar(hMatrixSales, "BudColSelection", SaveBudColSelection)
             SetMatrixVar(hMatrixSales, "HistMonths", SaveHistMonths)
             SetMatrixVar(hMatrixSales, "ProtectedCols", SaveProtectedCols)
