@@ -967,11 +967,9 @@ Public Class frmConsolidator
     ''' </summary>
     Private Sub pictUpArrow_Click(sender As Object, e As EventArgs) Handles pictUpArrow.Click
         Dim SelNode As TreeNode = treeConsol.SelectedNode
-        Dim currNodeName As String = SelNode.Text
         If SelNode.Level = 0 Then Beep() : Exit Sub
         Dim prevNode As TreeNode = treeConsol.SelectedNode.PrevNode
         If IsNothing(prevNode) Then Beep() : Exit Sub
-        Dim prevNodeName As String = prevNode.Text
         If prevNode.Level = 0 Then Beep() : Exit Sub
 
         ' The node is moved as a whole, so its children move with it.
@@ -989,11 +987,9 @@ Public Class frmConsolidator
     ''' </summary>
     Private Sub pictDownArrow_Click(sender As Object, e As EventArgs) Handles pictDownArrow.Click
         Dim SelNode As TreeNode = treeConsol.SelectedNode
-        Dim currNodeName As String = SelNode.Text
         If SelNode.Level = 0 Then Beep() : Exit Sub
         Dim nextNode As TreeNode = treeConsol.SelectedNode.NextNode
         If IsNothing(nextNode) Then Beep() : Exit Sub
-        Dim nextNodeName As String = nextNode.Text
         If nextNode.Level = 0 Then Beep() : Exit Sub
 
         Dim ParentNode As TreeNode = SelNode.Parent
