@@ -159,7 +159,7 @@ Public Class frmCloneModel
 
     Private Sub comboModelToCopy_SelectedIndexChanged(sender As Object, e As EventArgs) Handles comboModelToCopy.SelectedIndexChanged
         Dim tModelName As String
-        tModelName = comboModelToCopy.GetItemText(comboModelToCopy.SelectedItem)
+        tModelName = comboModelToCopy.Text
         UpdateFromModelLogo(tModelName)
     End Sub
 
@@ -213,7 +213,7 @@ Public Class frmCloneModel
         NewModelName = txtNewModelName.Text
         NewModelDesc = txtNewModelDesc.Text
 
-        If Not (Short.TryParse(comboHistMonths.Text, NewNumHistMonths) AndAlso Short.TryParse(comboProjMonths.Text, NewNumProjMonths) AndAlso Short.TryParse(comboAddlYears.Text, NewNumAddlYears)) Then
+        If Not (Short.TryParse(comboHistMonths.Text, NewNumHistMonths) AndAlso Short.TryParse(comboProjMonths.Text, NewNumProjMonths) AndAlso Short.TryParse(comboAddlYears.Text, NewNumAddlYears) AndAlso (Not checkRollingAverages.Checked OrElse Short.TryParse(comboRollingAvgMonths.Text, NewRollingAvgMonths))) Then
             txtCloneOutput.Visible = False
             Cursor.Current = Cursors.Default
             MsgBox("Please enter whole numbers for the months and years.")
@@ -221,16 +221,7 @@ Public Class frmCloneModel
         End If
 
         ' With averages unchecked, 0 months is passed whatever the combo shows.
-        If checkRollingAverages.Checked Then
-            If Not Short.TryParse(comboRollingAvgMonths.Text, NewRollingAvgMonths) Then
-                txtCloneOutput.Visible = False
-                Cursor.Current = Cursors.Default
-                MsgBox("Please enter whole numbers for the months and years.")
-                Exit Sub
-            End If
-        Else
-            NewRollingAvgMonths = 0
-        End If
+        If Not checkRollingAverages.Checked Then NewRollingAvgMonths = 0
 
         Call DoCreateModelClone(txtCloneOutput, FromModelName, NewModelName, NewModelDesc, NewModelLogoFileName, NewModelType, NewNumHistMonths, NewNumProjMonths, NewFirstMonth, NewRollingAvgMonths, NewNumAddlYears, NewNumPPs)
 
