@@ -251,23 +251,14 @@ Public Class frmCleaveModel
         NewTabListFile = txtTabList.Text
         NewReportListFile = txtReportList.Text
 
-        ' CShort turns "36" into 36. Empty or non-numeric text stops here, so nothing is created
-        ' if a combo is cleared.
-        Dim ParsedMonths As Short
-        If Not Short.TryParse(comboHistMonths.Text, ParsedMonths) OrElse Not Short.TryParse(comboProjMonths.Text, ParsedMonths) OrElse Not Short.TryParse(comboAddlYears.Text, ParsedMonths) OrElse (checkRollingAverages.Checked AndAlso Not Short.TryParse(comboRollingAvgMonths.Text, ParsedMonths)) Then
+        ' Empty or non-numeric text stops here, so nothing is created if a combo is cleared.
+        If Not (Short.TryParse(comboHistMonths.Text, WithHistData) AndAlso Short.TryParse(comboProjMonths.Text, WithProjDataMonths) AndAlso Short.TryParse(comboAddlYears.Text, WithProjAvgYears) AndAlso (Not checkRollingAverages.Checked OrElse Short.TryParse(comboRollingAvgMonths.Text, NumHistAvgMonths))) Then
             System.Windows.Forms.Cursor.Current = Cursors.Default
-            MsgBox("Please enter a whole number for the months and years.")
+            MsgBox("Please enter whole numbers for the months and years.")
             Exit Sub
         End If
-        WithHistData = CShort(comboHistMonths.Text)
-        WithProjDataMonths = CShort(comboProjMonths.Text)
-        WithProjAvgYears = CShort(comboAddlYears.Text)
-        If checkRollingAverages.Checked Then
-            ' When the box is unchecked, 0 is sent whatever the month combo shows.
-            NumHistAvgMonths = CShort(comboRollingAvgMonths.Text)
-        Else
-            NumHistAvgMonths = 0
-        End If
+        ' When the box is unchecked, 0 is sent whatever the month combo shows.
+        If Not checkRollingAverages.Checked Then NumHistAvgMonths = 0
 
         ' The input file name is taken from the model chosen in comboModelToCopy.
         NewInpFileName = GetInpFileName(FromModelNameString, "DataViewer")
