@@ -188,7 +188,6 @@ Partial Module ReportingFunctions
         FileName = Mid(RepSpecArg, RepSpecPos + 1, Len(RepSpecArg) - RepSpecPos - 1)
         ' A file that does not exist is skipped without a message.
         If FileExists(FileName) = True Then
-            System.Diagnostics.Debug.WriteLine("File exists: " + FileName)
 
             PrintWordDocument(pd, FileName)
 
