@@ -134,14 +134,12 @@ Partial Module ReportingFunctions
                             Next
                         End If
                     Else
-                        If ColNum > 0 And (ColField <> 0 Or ColPercentile <> 0 Or ColNum <= EndCol) Then
+                        If ColField <> 0 Or ColPercentile <> 0 Or ColNum <= EndCol Then
                             TotCols = TotCols + 1
                             If ColField Or ColPercentile Then
                                 ColRanked(TotCols) = -ColNum
                             Else
-                                If ColNum <= EndCol Then
-                                    ColRanked(TotCols) = ColNum
-                                End If
+                                ColRanked(TotCols) = ColNum
                             End If
                         End If
                     End If
