@@ -353,9 +353,9 @@ Partial Module ReportingFunctions
                 ' Entries that read as zero are dropped.
                 If Num1 > 0 Then
                     If RangeFlag = True Then
-                        ' need to print all ranked rows from RangeLow to Num1
+                        ' need to print all ranked rows from RangeLow to Num1, or LastRanked if smaller
                         If RangeLow > 0 And RangeLow <= LastRanked And Num1 >= RangeLow Then
-                            For i = RangeLow To Min(Num1, LastRanked)
+                            For i = RangeLow To Math.Min(Num1, LastRanked)
                                 PrintTheRow(ev, RowRanked(i), i, -1)
                             Next i
                         End If

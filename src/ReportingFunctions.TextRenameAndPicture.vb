@@ -192,7 +192,7 @@ done:
                         For j = 1 To TotShadeCols    ' look for a shade on this column
                             If ColShade(j) = ColRanked(i) Then Exit For
                         Next j
-                        If j > 0 And j <= TotShadeCols Then
+                        If j <= TotShadeCols Then
                             If ColCriteria(j) > 0 Then   ' if there is no criteria for this shade then always shade
                                 If DoingTS = False Then
                                     ' With DoingTS the matrix is read with row and column
@@ -292,7 +292,7 @@ done:
                     For j = 1 To TotShadeCols    ' look for a shade on this column
                         If ColShade(j) = ColRanked(i) Then Exit For
                     Next j
-                    If j > 0 And j <= TotShadeCols Then
+                    If j <= TotShadeCols Then
                         If ColCriteria(j) > 0 Then   ' if there is no criteria for this shade then always shade
                             If DoingTS = False Then
                                 EncoreFunctions.GetCell(EncoreFunctions.hMatrix, cn, RowNum, ColCriteria(j))

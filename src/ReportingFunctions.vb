@@ -196,7 +196,6 @@ Partial Module ReportingFunctions
         Dim UseLineWidth As Single
         Dim x1, y1 As Single
         Dim TempPrintPen As New Pen(System.Drawing.Brushes.Black)
-        ' TempPrintPen is released at the end of this sub.
         Dim UsePoint As Point
         Dim usepoint1 As Point
         UseLineWidth = 1
