@@ -544,9 +544,9 @@ Partial Public Class frmConsolCreateList
             comboGroupField1.SelectedIndex = 0
             comboGroupField2.SelectedIndex = 0
             comboVF1StartDateField.SelectedIndex = 0
+            Finally
             ' Alerts are turned off so closing the edited workbook does not stop at a save prompt.
             ' Quit then ends the Excel instance started above.
-            Finally
             XLSApp.DisplayAlerts = False
             XLSApp.Workbooks.Close
             XLSApp.Application.Quit()
