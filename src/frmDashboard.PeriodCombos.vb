@@ -250,30 +250,13 @@ Partial Public Class frmDashboard
 
                             ' This final branch covers every remaining period type and uses the
                             ' yearly bounds.
-                            If GlobActProjBud = "Act" Then
+                            If GlobActProjBud = "Act" Or GlobActProjBud = "Proj" Then
                                 MatVar = "FirstHistYear"
                                 NewName = ""
                                 hMatrixVar = EncoreFunctions.GetMatrixVar(hMatrixSales, MatVar, NewName)
                                 TempFirstCol = EncoreFunctions.GetAPIString(hMatrixVar)
-                                ' Actuals end at LastAddlYear, and like the Proj branch below
-                                ' they fall back to LastProjYear when it is 0.
-                                NewName = "LastAddlYear"
-                                MatVar = ""
-                                hMatrixVar = EncoreFunctions.GetMatrixVar(hMatrixSales, NewName, MatVar)
-                                TempLastCol = EncoreFunctions.GetAPIString(hMatrixVar)
-
-                                ' No additional projected column; use LastProjYear instead
-                                If TempLastCol = 0 Then
-                                    MatVar = "LastProjYear"
-                                    NewName = ""
-                                    hMatrixVar = EncoreFunctions.GetMatrixVar(hMatrixSales, MatVar, NewName)
-                                    TempLastCol = EncoreFunctions.GetAPIString(hMatrixVar)
-                                End If
-                            ElseIf GlobActProjBud = "Proj" Then
-                                MatVar = "FirstHistYear"
-                                NewName = ""
-                                hMatrixVar = EncoreFunctions.GetMatrixVar(hMatrixSales, MatVar, NewName)
-                                TempFirstCol = EncoreFunctions.GetAPIString(hMatrixVar)
+                                ' Actuals and projections both end at LastAddlYear and fall back
+                                ' to LastProjYear when it is 0.
                                 NewName = "LastAddlYear"
                                 MatVar = ""
                                 hMatrixVar = EncoreFunctions.GetMatrixVar(hMatrixSales, NewName, MatVar)
