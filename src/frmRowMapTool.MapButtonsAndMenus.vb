@@ -18,7 +18,7 @@ Partial Public Class frmRowMapTool
         Dim rowNameRes1 As Integer
         Dim AlreadyAdded As Boolean = False
         Dim TypeInd As Short, LastGLIdx As Short = 0
-        Dim GlIdx, GlIdxLast As Short
+        Dim GlIdx As Short
         Dim iTotalActMon As Integer, MappedToType As String
         Dim iRow As Short
         Dim SelectNode As TreeNode
@@ -86,7 +86,6 @@ Partial Public Class frmRowMapTool
                         ' "Net Income" bypasses the duplicate check, so it can be mapped under
                         ' more than one node.
                         If RowName <> "Net Income" Then
-                            GlIdxLast = listQBRowNames.FindString(RowName)
                             For Each CurNode In TreeView1.Nodes
                                 For Each CurSubNode In CurNode.Nodes
                                     For Each SubNode In CurSubNode.Nodes
@@ -100,16 +99,13 @@ Partial Public Class frmRowMapTool
 
                         If AlreadyAdded = False Then
                             MappedTo = SelectNode.Text
-                            ' The selected row's own list position decides the P&L / balance-sheet
-                            ' side used below.
-                            GlIdxLast = CShort(iRowNum)
-
-                            'find mapped to row type
+                            'find mapped to row type; the selected row's own list position decides the P&L /
+                            ' balance-sheet side
                             If GlobImportType = "DailyStats" Then
                                 LastGLIdx = 1
                                 MappedToType = "Other"
                             Else
-                                If (GlIdxLast + 1) >= BSStart Then 'then this line is BS
+                                If (iRowNum + 1) >= BSStart Then 'then this line is BS
                                     MappedToType = "BS"
                                     LastGLIdx = GlobLastPLRowNum + 1  'already set if IS import type
                                 Else
