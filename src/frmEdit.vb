@@ -109,13 +109,13 @@ Public Class frmEdit
                 ReDim Preserve TempRank(NumEntries)
             End If
         End Using
-        ' After the sort, equal groups sit together, so each group is added once by comparing it
-        ' with the previous one. For example, groups B, A, A give All, A, B.
-        If NumEntries > 0 Then ShellSortStringArray(CommandGroup, TempRank)
         comboPath.Items.Clear()
         comboPath.Items.Add("All")
         Dim LastPath As String
+        ' After the sort, equal groups sit together, so each group is added once by comparing it
+        ' with the previous one. For example, groups B, A, A give All, A, B.
         If NumEntries > 0 Then
+            ShellSortStringArray(CommandGroup, TempRank)
             LastPath = CommandGroup(TempRank(1))
             comboPath.Items.Add(LastPath)
             For I = 2 To NumEntries
