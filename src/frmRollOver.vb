@@ -134,8 +134,8 @@ Public Class frmRollOver
                     UpdateColumnDate()
                 Else
                     DoSetLastActMonth(strMonth, "")
+                    GlobCurrFiscalYear = NewFiscalYear
                 End If
-                If GlobModelType <> ModType.Daily Then GlobCurrFiscalYear = NewFiscalYear
                 Call DoSaveMatrixBatch(CurrFileName, "")
                 GlobCurrFiscalYear = OriginalFY
             End If
