@@ -219,12 +219,10 @@ Partial Public Class frmDashboard
     Private Sub TimeDelayForSlideshowToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TimeDelayForSlideshowToolStripMenuItem.Click
         Dim SpeedStr As String = Format(GlobSlideShowDelay, "#.#0")
         Dim NewSlideSpeed As String = InputBox("Enter time delay in seconds", "Time Delay for Slide Show", SpeedStr)
-        If NewSlideSpeed <> "" Then
-            Dim NewDelay As Double
-            If Double.TryParse(NewSlideSpeed, NewDelay) AndAlso Math.Round(NewDelay * 1000) >= 1 Then
-                GlobSlideShowDelay = NewDelay
-                Timer1.Interval = GlobSlideShowDelay * 1000
-            End If
+        Dim NewDelay As Double
+        If Double.TryParse(NewSlideSpeed, NewDelay) AndAlso Math.Round(NewDelay * 1000) >= 1 Then
+            GlobSlideShowDelay = NewDelay
+            Timer1.Interval = GlobSlideShowDelay * 1000
         End If
     End Sub
 
