@@ -8,8 +8,8 @@ Public Class frmInsertGraphFormatControl
 
         Me.Text = "RPK File: " & GlobInsertStr
 
-        ' Changing the spinner value raises spinMaxGraphs_ValueChanged, which shows the
-        ' 4-graph checkbox only for a count of 4.
+        ' Setting the spinner raises spinMaxGraphs_ValueChanged only when the value changes, so
+        ' the 4-graph checkbox, shown only for a count of 4, is also set here.
         spinMaxGraphs.Value = GlobMaxGraphsOnPage
         CheckDoing4QuadSpecial.Visible = (spinMaxGraphs.Value = 4)
         spinTitlePct.Value = CInt(GlobTitleMarginPCT)
