@@ -404,7 +404,11 @@ Public Class frmEditReportList
                 End If
             ElseIf ButtonPressed = DialogResult.No Then
                 SaveBoolean = False
-                If GlobDoingRepList = True Then NeedtoSaveRepList = False Else NeedToSaveColSetList = False
+                If GlobDoingRepList = True Then
+                    NeedtoSaveRepList = False
+                Else
+                    NeedToSaveColSetList = False
+                End If
             End If
         End If
         ReturnValue = SaveBoolean
@@ -462,8 +466,12 @@ Public Class frmEditReportList
             ' checkbox state in GlobColSetRequired.
             gridRepList.Rows(currentrow).Cells(0).Value = GlobAddNewStr
             gridRepList.Rows(currentrow).Cells(1).Value = GlobInsertStr
-            If GlobDoingRepList = True Then gridRepList.Rows(currentrow).Cells(2).Value = GlobColSetRequired
-            If GlobDoingRepList = True Then NeedtoSaveRepList = True Else NeedToSaveColSetList = True
+            If GlobDoingRepList = True Then
+                gridRepList.Rows(currentrow).Cells(2).Value = GlobColSetRequired
+                NeedtoSaveRepList = True
+            Else
+                NeedToSaveColSetList = True
+            End If
         End If
     End Sub
 
