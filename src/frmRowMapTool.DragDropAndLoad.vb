@@ -327,7 +327,7 @@ Partial Public Class frmRowMapTool
         ' Get the Treeview node that the item was dragged to, if any.
         Dim MapNode, ChildNode, ChildNode2 As TreeNode
         Dim MapF As Boolean = False
-        Dim RowNx, LineId, LineNx As Short
+        Dim RowNx, LineNx As Short
         Dim NewNodeType As String
         Dim ANum As Integer
         Dim RowName, GLClass As String
@@ -370,9 +370,8 @@ Partial Public Class frmRowMapTool
                         If MapF = False Then
                             'RowName has not been mapped to another row so we can now map it.
                             ThisNodeText = targetNode.Text
-                            ' LineId is the 0-based index of this selected line in the list.
-                            ' LineId + 1 is the position compared with BSStart.
-                            LineId = RowNx
+                            ' RowNx is the 0-based index of this selected line in the list, so RowNx + 1 is
+                            ' the position compared with BSStart.
                             ' Get the BS Start = 1st BS row always has a # in col A
                             If GLobImportType = "DailyStats" Then
                                 LineNx = 1
@@ -381,7 +380,7 @@ Partial Public Class frmRowMapTool
                                 ' Example: with BSStart = 40, a line at index 39 gives 40 >= 40,
                                 ' so it is BS with LineNx = GlobLastPLRowNum + 1, which is 36 if
                                 ' the P&L held 35 rows. A line at index 38 is P&L with LineNx = 1.
-                                If LineId + 1 >= BSStart Then
+                                If RowNx + 1 >= BSStart Then
                                     NewNodeType = "BS"
                                     LineNx = GlobLastPLRowNum + 1
                                 Else
