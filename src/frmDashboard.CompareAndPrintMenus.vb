@@ -361,9 +361,9 @@ Partial Class frmDashboard
     End Sub
     Private Sub GraphSettingsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GraphSettingsToolStripMenuItem.Click
         ' The settings form is shown modally, so the dashboard waits until it closes.
-        Using graphsetting As New frmGraphSettings
-            graphsetting.ShowDialog()
-        End Using
+        Dim graphsetting As New frmGraphSettings
+        graphsetting.ShowDialog()
+        graphsetting.Dispose()
     End Sub
     Private Sub Add4QuadGraphsToCollectionToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Add4QuadGraphsToCollectionToolStripMenuItem.Click
         ' AddGraphToCollection is run with the style set to "4Quad" and then put back to "Normal".
