@@ -329,8 +329,8 @@ Partial Public Class frmRowMapTool
             ' set, that handler stores the first sheet name in GlobBSWorkSheetName.
             comboBSWorksheet.SelectedIndex = 0
         End If
-        ' Alerts are turned off first so that closing the workbook does not stop on a save prompt.
         Finally
+        ' Alerts are turned off first so that closing the workbook does not stop on a save prompt.
         xlapp.DisplayAlerts = False
         xlapp.Workbooks.Close()
         xlapp.Application.Quit()
