@@ -99,8 +99,9 @@ Partial Public Class frmRowMapTool
 
                         If AlreadyAdded = False Then
                             MappedTo = SelectNode.Text
-                            'find mapped to row type; the selected row's own list position decides the P&L /
-                            ' balance-sheet side
+                            ' The selected row's own list position decides the P&L / balance-sheet
+                            ' side used below.
+                            'find mapped to row type
                             If GlobImportType = "DailyStats" Then
                                 LastGLIdx = 1
                                 MappedToType = "Other"
