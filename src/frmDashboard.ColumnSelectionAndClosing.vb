@@ -145,13 +145,13 @@ Partial Public Class frmDashboard
         End If
 
         If FocusRow > 0 And AnchorRow > 0 Then
-            APIrownum = GetRowName(hMatrixSales, FocusRow, 1)
+            APIrownum = GetRowName(InputForm.hMatrix, FocusRow, 1)
             RowName3 = GetAPIString(APIrownum)
 
-            APIrownum = GetRowName(hMatrixSales, AnchorRow, 1)
+            APIrownum = GetRowName(InputForm.hMatrix, AnchorRow, 1)
             RowName4 = GetAPIString(APIrownum)
 
-            RSquared = CalcRSquared(hMatrixSales, GlobActProjBud, GlobPeriodType, GlobLagNum, FocusRow, AnchorRow, GlobSelectColArray, 1, UBound(GlobSelectColArray))
+            RSquared = CalcRSquared(InputForm.hMatrix, GlobActProjBud, GlobPeriodType, GlobLagNum, FocusRow, AnchorRow, GlobSelectColArray, 1, UBound(GlobSelectColArray))
             lblRSquared.Text = Format(RSquared, "#.000") + "   (R-SQUARED for   ('" + RowName3 + "' vs. '" + RowName4 + "')"
         End If
 

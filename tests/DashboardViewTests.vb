@@ -450,6 +450,11 @@ Public Class DashboardViewTests
                 Assert.Equal({"Sample.CON.MTX", "   Sample.MTX", "   West.MTX"}, RowNames())
             Next
             Dashboard.cmdActuals.PerformClick()
+            ' Compare charts the next company against the focused one; the R-squared label names both by-row rows.
+            ClickOn(Dashboard.pictCompare)
+            Dashboard.cmdMedium.PerformClick()
+            Assert.Contains("('   Sample.MTX' vs. 'Sample.CON.MTX')", Dashboard.lblRSquared.Text)
+            ClickOn(Dashboard.pictCompare)
             ' The focus is on the consolidated node, whose file no consolidation has made yet: the copy stays open.
             ClickOn(Dashboard.cmdCompany)
             Assert.Equal("CompanyView", GlobViewState)
