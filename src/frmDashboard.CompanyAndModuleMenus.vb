@@ -265,14 +265,14 @@ Partial Public Class frmDashboard
             ' Both the focus row and the anchor row must be positive, or the label keeps its
             ' previous text.
             If FocusRow > 0 And AnchorRow > 0 Then
-                RowNamePos = GetRowName(hMatrixSales, FocusRow, 1)
+                RowNamePos = GetRowName(InputForm.hMatrix, FocusRow, 1)
                 RowName = GetAPIString(RowNamePos)
-                RowNamePos = GetRowName(hMatrixSales, AnchorRow, 1)
+                RowNamePos = GetRowName(InputForm.hMatrix, AnchorRow, 1)
                 AnchorName = GetAPIString(RowNamePos)
                 ' R-squared is computed between the focus row and the anchor row over columns 1 to
                 ' the upper bound of GlobSelectColArray, using the chosen actual/projection/budget
                 ' set, period type and lag.
-                RSquaredValue = CalcRSquared(hMatrixSales, GlobActProjBud, GlobPeriodType, GlobLagNum, FocusRow, AnchorRow, GlobSelectColArray, 1, UBound(GlobSelectColArray))
+                RSquaredValue = CalcRSquared(InputForm.hMatrix, GlobActProjBud, GlobPeriodType, GlobLagNum, FocusRow, AnchorRow, GlobSelectColArray, 1, UBound(GlobSelectColArray))
                 RSquaredLabel = GetRsquaredLabel(RowName, AnchorName, GlobActProjBud, GlobPeriodType, GlobLagNum)
                 ' The "#.000" format has no required leading digit, so 0.5 shows as ".500" and 1
                 ' shows as "1.000".

@@ -454,6 +454,9 @@ Public Class DashboardViewTests
             ClickOn(Dashboard.pictCompare)
             Dashboard.cmdMedium.PerformClick()
             Assert.Contains("('   Sample.MTX' vs. 'Sample.CON.MTX')", Dashboard.lblRSquared.Text)
+            Dashboard.spinLagPeriods.Value = 1
+            Assert.Contains("   Sample.MTX (advanced 1 month) vs. Sample.CON.MTX", Dashboard.lblRSquared.Text)
+            Dashboard.spinLagPeriods.Value = 0
             ClickOn(Dashboard.pictCompare)
             ' The focus is on the consolidated node, whose file no consolidation has made yet: the copy stays open.
             ClickOn(Dashboard.cmdCompany)
