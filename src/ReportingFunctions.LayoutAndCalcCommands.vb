@@ -470,8 +470,8 @@ Partial Module ReportingFunctions
                         If Op2IsColumn Then
                             Call DoShortHandCol(hMatrix, OpResults, op1, CalcOperator, Op2, op2Iscol, "")
                         Else
-                            ' A row calculation covers columns 1 through VLastRow as passed here.
-                            Call DoShortHandRow(OpResults, op1, CalcOperator, Op2, 1, VLastRow)
+                            ' A row calculation covers columns 1 through VLastCol.
+                            Call DoShortHandRow(OpResults, op1, CalcOperator, Op2, 1, VLastCol)
                         End If
                     End If
                 End If

@@ -195,6 +195,23 @@ Public Class ReportsTests
     End Sub
 
     <Fact>
+    Public Sub ARowCalcInASpecFillsEveryColumnOfItsRow()
+        Dim Spec As String = Path.Combine(ProgramPath, "Sample", "RowCalc.Rep")
+        File.WriteAllText(Spec, "Calc r13 = r1 + r2" & vbCrLf)
+        Try
+            WithReports(Sub(Reports)
+                            Reports.txtRepBodyFile.Text = "RowCalc.Rep"
+                            AnswerDialog("OK")
+                            ClickOn(Reports.pictPrint)
+                            ' The model has 116 rows and 226 columns: the last columns are summed too.
+                            Assert.Equal(Cell(1, 200) + Cell(2, 200), Cell(13, 200))
+                        End Sub)
+        Finally
+            File.Delete(Spec)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PreviewFollowsTheChosenPackageItem()
         WithReports(Sub(Reports)
                         Dim Legends As New List(Of String)
