@@ -1202,8 +1202,8 @@ Partial Public Class frmConsolCreateList
         UserSpecFile = GlobalFunctionsandSubs.GetUserProfileFile(GlobModelName, GlobUserName)
         NumEntries = LastConsolPakIndex + 1
         ' 1 / NumEntries is a Double rounded into an Integer. One entry gives 1, two give 0 (0.5
-        ' rounds to even), and three or more give 0.
-        IncrementVal = 1 / NumEntries
+        ' rounds to even), and three or more give 0. An empty pak leaves it 0.
+        If NumEntries > 0 Then IncrementVal = 1 / NumEntries
         For X = 1 To NumEntries
             ConsolPakRunProgressBar.Increment(IncrementVal)
             ' X counts from 1, while grid rows start at 0.

@@ -92,9 +92,10 @@ Public Class DialogTests
         GlobSpecialProfileFileName = Path.Combine(Folder, "Profile.ini")
         GlobDoingSpecialProfileFile = True
         Dim Timer As Timer = CloseMessageBoxes()
-        Dim Reloaded As Integer = -1
+        Dim Reloaded As Integer = -1, EmptyRun As Exception = Nothing
         Try
             WhenShown(Of frmConsolCreateList)(Sub(f)
+                                                  EmptyRun = Record.Exception(Sub() f.cmdRun.PerformClick())
                                                   f.txtExcelFileNameRanked.Text = Xlsx
                                                   f.UpdateWorkSheetCombo(Xlsx)
                                                   f.UpdateFieldCombos(Xlsx, "", "No", "")
@@ -115,6 +116,7 @@ Public Class DialogTests
             Assert.Equal("2", ReadINIString("East.CON.MTX", "NumChildren", Scl))
             Assert.Equal("Comp3.MTX", ReadINIString("East.CON.MTX", "ChildName2", Scl))
             Assert.Equal(2, Reloaded)
+            Assert.Null(EmptyRun)
         Finally
             GlobDoingSpecialProfileFile = False
             GlobSpecialProfileFileName = ""
