@@ -1150,9 +1150,7 @@ Partial Public Class frmConsolCreateList
         If optCollapse.Checked = True Then
             For Each node As TreeNode In treeConsol.Nodes
 
-                If node.Parent IsNot Nothing Then
-                    If node.IsExpanded Then node.Collapse()
-                End If
+                If node.IsExpanded Then node.Collapse()
             Next
         End If
     End Sub

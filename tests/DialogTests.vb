@@ -92,7 +92,7 @@ Public Class DialogTests
         GlobSpecialProfileFileName = Path.Combine(Folder, "Profile.ini")
         GlobDoingSpecialProfileFile = True
         Dim Timer As Timer = CloseMessageBoxes()
-        Dim Reloaded As Integer = -1, EmptyRun As Exception = Nothing
+        Dim Reloaded As Integer = -1, EmptyRun As Exception = Nothing, Collapsed As Boolean
         Try
             WhenShown(Of frmConsolCreateList)(Sub(f)
                                                   EmptyRun = Record.Exception(Sub() f.cmdRun.PerformClick())
@@ -103,6 +103,8 @@ Public Class DialogTests
                                                   f.optGroup1.Checked = True
                                                   f.comboGroupField1.SelectedItem = "Region"
                                                   f.cmdCreateList.PerformClick()
+                                                  f.optCollapse.Checked = True
+                                                  Collapsed = Not f.treeConsol.Nodes(0).IsExpanded
                                                   f.cmdAddToConsolPak.PerformClick()
                                                   f.cmdAddToConsolPak.PerformClick()
                                                   f.SaveConsolPak(Pak)
@@ -117,6 +119,7 @@ Public Class DialogTests
             Assert.Equal("Comp3.MTX", ReadINIString("East.CON.MTX", "ChildName2", Scl))
             Assert.Equal(2, Reloaded)
             Assert.Null(EmptyRun)
+            Assert.True(Collapsed)
         Finally
             GlobDoingSpecialProfileFile = False
             GlobSpecialProfileFileName = ""
