@@ -1170,10 +1170,10 @@ Partial Public Class frmConsolCreateList
     End Sub
 
     ''' <summary>
-    ''' Runs every pak row in order, through the same steps as cmdCreateList_Click. For each row it
-    ''' loads the shared fields, writes them to the profile and calls CreateSCLFile; on "OK" it
-    ''' stores the specs in the resulting SCL file. A result other than "OK" is not shown, and the
-    ''' loop goes on to the next row.
+    ''' Runs every pak row in order, through the same steps as cmdCreateList_Click. It loads each row
+    ''' into the shared fields; for a "Create" row it writes them to the profile and calls
+    ''' CreateSCLFile, and on "OK" it stores the specs in the resulting SCL file. A result other
+    ''' than "OK" is not shown, and the loop goes on to the next row.
     ''' </summary>
     Private Sub cmdRun_Click(sender As Object, e As EventArgs) Handles cmdRun.Click
         Dim UserSpecFile As String
@@ -1206,6 +1206,8 @@ Partial Public Class frmConsolCreateList
             ConsolPakRunProgressBar.Increment(IncrementVal)
             ' X counts from 1, while grid rows start at 0.
             GetUIVariablesFromConsolPak(X - 1)
+            ' Only "Create" rows carry a list definition; the others would build from stale specs.
+            If GlobCPKType <> "Create" Then Continue For
             ' Each row's specs go into the profile's "CreateList" section before the build, as in
             ' cmdCreateList_Click, so the profile ends up holding the last row run.
             WriteCreateListSpecs(UserSpecFile, "CreateList")

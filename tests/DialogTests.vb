@@ -91,6 +91,7 @@ Public Class DialogTests
         File.Copy(Path.Combine(ProgramPath, "Sample", "UserProfile-Admin.ini"), Path.Combine(Folder, "Profile.ini"))
         GlobSpecialProfileFileName = Path.Combine(Folder, "Profile.ini")
         GlobDoingSpecialProfileFile = True
+        Dim Calc As String = Path.Combine(Folder, "Calc.SCL")
         Dim Timer As Timer = CloseMessageBoxes()
         Dim Reloaded As Integer = -1, EmptyRun As Exception = Nothing, Collapsed As Boolean
         Try
@@ -108,9 +109,13 @@ Public Class DialogTests
                                                   f.cmdAddToConsolPak.PerformClick()
                                                   f.cmdAddToConsolPak.PerformClick()
                                                   f.SaveConsolPak(Pak)
+                                                  WriteINIString(Pak, "Overall", "NumEntries", "3")
+                                                  WriteINIString(Pak, "Entry3", "Operation", "Calculate")
+                                                  WriteINIString(Pak, "Entry3", "GlobConsolListFileName", Calc)
                                                   f.gridConsolPak.Rows.Clear()
                                                   f.GetConsolPak(Pak)
                                                   Reloaded = f.gridConsolPak.Rows.Cast(Of DataGridViewRow)().Count(Function(row) CStr(row.Cells(0).Value) = "Create" AndAlso CStr(row.Cells(2).Value) = Xlsx)
+                                                  f.cmdRun.PerformClick()
                                                   f.Close()
                                               End Sub)
             Dashboard.ConsolCreateListToolStripMenuItem.PerformClick()
@@ -120,6 +125,7 @@ Public Class DialogTests
             Assert.Equal(2, Reloaded)
             Assert.Null(EmptyRun)
             Assert.True(Collapsed)
+            Assert.False(File.Exists(Calc))
         Finally
             GlobDoingSpecialProfileFile = False
             GlobSpecialProfileFileName = ""
