@@ -155,8 +155,10 @@ Partial Public Class frmConsolCreateList
         txtSCLFileName.Text = GlobConsolListFileName
         txtExcelFileNameRanked.Text = MasterXLSFileName
         ' The worksheet list has to be filled before the stored sheet name can be selected in it.
+        ' Filling it resets MasterWorkSheetName to the first sheet, so the stored name is kept aside.
+        Dim StoredSheetName As String = MasterWorkSheetName
         UpdateWorkSheetCombo(MasterXLSFileName)
-        comboWorkSheet.SelectedItem = MasterWorkSheetName
+        If StoredSheetName <> "" Then comboWorkSheet.SelectedItem = StoredSheetName
         If VF1IncludeStr = "Yes" Then
             checkVF1Include.Checked = True
         Else

@@ -92,8 +92,12 @@ Public Class DialogTests
         GlobSpecialProfileFileName = Path.Combine(Folder, "Profile.ini")
         GlobDoingSpecialProfileFile = True
         Dim Calc As String = Path.Combine(Folder, "Calc.SCL")
+        Dim Two As String = Path.Combine(Folder, "Two.xlsx"), Excel As Object = CreateObject("Excel.Application")
+        Excel.Workbooks.Open(Xlsx).Worksheets.Add().Cells(1, 1).Value = "Note"
+        Excel.ActiveWorkbook.SaveAs(Two)
+        Excel.Quit()
         Dim Timer As Timer = CloseMessageBoxes()
-        Dim Reloaded As Integer = -1, EmptyRun As Exception = Nothing, Collapsed As Boolean
+        Dim Reloaded As Integer = -1, EmptyRun As Exception = Nothing, Collapsed As Boolean, Sheet As String = ""
         Try
             WhenShown(Of frmConsolCreateList)(Sub(f)
                                                   EmptyRun = Record.Exception(Sub() f.cmdRun.PerformClick())
@@ -116,6 +120,10 @@ Public Class DialogTests
                                                   f.GetConsolPak(Pak)
                                                   Reloaded = f.gridConsolPak.Rows.Cast(Of DataGridViewRow)().Count(Function(row) CStr(row.Cells(0).Value) = "Create" AndAlso CStr(row.Cells(2).Value) = Xlsx)
                                                   f.cmdRun.PerformClick()
+                                                  WriteINIString(Scl, "CreateList", "MasterXLSFileName", Two)
+                                                  f.ReadInCreateListSpecs(Scl, "CreateList")
+                                                  f.ApplyCreateListSpecstoUI()
+                                                  Sheet = f.comboWorkSheet.SelectedItem
                                                   f.Close()
                                               End Sub)
             Dashboard.ConsolCreateListToolStripMenuItem.PerformClick()
@@ -126,6 +134,7 @@ Public Class DialogTests
             Assert.Null(EmptyRun)
             Assert.True(Collapsed)
             Assert.False(File.Exists(Calc))
+            Assert.Equal("Sheet1", Sheet)
         Finally
             GlobDoingSpecialProfileFile = False
             GlobSpecialProfileFileName = ""
