@@ -120,9 +120,8 @@ Partial Module GlobalFunctionsAndSubs
         i = InStr(1, BigStr, "Tab """ & TabName & """")
         ' Tab lines written with either one or two spaces before the quoted name are accepted.
         If i = 0 Then i = InStr(1, BigStr, "Tab  """ & TabName & """")    ' Try again with 2 spaces
-        ' If neither search finds the tab, i is 0 and this search starts at the beginning, so the
-        ' first AutoRows in the whole text is taken.
-        i = InStr(i + 1, BigStr, "AutoRows")
+        ' If neither search finds the tab, i stays 0 and nothing is copied.
+        If i > 0 Then i = InStr(i + 1, BigStr, "AutoRows")
         If i > 0 Then
             k = InStr(i + 1, BigStr, "Tab """)
             ' With no later Tab line, the length of the text bounds the copy.

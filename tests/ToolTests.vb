@@ -136,9 +136,12 @@ Public Class ToolTests
         Dim NewModel As String = "Cleave" & Guid.NewGuid().ToString("N").Substring(0, 6)
         Dim ModelsIni As String = File.ReadAllText(Path.Combine(ProgramPath, "models.ini"))
         Dim TabList As String = Path.Combine(ProgramPath, "Sample", "Cobra.INI")
+        Dim TabsIni As String = File.ReadAllText(TabList)
         Dim Blank As String = ""
         Dim Timer As Timer = CloseMessageBoxes()
         Try
+            ' A third listed tab that the layout does not have.
+            File.WriteAllText(TabList, TabsIni.Replace("NumTabs=2", "NumTabs=3") & "TabName3=Balance Sheet" & vbLf)
             WhenShown(Of frmCleaveModel)(Sub(f)
                                              f.comboModelToCopy.Text = "Sample"
                                              f.txtNewModelName.Text = NewModel
@@ -162,8 +165,11 @@ Public Class ToolTests
             Dim Layout As String = File.ReadAllText(Path.Combine(ProgramPath, NewModel, NewModel & "-Dataviewer.INP"))
             Assert.Contains("Tab ""Profit and Loss""", Layout)
             Assert.Contains("Tab ""Summary""", Layout)
+            ' The tab missing from the layout gets its Tab line and no rows of another tab.
+            Assert.DoesNotContain("AutoRows", Layout.Substring(Layout.IndexOf("Tab ""Balance Sheet""")))
             Assert.True(File.Exists(Path.Combine(ProgramPath, NewModel, NewModel & "-Projections.INP")))
         Finally
+            File.WriteAllText(TabList, TabsIni)
             Timer.Stop()
             WindowsApplication1.My.MyProject.Forms.frmCleaveModel = Nothing
             CloseDashboard()
