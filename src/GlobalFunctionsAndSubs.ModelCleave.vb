@@ -82,8 +82,10 @@ Partial Module GlobalFunctionsAndSubs
         i = InStr(1, BigStr, "Tab """)
         ' j marks where the first Tab line ends, per MinLong of the CR and LF positions; that
         ' original line is not copied, because the next write puts TabName in its place.
-        j = MinLong(InStr(i, BigStr, Chr(13)), InStr(i, BigStr, Chr(10)))
+        If i > 0 Then j = MinLong(InStr(i, BigStr, Chr(13)), InStr(i, BigStr, Chr(10)))
         WriteInfo.WriteLine("    Tab " & """" & TabName & """")
+        ' Text with no Tab line, such as an empty or missing input file, has no lead-in to copy.
+        If i = 0 Then Exit Sub
         ' Adding 2 steps over a two-character CR LF line break to reach the start of the next
         ' line.
         i = j + 2

@@ -168,6 +168,10 @@ Public Class ToolTests
             ' The tab missing from the layout gets its Tab line and no rows of another tab.
             Assert.DoesNotContain("AutoRows", Layout.Substring(Layout.IndexOf("Tab ""Balance Sheet""")))
             Assert.True(File.Exists(Path.Combine(ProgramPath, NewModel, NewModel & "-Projections.INP")))
+            ' An old model with no layout file: each listed tab still gets its Tab line.
+            Dim NoLayout As String = Path.Combine(NewTempFolder(), "NoLayout.INP")
+            CreateCleaveINPFile(NoLayout, "", "", TabList)
+            Assert.Equal(3, File.ReadAllLines(NoLayout).Count(Function(l) l.Trim().StartsWith("Tab """)))
         Finally
             File.WriteAllText(TabList, TabsIni)
             Timer.Stop()
