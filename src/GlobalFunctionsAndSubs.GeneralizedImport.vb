@@ -221,6 +221,16 @@ Partial Module GlobalFunctionsAndSubs
                     NumericColNum = NumericColNum + 1
                 Loop
 
+                ' The data columns run from the first data column to the header line's last
+                ' filled cell.
+                If WorkSheet = "" Then
+                    NumDataCols = objExcel.ActiveSheet.Cells(LineCount, 256).End(Excel.XlDirection.xlToLeft).Column - FirstDataColNum + 1
+                Else
+                    NumDataCols = objExcel.Worksheets(WorkSheet).Cells(LineCount, 256).End(Excel.XlDirection.xlToLeft).Column - FirstDataColNum + 1
+                End If
+            Else
+                ' For a text file they run to the header line's last field.
+                NumDataCols = UBound(Split(MonthName, CSVSeparator)) + 2 - FirstDataColNum
             End If
             ReDim ColNames(0 To NumDataCols)
             ReDim MatrixCols(0 To NumDataCols)

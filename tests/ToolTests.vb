@@ -292,6 +292,13 @@ Public Class ToolTests
                 GetCell(hMatrixSales, v, GetRowNum(hMatrixSales, "Sales - Services"), Jan)
                 Assert.Equal(50.0, v)
             Next
+            ' Without MultiMonths=N each month of the header line goes to its own column.
+            File.WriteAllLines(Csv, {"Account,Jan 2026,Feb 2026", "4000,100,200"})
+            File.WriteAllText(Csv & ".SRM", "[GLRowMapping]" & vbLf & "NumItems=1" & vbLf & "GLLine1=4000" & vbLf & "MappedTo1=Sales - Product A" & vbLf &
+                              "[FileFormat]" & vbLf & "ColumnWithGLAccts=1" & vbLf & "FirstDataCol=2" & vbLf & "NumHeaderLines=1" & vbLf)
+            Assert.Equal(0S, ImportDataGeneralized(hMatrixSales, Csv, "", "PL", Csv & ".SRM", "", New TextBox, 0))
+            GetCell(hMatrixSales, v, SalesA, Jan + 1)
+            Assert.Equal(200.0, v)
         Finally
             CloseDashboard()
         End Try
