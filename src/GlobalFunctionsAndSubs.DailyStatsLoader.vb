@@ -79,6 +79,7 @@ Partial Module GlobalFunctionsAndSubs
 
         ' Option Compare Text makes these comparisons case-insensitive, so ".xls" and ".Xlsx" also
         ' pass.
+        Try
         If Ext = ".XLS" Or Ext = ".XLSX" Then
             ' Excel is driven late-bound through CreateObject, which needs the Option Strict Off
             ' at the top of the file.
@@ -301,12 +302,17 @@ NextRow:
         Next
 
 
+        Finally
+        ' Whatever ends the load, Excel is closed here once, unless an exit above already did.
+        If ExcelSheet IsNot Nothing Then
         ExcelSheet.DisplayAlerts = False
         ExcelSheet.Workbooks.Close()
 
         ExcelSheet.Application.Quit()
 
         ExcelSheet = Nothing
+        End If
+        End Try
         ' Counts every row below the header up to the last dated row, including blank or non-date
         ' rows. For example, header 1 and last row 13 return 12.
         LoadDailyStats = NumRows - HeaderLineNum
