@@ -9,7 +9,8 @@ Partial Module GlobalFunctionsAndSubs
 
     ''' <summary>
     ''' Returns the number of sheet rows below the header line, or 0 when a file is missing, no date
-    ''' mapping exists, the extension is not XLS/XLSX, or no row date matches a matrix column.
+    ''' mapping exists, the extension is not XLS/XLSX, the header line lacks the date column, or no
+    ''' row date matches a matrix column.
     ''' </summary>
     Function LoadDailyStats(ByVal FileName As String, ByVal WorkSheet As String, ByVal RowmapFile As String, _
                             ByVal HeaderLineNum As Short, ByVal ErrOut As Control, ByVal hmatrixsales As Integer) As Short
@@ -142,6 +143,8 @@ Partial Module GlobalFunctionsAndSubs
             End If
 RowDone:
         Next ColNum
+        ' Without the date column in the header line no row can be placed in a month.
+        If RowNum = 0 Then LoadDailyStats = 0 : Exit Function
 
         ' ok.   now we have an array of indexes corresponding to 
         '  the collection of daily stats rows and are keyed to the

@@ -269,6 +269,24 @@ Public Class ToolTests
     End Sub
 
     <Fact>
+    Public Sub DailyStatsLoadsNothingWhenTheHeaderLineLacksTheDateColumn()
+        Dim Book As String = Path.Combine(NewTempFolder(), "Stats.xlsx")
+        Dim Excel As Object = CreateObject("Excel.Application")
+        Dim Sheet As Object = Excel.Workbooks.Add().ActiveSheet
+        Sheet.Cells(1, 1).Value = "Day" : Sheet.Cells(1, 2).Value = "Visits" : Sheet.Cells(2, 1).Value = "Jan 5, 2026" : Sheet.Cells(2, 2).Value = 7
+        Excel.ActiveWorkbook.SaveAs(Book)
+        Excel.Quit()
+        File.WriteAllText(Book & ".SRM", "[GLRowMapping]" & vbLf & "NumItems=2" & vbLf & "GLLine1=Date" & vbLf & "MappedTo1=" & GlobDateIndicatorStr & vbLf &
+                          "GLLine2=Visits" & vbLf & "MappedTo2=Sales - Product A" & vbLf)
+        OpenDashboard()
+        Try
+            Assert.Equal(0S, LoadDailyStats(Book, "", Book & ".SRM", 1, New TextBox, hMatrixSales))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub GeneralImportMapsLinesByTheAccountColumnOrTheDescriptionColumnAlone()
         OpenDashboard()
         Dim Folder As String = NewTempFolder()
