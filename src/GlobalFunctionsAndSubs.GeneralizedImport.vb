@@ -350,11 +350,11 @@ Partial Module GlobalFunctionsAndSubs
             If Extension = ".XLS" Or Extension = ".XLSX" Then
                 If WorkSheet = "" Then
                     rer = objExcel.ActiveSheet.Cells(curr, GLAcctColSrc)
-                    rec = objExcel.ActiveSheet.Cells(curr, GLDescCol)
+                    If GLDescCol > 0 Then rec = objExcel.ActiveSheet.Cells(curr, GLDescCol)
 
                 Else
                     rer = objExcel.Worksheets(WorkSheet).Cells(curr, GLAcctColSrc)
-                    rec = objExcel.Worksheets(WorkSheet).Cells(curr, GLDescCol)
+                    If GLDescCol > 0 Then rec = objExcel.Worksheets(WorkSheet).Cells(curr, GLDescCol)
                 End If
 
             Else
@@ -376,7 +376,8 @@ Partial Module GlobalFunctionsAndSubs
             Else        'rer and (possibly) red are valid objects.
                 If Extension = ".XLS" Or Extension = ".XLSX" Then
                     ValueTemp = rer.Value
-                    If objExcel.WorksheetFunction.IsError(rec) Then
+                    ' With no description column, rec stays Nothing.
+                    If rec Is Nothing OrElse objExcel.WorksheetFunction.IsError(rec) Then
                         GLLineDesc = ""
                     Else
                         GLLineDesc = rec.Value

@@ -317,6 +317,17 @@ Public Class ToolTests
             Assert.Equal(0S, ImportDataGeneralized(hMatrixSales, Csv, "", "PL", Csv & ".SRM", "", New TextBox, 0))
             GetCell(hMatrixSales, v, SalesA, Jan + 1)
             Assert.Equal(200.0, v)
+            ' The same ledger as a workbook, with no description column.
+            Dim Xlsx As String = Path.Combine(Folder, "Ledger.xlsx")
+            Using Book As New ClosedXML.Excel.XLWorkbook()
+                Dim Sheet = Book.AddWorksheet("Sheet1")
+                Sheet.Cell(1, 2).Value = New Date(2026, 1, 1) : Sheet.Cell(1, 3).Value = New Date(2026, 2, 1)
+                Sheet.Cell(2, 1).Value = "4000" : Sheet.Cell(2, 2).Value = 300 : Sheet.Cell(2, 3).Value = 400
+                Book.SaveAs(Xlsx)
+            End Using
+            Assert.Equal(0S, ImportDataGeneralized(hMatrixSales, Xlsx, "", "PL", Csv & ".SRM", "", New TextBox, 0))
+            GetCell(hMatrixSales, v, SalesA, Jan + 1)
+            Assert.Equal(400.0, v)
         Finally
             CloseDashboard()
         End Try
