@@ -219,6 +219,8 @@ Partial Public Class frmRowMapTool
                                 GLMappedTo(ii) = ""
                                 GLOmitted(ii) = 0
                                 CombinedGLRowNames(ii) = TempString
+                                ' The name keeps the whole text, the key the general import matches; the
+                                ' split above is kept in GLRowDesc.
                                 GLRowNames(ii) = TempString
                             Next
                         Else
