@@ -894,12 +894,12 @@ Partial Module GlobalFunctionsAndSubs
                                                 MtxLastCol = CInt(VarNameDescription)
                                             End If
                                         End If
-                                        ' The last row and last column values go into NumRows and
-                                        ' NumCols as they are.
+                                        ' NumRows and NumCols count the rows and columns from
+                                        ' the first to the last, both included.
                                         lpextractitem.MtxFirstRow = MtxFirstRow
                                         lpextractitem.MtxFirstCol = MtxFirstCol
-                                        lpextractitem.NumRows = MtxLastRow
-                                        lpextractitem.NumCols = MtxLastCol
+                                        lpextractitem.NumRows = MtxLastRow - MtxFirstRow + 1
+                                        lpextractitem.NumCols = MtxLastCol - MtxFirstCol + 1
                                         lpextractitem.FileFirstRow = FileFirstRow
                                         lpextractitem.FileFirstCol = FileFirstCol
                                         ' A plain Extract uses code 1. The suffixed names choose

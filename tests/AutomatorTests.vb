@@ -115,6 +115,7 @@ Public Class AutomatorTests
         Dim Folder As String = NewTempFolder()
         Try
             Dim Before As Double = CellValue("Sales - Product A", 2)
+            Dim Block As Double() = {Cell(7, 2), Cell(8, 3), Cell(9, 2), Cell(7, 4)}
             Dim Automator As frmAutomation = OpenAutomator(Path.Combine(Folder, "Job.RCL"),
                 "<Sales> = GetCell ""Sales - Product A"", 2" & vbCrLf &
                 "<Twice> = <Sales> * 2" & vbCrLf &
@@ -124,12 +125,15 @@ Public Class AutomatorTests
                 "PostCell 6, ""Sales - Product A"", 1" & vbCrLf &
                 "SetMatrixVar CompanyName, Automated" & vbCrLf &
                 "SaveMatrix " & Folder & "\Saved.MTX" & vbCrLf &
+                "ExtractAdd " & Folder & "\Saved.MTX, 7, , 8, 2, , 3" & vbCrLf &
                 "OpenTextFile " & Folder & "\Out.txt, Write, 1" & vbCrLf &
                 "WriteLine <Sales>, 1" & vbCrLf &
                 "CloseTextFile All" & vbCrLf)
             Dim Output As String = RunScript(Automator)
             Assert.Equal(1240, CellValue("Sales - Product A", 1))
             Assert.Equal("Automated", GetAPIString(GetMatrixVar(hMatrixSales, "CompanyName", "")))
+            ' ExtractAdd adds the saved rows 7 to 8, columns 2 to 3, once, and nothing past them.
+            Assert.Equal({Block(0) * 2, Block(1) * 2, Block(2), Block(3)}, {Cell(7, 2), Cell(8, 3), Cell(9, 2), Cell(7, 4)})
             Assert.Contains("Twice is " & Format(Before * 2, "#,##0"), Output)
             Assert.Contains("Period " & Format(GlobLastActMonth, "00") & "/" & GlobCurrFiscalYear, Output)
             Assert.Equal(Format(Before, "#,##0"), File.ReadAllText(Path.Combine(Folder, "Out.txt")).Trim())
