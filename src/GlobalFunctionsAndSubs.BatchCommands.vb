@@ -114,8 +114,7 @@ Partial Module GlobalFunctionsAndSubs
 
         Dim objtmp As Object
         Dim fs As Object
-        ' FileSystemObject text stream. OpenTextFile with Read sets it, CloseTextFile closes it,
-        ' and Jump also assigns it while it loads the new script.
+        ' FileSystemObject text stream. OpenTextFile with Read sets it and CloseTextFile closes it.
         Dim x As Object
         Dim fso As Object
         Dim y As Object
@@ -1045,15 +1044,15 @@ Partial Module GlobalFunctionsAndSubs
 
                                         objtmp = CreateObject("Scripting.FileSystemObject")
                                         fs = objtmp.GetFile(BatchFilename)
-                                        x = fs.openastextstream(1)
+                                        ReadStream = fs.openastextstream(1)
                                         AnError = 0
 
                                         ' The new script is read with the same blank-line and
                                         ' bracket rules as the first load, into the same buffer
                                         ' starting at index 1.
                                         BatchLineNum = 1
-                                        Do Until x.AtEndOfStream
-                                            TempStr = x.ReadLine
+                                        Do Until ReadStream.AtEndOfStream
+                                            TempStr = ReadStream.ReadLine
                                             If TempStr = "" Then Continue Do
                                             TempStr = Trim(TempStr)
                                             If TempStr = "" Then Continue Do
@@ -1084,7 +1083,7 @@ Partial Module GlobalFunctionsAndSubs
                                             ' The join is not repeated when that line also ends in
                                             ' "&".
                                             If Mid(TempStr, Len(TempStr), 1) = "&" Then
-                                                ALine2 = x.ReadLine
+                                                ALine2 = ReadStream.ReadLine
                                                 If Len(TempStr) > 1 Then
                                                     TempStr = Mid(TempStr, 1, Len(TempStr) - 1) & Trim(ALine2)
                                                 Else
@@ -1101,7 +1100,7 @@ Partial Module GlobalFunctionsAndSubs
                                         NumRowNames = NumRowNames + 1
 
 
-                                        x.close()
+                                        ReadStream.close()
                                         BatchLineNum = 1
                                         OrigMenuLineNum = 1
                                         WhileLevel = 0

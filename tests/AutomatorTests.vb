@@ -310,6 +310,24 @@ Public Class AutomatorTests
     End Sub
 
     <Fact>
+    Public Sub JumpKeepsTheTextFileOpenForReading()
+        Dim Folder As String = NewTempFolder()
+        File.WriteAllText(Path.Combine(Folder, "Data.txt"), "first" & vbCrLf & "second")
+        File.WriteAllText(Path.Combine(Folder, "Next.RCL"), "<b> = ReadLine" & vbCrLf & "Display <a> <b>" & vbCrLf & "CloseTextFile Read")
+        Dim Script As String = Path.Combine(Folder, "Start.RCL")
+        File.WriteAllText(Script, "OpenTextFile " & Path.Combine(Folder, "Data.txt") & ", Read" & vbCrLf & "<a> = ReadLine" & vbCrLf & "Jump " & Path.Combine(Folder, "Next.RCL"))
+        OpenDashboard()
+        Try
+            GlobRCLOutputStr = ""
+            GlobStopAlready = 0
+            DoBatchRunFile(New Drawing.Printing.PrintDocument, New Form, Script, 0, 0, New TextBox, New RichTextBox, New RichTextBox)
+            Assert.Equal("first second|", GlobRCLOutputStr.Replace(vbCr, "").Replace(vbLf, "|"))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub FormatOfATextVariableKeepsItsText()
         GlobNumBatchVars = 0
         ReDim BatchVarName(10), BatchTxtVal(10), BatchCellVal(10), BatchDateVal(10), BatchDominantType(10)
