@@ -97,7 +97,7 @@ Partial Module GlobalFunctionsAndSubs
             ' the value empty.
             If POS2 = 1 Then
                 If StrComp(VarName, "@systime", CompareMethod.Text) = 0 Then
-                    VarValue = Format(Now, "hh:mm:ss am/pm")
+                    VarValue = Format(Now, "hh:mm:ss tt")
                 ElseIf StrComp(VarName, "@sysdate", CompareMethod.Text) = 0 Then
                     VarValue = Format(Now, "MMMM d, yyyy")
                 ElseIf StrComp(VarName, "@pagenum", CompareMethod.Text) = 0 Then

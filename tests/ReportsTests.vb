@@ -155,7 +155,7 @@ Public Class ReportsTests
     <Fact>
     Public Sub ReportSpecVariablesKeepTheirValues()
         Dim Spec As String = Path.Combine(ProgramPath, "Sample", "Vars.Rep")
-        File.WriteAllText(Spec, "Set Who = ""Acme Widgets""" & vbCrLf & "Text '<Who>'" & vbCrLf & "Text '<RepName>'" & vbCrLf)
+        File.WriteAllText(Spec, "Set Who = ""Acme Widgets""" & vbCrLf & "Text '<Who>'" & vbCrLf & "Text '<RepName>'" & vbCrLf & "Text '<@systime>'" & vbCrLf)
         Dim Book As String = Path.Combine(NewTempFolder(), "Vars.xlsx")
         Try
             WithReports(Sub(Reports)
@@ -171,6 +171,7 @@ Public Class ReportsTests
         Dim Sheet As Object = Excel.Workbooks.Open(Book).ActiveSheet
         ' The master spec of the column set prints <RepName>, the column set's names, then the spec.
         Assert.Equal({"Profit and Loss", "Jan 2026", "Acme Widgets", "Profit and Loss"}, {CStr(Sheet.Cells(1, 1).Value), CStr(Sheet.Cells(2, 2).Value), CStr(Sheet.Cells(3, 1).Value), CStr(Sheet.Cells(4, 1).Value)})
+        Assert.Matches("^\d\d:\d\d:\d\d [AP]M$", CStr(Sheet.Cells(5, 1).Value))
         Excel.Quit()
     End Sub
 
