@@ -1,7 +1,7 @@
 Partial Module GlobalFunctionsAndSubs
 
     ''' <summary>
-    ''' Writes the script sections in a fixed order: YTD, rolling averages with quarters, years,
+    ''' Writes the script sections in a fixed order: YTD, rolling averages, quarters, years,
     ''' then budget years. Every column number comes only from the month counts, so changing any
     ''' count shifts all later blocks. The running example below uses one opening-balance column, 24
     ''' history months, 12 projection months, 12 budget months and a 3-month moving average.
@@ -169,6 +169,7 @@ Partial Module GlobalFunctionsAndSubs
                 Endcolctr = Endcolctr + 1
                 Ctr = Ctr + 1
             Next
+        End If
 
 
             '**********************************       Quarters    *************************************************
@@ -184,8 +185,8 @@ Partial Module GlobalFunctionsAndSubs
             WriteInfo.WriteLine("//*****************************************************************")
             WriteInfo.WriteLine(" ")
 
-            ' Quarters are written only inside the moving-average branch, so they appear only when
-            ' MovAvgCols is positive. Their year count includes budget years (4 + 1 = 5).
+            ' Quarters are written whether or not a moving average is asked for, as their columns
+            ' are always reserved. Their year count includes budget years (4 + 1 = 5).
             NumYrs = HistCol1 + NumBudYrs
             QtrColCtr = QtrCol1
             MonthCol(1) = HistOpenBalCOls + 1          ' initialize 1st month column
@@ -239,7 +240,6 @@ Partial Module GlobalFunctionsAndSubs
                 MonthCol(1) = MonthCol(1) + 12            ' need to increment all starting columns
 
             Next
-        End If
 
         '*****************************************************************************************************
         '**************************************        FY Columns        *************************************

@@ -69,6 +69,7 @@ Public Class ToolTests
                                             f.comboModelToCopy.Text = "Sample"
                                             f.txtNewModelName.Text = NewModel
                                             f.comboHistMonths.Text = "36"
+                                            f.checkRollingAverages.Checked = False
                                             f.cmdCreate.PerformClick()
                                             Output = f.txtCloneOutput.Text
                                             f.Close()
@@ -90,6 +91,8 @@ Public Class ToolTests
             Next
             Dim Rows() As String = File.ReadAllLines(Path.Combine(ProgramPath, NewModel, NewModel & ".XL"))
             Assert.Contains("""Net Income""", Rows)
+            ' Without rolling averages the quarter columns still get their sums: the first quarter is months 2 to 4 (column 1 is the opening balance).
+            Assert.Contains(File.ReadAllLines(Path.Combine(ProgramPath, NewModel, NewModel & ".LOG")), Function(l) l.EndsWith(" = 2 SUM 4"))
             For Each Logic As String In {"-Bench.XL", "-Consol.XL"}
                 Assert.Equal(Rows, File.ReadAllLines(Path.Combine(ProgramPath, NewModel, NewModel & Logic)).Take(Rows.Length))
             Next
