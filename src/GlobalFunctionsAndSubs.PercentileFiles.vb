@@ -178,7 +178,7 @@ Partial Module GlobalFunctionsAndSubs
                     TmpStr2 = ReadINIString(TmpStr, "FirstRow", CogFileName, rCol)
                     ' FirstRow does not limit which rows are processed, because blocks still start
                     ' at row 1. It only picks the row at which each member's column offset is
-                    ' taken.
+                    ' taken again, to the value it got when the member was loaded.
                     If TmpStr2 <> "" Then FirstCalcRow = CType(TmpStr2, Short)
                     TmpStr2 = ReadINIString(TmpStr, "LastRow", CogFileName, rCol)
                     If TmpStr2 <> "" Then LastCalcRow = CType(TmpStr2, Short)
@@ -231,6 +231,10 @@ Partial Module GlobalFunctionsAndSubs
                     FileName = ExpandCSMatFileName(hTmpMatrix, "", FileNames(FileNum), 0, GlobCurrFiscalYear, -1, 0, 0)
                     If FileExists(FileName) Then
                         EncoreFunctions.GetMatrix(hTmpMatrix, FileName)
+                        ' The member's column offset is taken at once, as the "Count" row read below
+                        ' and any rows before FirstRow use it too.
+                        ColName = EncoreFunctions.GetAPIString(EncoreFunctions.GetColName(OriginalhMatrixSales, 12))
+                        FileColOffset(FileNum) = LookupColumnVariable(hTmpMatrix, ColName, 0) - 12
 
                         ' Slot 0 is filled only in the first block. Later blocks write slots 1 to
                         ' 20 only, so the inclusion values persist for the whole run.

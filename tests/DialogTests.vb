@@ -214,6 +214,16 @@ Public Class DialogTests
             Assert.Equal(4, PercentileOf(Folder, "East", 21))
             Assert.Equal(2, PercentileOf(Folder, "West", 21))
             Assert.True(File.Exists(Path.Combine(Folder, "Small.zip")))
+            ' A member whose columns sit one to the right (an extra first column) is still counted in column 1.
+            Dim Shifted As Integer = CreateMatrix(1, 0, 0)
+            GetMatrix(Shifted, Path.Combine(Folder, "Comp4.MTX"))
+            InsertCols(Shifted, 1, 1)
+            SaveMatrix(Shifted, Path.Combine(Folder, "Comp4.MTX"), 1)
+            DestroyMatrix(Shifted)
+            Dim Timer As Timer = CloseMessageBoxes()
+            CalcAllMedians(Path.Combine(Folder, "Small.SCL"))
+            Timer.Stop()
+            Assert.Equal(4, PercentileOf(Folder, "East", 21))
         Finally
             GlobDataPath = SavedDataPath
             CloseDashboard()
