@@ -227,10 +227,10 @@ Partial Module GlobalFunctionsAndSubs
     ''' <summary>
     ''' Maps a slope to a replacement used for division. Zero becomes -0.01, magnitudes below 1e-9
     ''' are pushed out to plus or minus 1e-9, and magnitudes above 1e9 are capped at plus or minus
-    ''' 1e9. Any slope outside these bands, such as 5, also yields the initial -0.01.
+    ''' 1e9. Any slope outside these bands, such as 5, comes back unchanged.
     ''' </summary>
     Public Function FindSlopeDefault(ByVal Slope As Double) As Double
-        FindSlopeDefault = -0.01
+        FindSlopeDefault = Slope
         If Slope = 0 Then
             FindSlopeDefault = -0.01
         ElseIf Slope > -0.000000001 And Slope < 0 Then
@@ -360,7 +360,7 @@ Partial Module GlobalFunctionsAndSubs
                 ' The current value becomes the previous point before the new one is computed,
                 ' keeping the secant pair in step with TargVal and SourceTargVal.
                 SourceValOld(ArrayIndex) = SourceVal(ArrayIndex)
-                FindSlopeDefault(Slope)
+                Slope = FindSlopeDefault(Slope)
 
                 'Vary the SourceValue
                 SourceVal(ArrayIndex) = SourceVal(ArrayIndex) - (SourceTargVal - TargetVal) / Slope
@@ -580,7 +580,7 @@ Partial Module GlobalFunctionsAndSubs
                             Slope = 9999.9 'we are assuming the function blows up where no slope
                         End If
 
-                        FindSlopeDefault(Slope)
+                        Slope = FindSlopeDefault(Slope)
 
                         'Vary the SourceValue
                         SourceVal(Count) = SourceVal(Count) - (SourceTargVal - TargetVal) / Slope
