@@ -580,6 +580,9 @@ Partial Module GlobalFunctionsAndSubs
                             Slope = 9999.9 'we are assuming the function blows up where no slope
                         End If
 
+                        ' The current value becomes the previous point, as the target's previous
+                        ' value does after the recalculation below.
+                        SourceValOld(Count) = SourceVal(Count)
                         Slope = FindSlopeDefault(Slope)
 
                         'Vary the SourceValue
