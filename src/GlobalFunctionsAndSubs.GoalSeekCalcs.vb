@@ -288,6 +288,7 @@ Partial Module GlobalFunctionsAndSubs
         'get the original source value - source is what we hold constant outside here
         'this should probably come in as a parameter - not fetched here
         GetCell(hMatrixSales, SourceValOld(ArrayIndex), SourceRowNum, SourceCol)
+        PutCell(hMatrixSales, SourceValOld(ArrayIndex), OrigSourceRow, SourceCol)
         ' Iteration counts every trial, including the first probe, against MaxAttempts.
         Iteration = 1
 
@@ -319,6 +320,7 @@ Partial Module GlobalFunctionsAndSubs
 
         'get the target value before the change
         GetCell(hMatrixSales, TargVal, TargetRowNum, TargetCol)
+        PutCell(hMatrixSales, TargVal, OrigTargRow, TargetCol)
 
         'set new source value into matrix
         PutCell(hMatrixSales, SourceVal(ArrayIndex), SourceRowNum, SourceCol)
@@ -508,6 +510,7 @@ Partial Module GlobalFunctionsAndSubs
                 'get the original source value - source is what we hold constant outside here
                 'this should probably come in as a parameter - not fetched here
                 GetCell(hMatrixSales, SourceValOld(Count), SourceRowNum, Col)
+                PutCell(hMatrixSales, SourceValOld(Count), DestOrigSourceRow, Col)
 
                 If PosOnly = -1 And SourceValOld(Count) < 0 Then
                     SourceValOld(Count) = 0
@@ -532,6 +535,7 @@ Partial Module GlobalFunctionsAndSubs
 
             'get the target value before the change
             GetCell(hMatrixSales, SourceTargValOld, TargetRowNum, TargetCol)
+            PutCell(hMatrixSales, SourceTargValOld, DestOrigTargRow, TargetCol)
 
             'run the calc
             CalcMatrix(hMatrixSales)

@@ -341,6 +341,21 @@ Public Class AutomatorTests
         Assert.Equal("2.50", BatchTxtVal(Shown))
     End Sub
 
+    ''' <summary>The script function ComputeGoalSeek on one cell: Sales - Product A in month 3 from 100 to 150.</summary>
+    <Fact>
+    Public Sub GoalSeekComparesWithTheOriginalValuesItKeeps()
+        OpenDashboard()
+        Try
+            Dim Last As Integer = GetMatrixMetrics(hMatrixSales, MM_LastRow)
+            PutCell(hMatrixSales, 100, 1, 3)
+            Assert.Equal("150.00", ComputeGoalSeek("Sales - Product A", 3, 150, "Sales - Product A", 3, 3, 0, 0, "0.00"))
+            ' The rows after the last: the target's original value and its change in percent, then the source's.
+            Assert.Equal({100.0, 50.0, 100.0, 50.0}, Enumerable.Range(Last + 1, 4).Select(Function(r) Math.Round(Cell(r, 3), 6)))
+        Finally
+            CloseDashboard()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ReplaceTextFromListRewritesTheFileLineForLine()
         Dim Folder As String = NewTempFolder()
