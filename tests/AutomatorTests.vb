@@ -35,6 +35,19 @@ Public Class AutomatorTests
         Return Automator.txtRCLOutput.Text
     End Function
 
+    ''' <summary>Runs a script file unattended on the open sample and returns its Display output, each line ending in "|".</summary>
+    Private Shared Function RunScriptFile(Script As String) As String
+        OpenDashboard()
+        Try
+            GlobRCLOutputStr = ""
+            GlobStopAlready = 0
+            DoBatchRunFile(New Drawing.Printing.PrintDocument, New Form, Script, 0, 0, New TextBox, New RichTextBox, New RichTextBox)
+            Return GlobRCLOutputStr.Replace(vbCr, "").Replace(vbLf, "|")
+        Finally
+            CloseDashboard()
+        End Try
+    End Function
+
     Private Shared Function CellValue(RowName As String, Col As Integer) As Double
         Dim Value As Double
         GetCell(hMatrixSales, Value, GetRowNum(hMatrixSales, RowName), Col)
@@ -298,15 +311,7 @@ Public Class AutomatorTests
             "<i> = <i> + 1" & vbCrLf &
             "EndWhile" & vbCrLf &
             "Exit" & vbCrLf & "Display never")
-        OpenDashboard()
-        Try
-            GlobRCLOutputStr = ""
-            GlobStopAlready = 0
-            DoBatchRunFile(New Drawing.Printing.PrintDocument, New Form, Script, 0, 0, New TextBox, New RichTextBox, New RichTextBox)
-            Assert.Equal("joined line|not 1|two|not 3|", GlobRCLOutputStr.Replace(vbCr, "").Replace(vbLf, "|"))
-        Finally
-            CloseDashboard()
-        End Try
+        Assert.Equal("joined line|not 1|two|not 3|", RunScriptFile(Script))
     End Sub
 
     <Fact>
@@ -316,15 +321,7 @@ Public Class AutomatorTests
         File.WriteAllText(Path.Combine(Folder, "Next.RCL"), "<b> = ReadLine" & vbCrLf & "Display <a> <b>" & vbCrLf & "CloseTextFile Read")
         Dim Script As String = Path.Combine(Folder, "Start.RCL")
         File.WriteAllText(Script, "OpenTextFile " & Path.Combine(Folder, "Data.txt") & ", Read" & vbCrLf & "<a> = ReadLine" & vbCrLf & "Jump " & Path.Combine(Folder, "Next.RCL"))
-        OpenDashboard()
-        Try
-            GlobRCLOutputStr = ""
-            GlobStopAlready = 0
-            DoBatchRunFile(New Drawing.Printing.PrintDocument, New Form, Script, 0, 0, New TextBox, New RichTextBox, New RichTextBox)
-            Assert.Equal("first second|", GlobRCLOutputStr.Replace(vbCr, "").Replace(vbLf, "|"))
-        Finally
-            CloseDashboard()
-        End Try
+        Assert.Equal("first second|", RunScriptFile(Script))
     End Sub
 
     <Fact>
@@ -385,14 +382,6 @@ Public Class AutomatorTests
             "<i> = 1" & vbCrLf &
             "IF <i> = 1" & vbCrLf & "Display one" & vbCrLf & "END" & vbCrLf & "ELSE" & vbCrLf & "<i> = 3" & vbCrLf & "END" & vbCrLf &
             "IF <i> = 3" & vbCrLf & "Display three" & vbCrLf & "END")
-        OpenDashboard()
-        Try
-            GlobRCLOutputStr = ""
-            GlobStopAlready = 0
-            DoBatchRunFile(New Drawing.Printing.PrintDocument, New Form, Script, 0, 0, New TextBox, New RichTextBox, New RichTextBox)
-            Assert.Equal("one|", GlobRCLOutputStr.Replace(vbCr, "").Replace(vbLf, "|"))
-        Finally
-            CloseDashboard()
-        End Try
+        Assert.Equal("one|", RunScriptFile(Script))
     End Sub
 End Class
