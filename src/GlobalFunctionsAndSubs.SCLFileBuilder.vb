@@ -121,7 +121,7 @@ Partial Module GlobalFunctionsAndSubs
             Else
                 XlRange = XlApp.WorkSheets(WorkSheetName).Cells(1, c)
             End If
-            If XlRange.value = "FileName" Or XlRange.value = "File Name" Then
+            If CStr(XlRange.value) = "FileName" Or CStr(XlRange.value) = "File Name" Then
                 ThisColumn = c
                 FoundField = -1
                 Exit For
@@ -158,7 +158,7 @@ Partial Module GlobalFunctionsAndSubs
                     Else
                         XlRange = XlApp.Worksheets(WorkSheetName).Cells(1, c)
                     End If
-                    If XlRange.value = FieldName1 Then
+                    If CStr(XlRange.value) = FieldName1 Then
                         field1col = c
                         FoundField = -1
                         Exit For
@@ -194,7 +194,7 @@ Partial Module GlobalFunctionsAndSubs
                     Else
                         XlRange = XlApp.WorkSheets(WorkSheetName).Cells(1, c)
                     End If
-                    If XlRange.value = FieldName2 Then
+                    If CStr(XlRange.value) = FieldName2 Then
                         field2col = c
                         FoundField = -1
                         Exit For

@@ -267,7 +267,7 @@ Partial Module GlobalFunctionsAndSubs
         For ColNum = 1 To NumCols
             ' The first matching column wins, so a duplicate header further right is never
             ' returned.
-            If CType(Sheet.Cells(1, ColNum), Excel.Range).Value = FieldName Then
+            If CStr(CType(Sheet.Cells(1, ColNum), Excel.Range).Value) = FieldName Then
                 GetXLSCol = ColNum
                 Exit Function
             End If

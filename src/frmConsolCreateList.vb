@@ -512,8 +512,8 @@ Partial Public Class frmConsolCreateList
                 ' Blank or error cells are set to a single space so that the test below skips
                 ' them. This writes into the open workbook, which is closed afterwards with alerts
                 ' off.
-                If IsError(RangeObj) = False Then
-                    If RangeObj.Value = "" Then
+                If XLSApp.WorksheetFunction.IsError(RangeObj) = False Then
+                    If CStr(RangeObj.Value) = "" Then
                         RangeObj.Value = " "
                     End If
                 Else
@@ -521,7 +521,7 @@ Partial Public Class frmConsolCreateList
                 End If
 
                 ' Each header goes into all six lists, so their item indices line up.
-                If RangeObj.Value <> " " Then
+                If CStr(RangeObj.Value) <> " " Then
                     comboFilter1Field.Items.Add(RangeObj.Value)
                     comboFilter2Field.Items.Add(RangeObj.Value)
                     comboFilter3Field.Items.Add(RangeObj.Value)

@@ -96,11 +96,39 @@ Public Class DialogTests
         Excel.Workbooks.Open(Xlsx).Worksheets.Add().Cells(1, 1).Value = "Note"
         Excel.ActiveWorkbook.SaveAs(Two)
         Excel.Quit()
+        ' A header row may also hold a number, a date and an error value.
+        Dim Mixed As String = Path.Combine(Folder, "Mixed.xlsx"), MixedScl As String = Path.Combine(Folder, "Mixed.SCL")
+        Dim MixedRows(,) As Object = {{2024, "FileName", #1/31/2024#, "=NA()", "Region"}, {"", "", "", "", ""}, {1, "Comp1.MTX", "", "", "East"}, {2, "Comp2.MTX", "", "", "West"}, {3, "Comp3.MTX", "", "", "East"}}
+        Excel = CreateObject("Excel.Application")
+        Dim MixedBook As Object = Excel.Workbooks.Add()
+        For r As Integer = 0 To 4
+            For c As Integer = 0 To 4
+                MixedBook.ActiveSheet.Cells(r + 1, c + 1).Value = MixedRows(r, c)
+            Next
+        Next
+        MixedBook.SaveAs(Mixed)
+        Excel.Quit()
         Dim Timer As Timer = CloseMessageBoxes()
         Dim Reloaded As Integer = -1, EmptyRun As Exception = Nothing, Collapsed As Boolean, Sheet As String = ""
+        Dim MixedRun As Exception = Nothing, MixedFields As Integer = -1
         Try
             WhenShown(Of frmConsolCreateList)(Sub(f)
                                                   EmptyRun = Record.Exception(Sub() f.cmdRun.PerformClick())
+                                                  MixedRun = Record.Exception(Sub()
+                                                                                  f.txtExcelFileNameRanked.Text = Mixed
+                                                                                  f.UpdateWorkSheetCombo(Mixed)
+                                                                                  f.UpdateFieldCombos(Mixed, "", "No", "")
+                                                                                  MixedFields = f.comboGroupField1.Items.Count
+                                                                                  f.txtSCLFileName.Text = MixedScl
+                                                                                  f.optGroup1.Checked = True
+                                                                                  f.comboGroupField1.SelectedItem = "Region"
+                                                                                  f.checkApplyTest1.Checked = True
+                                                                                  f.comboFilter1Field.SelectedItem = "Region"
+                                                                                  f.comboFilter1Operator.SelectedItem = "="
+                                                                                  f.txtFilter1Value1.Text = "East"
+                                                                                  f.cmdCreateList.PerformClick()
+                                                                              End Sub)
+                                                  f.checkApplyTest1.Checked = False
                                                   f.txtExcelFileNameRanked.Text = Xlsx
                                                   f.UpdateWorkSheetCombo(Xlsx)
                                                   f.UpdateFieldCombos(Xlsx, "", "No", "")
@@ -135,6 +163,11 @@ Public Class DialogTests
             Assert.True(Collapsed)
             Assert.False(File.Exists(Calc))
             Assert.Equal("Sheet1", Sheet)
+            Assert.Null(MixedRun)
+            Assert.Equal(4, MixedFields)
+            Assert.Equal("East.CON.MTX", ReadINIString("Mixed.Con.Mtx", "Childname1", MixedScl))
+            Assert.Equal("", ReadINIString("Mixed.Con.Mtx", "Childname2", MixedScl))
+            Assert.Equal("Comp3.MTX", ReadINIString("East.CON.MTX", "ChildName2", MixedScl))
         Finally
             GlobDoingSpecialProfileFile = False
             GlobSpecialProfileFileName = ""
