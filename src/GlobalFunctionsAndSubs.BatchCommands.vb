@@ -1079,17 +1079,17 @@ Partial Module GlobalFunctionsAndSubs
                                                 End If
                                             End If
 
-                                            ' Here a trailing "&" joins only one following line.
-                                            ' The join is not repeated when that line also ends in
-                                            ' "&".
-                                            If Mid(TempStr, Len(TempStr), 1) = "&" Then
+                                            ' A trailing "&" joins the next line, again while the
+                                            ' joined text still ends in "&", as in the first load.
+                                            Do While Mid(TempStr, Len(TempStr), 1) = "&"
                                                 ALine2 = ReadStream.ReadLine
                                                 If Len(TempStr) > 1 Then
                                                     TempStr = Mid(TempStr, 1, Len(TempStr) - 1) & Trim(ALine2)
                                                 Else
                                                     TempStr = Trim(ALine2)
                                                 End If
-                                            End If
+                                                If Len(TempStr) <= 1 Then Exit Do
+                                            Loop
                                             ReDim Preserve BatchFileBuff(BatchLineNum)
                                             BatchFileBuff(BatchLineNum) = TempStr
                                             BatchLineNum = BatchLineNum + 1

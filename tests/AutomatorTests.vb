@@ -318,10 +318,11 @@ Public Class AutomatorTests
     Public Sub JumpKeepsTheTextFileOpenForReading()
         Dim Folder As String = NewTempFolder()
         File.WriteAllText(Path.Combine(Folder, "Data.txt"), "first" & vbCrLf & "second")
-        File.WriteAllText(Path.Combine(Folder, "Next.RCL"), "<b> = ReadLine" & vbCrLf & "Display <a> <b>" & vbCrLf & "CloseTextFile Read")
+        File.WriteAllText(Path.Combine(Folder, "Next.RCL"), "<b> = ReadLine" & vbCrLf & "Display <a> <b>" & vbCrLf & "Display <a> &" & vbCrLf & "  and &" & vbCrLf & "  <b>" & vbCrLf & "CloseTextFile Read")
         Dim Script As String = Path.Combine(Folder, "Start.RCL")
         File.WriteAllText(Script, "OpenTextFile " & Path.Combine(Folder, "Data.txt") & ", Read" & vbCrLf & "<a> = ReadLine" & vbCrLf & "Jump " & Path.Combine(Folder, "Next.RCL"))
-        Assert.Equal("first second|", RunScriptFile(Script))
+        ' The jumped-to script joins a line continued over three lines, as the first load does.
+        Assert.Equal("first second|first and second|", RunScriptFile(Script))
     End Sub
 
     <Fact>
