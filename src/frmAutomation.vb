@@ -25,6 +25,10 @@ Public Class frmAutomation
     ''' </summary>
     Dim FindStyle As String
     ''' <summary>
+    ''' End of the selection that the last "Selected" Find or Replace searched, where Find Next stops.
+    ''' </summary>
+    Dim FindSelEnd As Integer
+    ''' <summary>
     ''' Path of the document in the editor. An empty string makes SaveRCLFile ask for a name; Run,
     ''' Debug and the recent list all use this path.
     ''' </summary>
@@ -1773,6 +1777,7 @@ Public Class frmAutomation
             If FindStyle = "Selected" Then
 
                 ' "Selected" searches from the start of the selection to its end.
+                FindSelEnd = rtxtCodeWindow.SelectionStart + rtxtCodeWindow.SelectionLength
                 findthisindex = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + dostartindex, rtxtCodeWindow.SelectionStart + rtxtCodeWindow.SelectionLength, RichTextBoxFinds.None)
             ElseIf FindStyle = "Rest" Then
                 dostartindex = 1
@@ -1879,6 +1884,7 @@ Public Class frmAutomation
                         TestIndex = Len(NewStr)
                     End If
                 Loop
+                FindSelEnd = GotIndex + Hittest
                 ' After at least one replacement, the start of the block is highlighted and Undo
                 ' is enabled. With none, the snapshot is dropped so Undo falls back to the rich
                 ' text box's own undo.
@@ -1964,7 +1970,8 @@ Public Class frmAutomation
 
     ''' <summary>
     ''' Repeats the last Find or Replace search with the same scope, starting one character past the
-    ''' current selection so the match already selected is skipped.
+    ''' current selection so the match already selected is skipped. "Selected" searches on to the end
+    ''' of the selection the Find or Replace searched.
     ''' </summary>
     Private Sub FindNextToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles FindNextToolStripMenuItem.Click
         Dim ItemFoundAt As Integer
@@ -1973,7 +1980,7 @@ Public Class frmAutomation
         'use globally defined Findstr to continue search pattern using same selection mode
         If FindStyle = "Selected" Then
             'don't restart search when reach end of selected text
-            ItemFoundAt = rtxtCodeWindow.Find(FindStr, Math.Min(rtxtCodeWindow.SelectionStart + dostartindex, Len(rtxtCodeWindow.Text)), rtxtCodeWindow.SelectionStart + rtxtCodeWindow.SelectionLength, RichTextBoxFinds.None)
+            ItemFoundAt = rtxtCodeWindow.Find(FindStr, Math.Min(rtxtCodeWindow.SelectionStart + dostartindex, Len(rtxtCodeWindow.Text)), FindSelEnd, RichTextBoxFinds.None)
         ElseIf FindStyle = "Rest" Then
             dostartindex = 1
             ItemFoundAt = rtxtCodeWindow.Find(FindStr, Math.Min(rtxtCodeWindow.SelectionStart + dostartindex, Len(rtxtCodeWindow.Text)), Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)

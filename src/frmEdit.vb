@@ -8,11 +8,12 @@ Option Explicit On
 Public Class frmEdit
     ''' <summary>
     ''' Search text and mode ("Selected", "Rest", or anything else meaning all) from the last Find
-    ''' or Replace dialog. They are kept so Find Next and Find Previous can repeat the search
-    ''' without the dialog.
+    ''' or Replace dialog, and in "Selected" mode the end of the selection searched. They are kept
+    ''' so Find Next and Find Previous can repeat the search without the dialog.
     ''' </summary>
     Dim FindStr As String
     Dim FindStyle As String
+    Dim FindSelEnd As Integer
     ''' <summary>
     ''' Unsaved-changes flag. Every TextChanged sets it, and only a save, a load or a "No" at the
     ''' save prompt clears it.
@@ -362,6 +363,7 @@ Public Class frmEdit
                 ' Find returns the 0-based match start or -1 and selects the match. "Selected"
                 ' searches only inside the selection, while the other styles start one past the
                 ' caret so a match already under the caret is skipped.
+                FindSelEnd = rtxtCodeWindow.SelectionStart + rtxtCodeWindow.SelectionLength
                 TempPos = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + LenFind, rtxtCodeWindow.SelectionStart + rtxtCodeWindow.SelectionLength, RichTextBoxFinds.None)
             ElseIf FindStyle = "Rest" Then
                 LenFind = 1
@@ -448,6 +450,7 @@ Public Class frmEdit
                         LenFind = Len(FindinRepStr)
                     End If
                 End While
+                FindSelEnd = EndPos + StartPos
                 ' EndPos holds the SelectionStart read on the final pass, and a span the length of
                 ' the replacement is selected and bolded from there.
                 If ReplaceMade Then
@@ -492,13 +495,14 @@ Public Class frmEdit
     End Sub
     ''' <summary>
     ''' Repeats the last dialog's search using the saved FindStr and FindStyle, with the same three
-    ''' styles as Find. Here "Selected" also starts one past the selection start.
+    ''' styles as Find. Here "Selected" starts one past the selection start and searches on to the
+    ''' end of the selection the Find or Replace searched.
     ''' </summary>
     Private Sub FindNextToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles FindNextToolStripMenuItem.Click
         Dim TempPos As Integer
         Dim LenFind As Integer = 1
         If FindStyle = "Selected" Then
-            TempPos = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + LenFind, rtxtCodeWindow.SelectionStart + rtxtCodeWindow.SelectionLength, RichTextBoxFinds.None)
+            TempPos = rtxtCodeWindow.Find(FindStr, rtxtCodeWindow.SelectionStart + LenFind, FindSelEnd, RichTextBoxFinds.None)
         ElseIf FindStyle = "Rest" Then
             LenFind = 1
             TempPos = rtxtCodeWindow.Find(FindStr, Math.Min(rtxtCodeWindow.SelectionStart + LenFind, Len(rtxtCodeWindow.Text)), Len(rtxtCodeWindow.Text), RichTextBoxFinds.None)

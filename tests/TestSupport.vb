@@ -77,13 +77,14 @@ Friend Module TestSupport
         Return Seen
     End Function
 
-    ''' <summary>Clicks Item (a Find or Replace menu item) and answers the Find/Replace window: find Find, replace with ReplaceWith where given, all.</summary>
-    Friend Sub FindReplace(Item As ToolStripMenuItem, Find As String, Optional ReplaceWith As String = Nothing, Optional Rest As Boolean = False)
+    ''' <summary>Clicks Item (a Find or Replace menu item) and answers the Find/Replace window: find Find, replace with ReplaceWith where given, in all, the rest or the selection.</summary>
+    Friend Sub FindReplace(Item As ToolStripMenuItem, Find As String, Optional ReplaceWith As String = Nothing, Optional Rest As Boolean = False, Optional Selected As Boolean = False)
         WhenShown(Of frmFindReplace)(Sub(f)
                                          f.txtFind.Text = Find
                                          If ReplaceWith IsNot Nothing Then f.txtReplace.Text = ReplaceWith
-                                         f.optAll.Checked = Not Rest
+                                         f.optAll.Checked = Not Rest And Not Selected
                                          f.optRest.Checked = Rest
+                                         f.optSelected.Checked = Selected
                                          f.cmdOK.PerformClick()
                                      End Sub)
         Item.PerformClick()
