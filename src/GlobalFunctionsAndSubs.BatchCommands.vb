@@ -2155,6 +2155,18 @@ Partial Module GlobalFunctionsAndSubs
                 End If
             End If
         Loop
+        ' Closes the read stream and the write slots the script left open, as CloseTextFile All
+        ' does, so buffered lines reach their files.
+        If GlobReadingTextFile = -1 Then
+            GlobReadingTextFile = 0
+            x.Close()
+        End If
+        For tempshort = 1 To J
+            If WriteFileIsOpen(tempshort) = -1 Then
+                WriteInfo(tempshort).Close()
+                WriteFileIsOpen(tempshort) = 0
+            End If
+        Next tempshort
         ' Closes the print job opened by any print or preview command in this run.
         If GlobNeedPrinterEnddoc = -1 Then Call DoPrintEndDoc(pd)
         ' Closes a workbook that OpenXLSFile left open, without prompts, and shuts down that Excel

@@ -326,6 +326,20 @@ Public Class AutomatorTests
     End Sub
 
     <Fact>
+    Public Sub TextFilesLeftOpenAreClosedAtTheEndOfTheRun()
+        Dim Folder As String = NewTempFolder()
+        File.WriteAllText(Path.Combine(Folder, "Data.txt"), "first")
+        Dim Script As String = Path.Combine(Folder, "Open.RCL")
+        File.WriteAllText(Script,
+            "OpenTextFile " & Path.Combine(Folder, "Data.txt") & ", Read" & vbCrLf &
+            "OpenTextFile " & Path.Combine(Folder, "Out1.txt") & ", Write, 1" & vbCrLf &
+            "WriteLine one, 1" & vbCrLf & "WriteLine two, 1")
+        RunScriptFile(Script)
+        Assert.Equal({"one", "two"}, File.ReadAllLines(Path.Combine(Folder, "Out1.txt")))
+        Assert.Equal(0S, GlobReadingTextFile)
+    End Sub
+
+    <Fact>
     Public Sub FormatOfATextVariableKeepsItsText()
         GlobNumBatchVars = 0
         ReDim BatchVarName(10), BatchTxtVal(10), BatchCellVal(10), BatchDateVal(10), BatchDominantType(10)
