@@ -38,29 +38,24 @@ Public Class DialogTests
             Editor.rtxtCodeWindow.SelectionStart = 5
             FindReplace(Editor.ReplaceToolStripMenuItem, "total", "sum", Rest:=True)
             Assert.Equal("Print ''" & vbLf & "Print ' sum'" & vbLf, Editor.rtxtCodeWindow.Text.Replace(vbCr, ""))
-            ' Find Next after a find in the selection goes on to the selection's second match, and no further.
-            Editor.rtxtCodeWindow.Text = "Print 'a'" & vbLf & "Print 'b'" & vbLf & "Print 'c'"
-            Editor.rtxtCodeWindow.Select(0, 19)
-            FindReplace(Editor.FindToolStripMenuItem, "Print", Selected:=True)
-            Assert.Equal(0, Editor.rtxtCodeWindow.SelectionStart)
-            Editor.FindNextToolStripMenuItem.PerformClick()
-            Assert.Equal(10, Editor.rtxtCodeWindow.SelectionStart)
-            Editor.FindNextToolStripMenuItem.PerformClick()
-            Assert.Equal(10, Editor.rtxtCodeWindow.SelectionStart)
+            ' Find Next after a find in the first two of three lines goes on to the second line's match, and no further.
+            Dim FindNextInSelection = Function(Box As RichTextBox, FindItem As ToolStripMenuItem, NextItem As ToolStripMenuItem, Word As String)
+                                          Box.Text = Word & " 'a'" & vbLf & Word & " 'b'" & vbLf & Word & " 'c'"
+                                          Box.Select(0, 2 * Len(Word) + 9)
+                                          FindReplace(FindItem, Word, Selected:=True)
+                                          Dim Starts As New List(Of Integer) From {Box.SelectionStart}
+                                          NextItem.PerformClick() : Starts.Add(Box.SelectionStart)
+                                          NextItem.PerformClick() : Starts.Add(Box.SelectionStart)
+                                          Return Starts.ToArray()
+                                      End Function
+            Assert.Equal({0, 10, 10}, FindNextInSelection(Editor.rtxtCodeWindow, Editor.FindToolStripMenuItem, Editor.FindNextToolStripMenuItem, "Print"))
             GlobInsertStr = ""
             Dim Automator As New frmAutomation
             Automator.Show()
             Automator.rtxtCodeWindow.Text = "Display 'Sales'" & vbLf & "Display 'Sales total'"
             FindReplace(Automator.ReplaceToolStripMenuItem, "Sales", "")
             Assert.Equal("Display ''" & vbLf & "Display ' total'", Automator.rtxtCodeWindow.Text.Replace(vbCr, ""))
-            Automator.rtxtCodeWindow.Text = "Display 'a'" & vbLf & "Display 'b'" & vbLf & "Display 'c'"
-            Automator.rtxtCodeWindow.Select(0, 23)
-            FindReplace(Automator.FindToolStripMenuItem, "Display", Selected:=True)
-            Assert.Equal(0, Automator.rtxtCodeWindow.SelectionStart)
-            Automator.FindNextToolStripMenuItem.PerformClick()
-            Assert.Equal(12, Automator.rtxtCodeWindow.SelectionStart)
-            Automator.FindNextToolStripMenuItem.PerformClick()
-            Assert.Equal(12, Automator.rtxtCodeWindow.SelectionStart)
+            Assert.Equal({0, 12, 12}, FindNextInSelection(Automator.rtxtCodeWindow, Automator.FindToolStripMenuItem, Automator.FindNextToolStripMenuItem, "Display"))
         Finally
             CloseDashboard()
         End Try
