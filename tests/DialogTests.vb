@@ -78,14 +78,14 @@ Public Class DialogTests
         End Try
     End Sub
 
-    ''' <summary>A master list of companies (FileName, Region, Size; row 2 left blank as the list builder expects) in Folder.</summary>
-    Private Shared Function MakeCompanyWorkbook(Folder As String) As String
-        MakeCompanyWorkbook = Path.Combine(Folder, "Companies.xlsx")
+    ''' <summary>A master list of companies (FileName, Region, Size; row 2 left blank as the list builder expects) in Folder, or the given rows under the given name.</summary>
+    Private Shared Function MakeCompanyWorkbook(Folder As String, Optional Name As String = "Companies.xlsx", Optional Rows(,) As Object = Nothing) As String
+        MakeCompanyWorkbook = Path.Combine(Folder, Name)
         Dim Excel As Object = CreateObject("Excel.Application")
         Dim Book As Object = Excel.Workbooks.Add()
-        Dim Rows(,) As String = {{"FileName", "Region", "Size"}, {"", "", ""}, {"Comp1.MTX", "East", "Small"}, {"Comp2.MTX", "West", "Large"}, {"Comp3.MTX", "East", "Large"}}
+        If Rows Is Nothing Then Rows = {{"FileName", "Region", "Size"}, {"", "", ""}, {"Comp1.MTX", "East", "Small"}, {"Comp2.MTX", "West", "Large"}, {"Comp3.MTX", "East", "Large"}}
         For r As Integer = 0 To 4
-            For c As Integer = 0 To 2
+            For c As Integer = 0 To Rows.GetUpperBound(1)
                 Book.ActiveSheet.Cells(r + 1, c + 1).Value = Rows(r, c)
             Next
         Next
@@ -109,17 +109,8 @@ Public Class DialogTests
         Excel.ActiveWorkbook.SaveAs(Two)
         Excel.Quit()
         ' A header row may also hold a number, a date and an error value.
-        Dim Mixed As String = Path.Combine(Folder, "Mixed.xlsx"), MixedScl As String = Path.Combine(Folder, "Mixed.SCL")
-        Dim MixedRows(,) As Object = {{2024, "FileName", #1/31/2024#, "=NA()", "Region"}, {"", "", "", "", ""}, {1, "Comp1.MTX", "", "", "East"}, {2, "Comp2.MTX", "", "", "West"}, {3, "Comp3.MTX", "", "", "East"}}
-        Excel = CreateObject("Excel.Application")
-        Dim MixedBook As Object = Excel.Workbooks.Add()
-        For r As Integer = 0 To 4
-            For c As Integer = 0 To 4
-                MixedBook.ActiveSheet.Cells(r + 1, c + 1).Value = MixedRows(r, c)
-            Next
-        Next
-        MixedBook.SaveAs(Mixed)
-        Excel.Quit()
+        Dim Mixed As String = MakeCompanyWorkbook(Folder, "Mixed.xlsx", {{2024, "FileName", #1/31/2024#, "=NA()", "Region"}, {"", "", "", "", ""}, {1, "Comp1.MTX", "", "", "East"}, {2, "Comp2.MTX", "", "", "West"}, {3, "Comp3.MTX", "", "", "East"}})
+        Dim MixedScl As String = Path.Combine(Folder, "Mixed.SCL")
         Dim Timer As Timer = CloseMessageBoxes()
         Dim Reloaded As Integer = -1, EmptyRun As Exception = Nothing, Collapsed As Boolean, Sheet As String = ""
         Dim MixedRun As Exception = Nothing, MixedFields As Integer = -1
